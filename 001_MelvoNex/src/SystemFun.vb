@@ -1,0 +1,89 @@
+Imports System.Runtime.InteropServices
+
+Module systemfun
+
+#Region "Application folder"
+    Public ReadOnly Property AppFolder() As String
+        Get
+            Dim codeBase As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase
+            ' CodeBase is a URI. The scheme is removed so GetDirectoryName receives a plain file
+            ' path.
+            If codeBase.StartsWith("file:///") Then codeBase = codeBase.Substring("file:///".Length)
+            Return System.IO.Path.GetDirectoryName(codeBase)
+        End Get
+    End Property
+#End Region
+
+#Region "Get Screen Dimensions"
+    Public Sub GetScreenDimensions()
+        ScreenState.ScreenWidth = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
+        ScreenState.ScreenHeight = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
+
+    End Sub
+#End Region
+
+#Region "Get CPU speed"
+    Public Sub GetCPUspeedMGZ()
+
+        ScreenState.CPUspeedMGZ = CInt("200")
+        On Error GoTo L0
+L0:
+    End Sub
+
+#End Region
+
+#Region "Prevent Power OFF"
+
+    ''' <summary>
+    ''' Resetting the idle timer only postpones suspend until the next timeout, so this has to be
+    ''' called repeatedly.
+    ''' </summary>
+    Public Sub PreventPowerOFF()
+        ' coredll.dll exists only on Windows CE, so no native call is made on the desktop.
+        If ScreenState.Desktop = False Then
+            SafeNativeMethods.SystemIdleTimerReset()
+
+        End If
+    End Sub
+#End Region
+
+
+#Region "Screen backlight automatic OFF or continuously ON"
+
+    Const POWER_NAME As Integer = 1
+    Enum DevicePowerState
+        Unspecified = -1
+        D0 = 0
+    End Enum
+
+    ''' <summary>
+    ''' D0 keeps the backlight at full power. Unspecified returns control to the system power
+    ''' policy.
+    ''' </summary>
+    Public Sub BackLightAutoOFF(ByVal fenable As Boolean)
+        If ScreenState.Desktop = False Then
+            If fenable Then    'set BackLight to automatic variation (default return to normal conditions)
+                ' POWER_NAME marks the first argument as a device name rather than a handle.
+                SafeNativeMethods.SetDevicePower("BKL1:", POWER_NAME, DevicePowerState.Unspecified)
+
+            Else         'set BackLight to continuosly ON
+                SafeNativeMethods.SetDevicePower("BKL1:", POWER_NAME, DevicePowerState.D0)
+
+            End If
+        End If
+    End Sub
+#End Region
+
+    Private Class SafeNativeMethods
+
+        <DllImport("coredll.dll", EntryPoint:="SystemIdleTimerReset")> _
+        Friend Shared Sub SystemIdleTimerReset()
+        End Sub
+
+        <DllImport("coredll.dll", EntryPoint:="SetDevicePower", SetLastError:=True)> _
+        Friend Shared Function SetDevicePower(ByVal pvDevice As String, ByVal dwDeviceFlags As Integer, ByVal DeviceState As DevicePowerState) As Integer
+        End Function
+
+    End Class
+
+End Module
