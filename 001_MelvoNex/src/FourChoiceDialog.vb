@@ -22,7 +22,7 @@ Public Class FourChoiceDialog
     End Sub
 
     Private Sub FourChoiceDialog_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Me.Text = AnyBox.nmsf
+        Me.Text = AnyBox.DefaultCaption
         Me.Show()
     End Sub
     Private Sub NoButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NoButton.Click

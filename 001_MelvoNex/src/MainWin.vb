@@ -287,15 +287,6 @@ Partial Public Class mainwin
     Private FrameFileQTY As Integer
     Private PlayingInProgress As Boolean
     ''' <summary>
-    ''' Jagged arrays: the outer array holds references to separate Byte arrays. Each entry is
-    ''' allocated and sized on its own and is Nothing until assigned, so entries can differ in
-    ''' length and must be checked before they are indexed.
-    ''' </summary>
-    Private PacketArray()() As Byte
-    ''' <summary>
-    ''' Also jagged, like PacketArray: each element is its own Byte array and starts as Nothing.
-    ''' </summary>
-    Private AttribArray()() As Byte
     Private LastFileName As String
     Private RecordingTime As Integer
     ''' <summary>

@@ -16,8 +16,8 @@ Module systemfun
 
 #Region "Get Screen Dimensions"
     Public Sub GetScreenDimensions()
-        ScreenState.ScreenWidth = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
-        ScreenState.ScreenHeight = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
+        OsFramework.ScreenWidth = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width
+        OsFramework.ScreenHeight = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height
 
     End Sub
 #End Region
@@ -25,7 +25,7 @@ Module systemfun
 #Region "Get CPU speed"
     Public Sub GetCPUspeedMGZ()
 
-        ScreenState.CPUspeedMGZ = CInt("200")
+        OsFramework.CPUspeedMGZ = CInt("200")
         On Error GoTo L0
 L0:
     End Sub
@@ -40,7 +40,7 @@ L0:
     ''' </summary>
     Public Sub PreventPowerOFF()
         ' coredll.dll exists only on Windows CE, so no native call is made on the desktop.
-        If ScreenState.Desktop = False Then
+        If OsFramework.Desktop = False Then
             SafeNativeMethods.SystemIdleTimerReset()
 
         End If
@@ -61,7 +61,7 @@ L0:
     ''' policy.
     ''' </summary>
     Public Sub BackLightAutoOFF(ByVal fenable As Boolean)
-        If ScreenState.Desktop = False Then
+        If OsFramework.Desktop = False Then
             If fenable Then    'set BackLight to automatic variation (default return to normal conditions)
                 ' POWER_NAME marks the first argument as a device name rather than a handle.
                 SafeNativeMethods.SetDevicePower("BKL1:", POWER_NAME, DevicePowerState.Unspecified)

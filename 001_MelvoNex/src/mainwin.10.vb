@@ -65,6 +65,11 @@ Partial Public Class mainwin
         If ObexLinkDLL1.AutoCommandEnable = True Then ObexLinkDLL1.CommandToScope("C", True, False, False)
     End Sub
     Public Sub SetupPeriodicCalibration()
+        ' RIS and AC runs are calibrated only with their own boxes, as ForceSingleCalibration does.
+        Dim OnOf As Boolean = CalibrAtRunPeriodic.Checked
+        If EnableRIS.Checked And ScrollTimeDiv.Value < 8 And Not CalibrAtRunRIS.Checked Then OnOf = False
+        If Input1.Text = "~AC" And Not CalibrAtRunAC.Checked Then OnOf = False
+        ObexLinkDLL1.PeriodicCommandToScope(OnOf, "C", CInt(Val(PeriodicCalibrInterval.Text)))
     End Sub
     '--------------Comm---------------
     Private Sub LinkControl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkControl.Click
@@ -238,10 +243,10 @@ Partial Public Class mainwin
         VarBrightLine1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "VarBrght", Bool2str(True)))
         ' The defaults depend on CPU speed: pixel plotting is on at 1200 or more, and
         ' interpolation index 3 is used at 300 or more.
-        PsetPlot1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(ScreenState.CPUspeedMGZ >= 1200)))
+        PsetPlot1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(OsFramework.CPUspeedMGZ >= 1200)))
         ColorPset1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "PixelColor", "6"))
         ColorPeak1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "PeakColor", "4"))
-        Interpol1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "Interpolation", Str(IIf(ScreenState.CPUspeedMGZ >= 300, 3, 0))))
+        Interpol1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "Interpolation", Str(IIf(OsFramework.CPUspeedMGZ >= 300, 3, 0))))
         InterPoint1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "InterpolationPoints", "4"))
         PeakDecimation1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "PeakDecimation", Bool2str(True)))
         AvgDecimation1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "AvgDecimation", Bool2str(False)))

@@ -146,7 +146,7 @@ Partial Public Class mainwin
 
     Private Sub SystemInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SystemInfo.Click
         AnyBox.InfoBox(Environment.OSVersion.ToString() & vbCrLf & _
-          "Net Framework ver.: " & Environment.Version.ToString, AnyBox.nmsf)
+          "Net Framework ver.: " & Environment.Version.ToString, AnyBox.DefaultCaption)
     End Sub
 
     Public Sub ParallPlotEn_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ParallPlotEn.Click

@@ -1,7 +1,6 @@
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
 
-    Private Const Pi As Single = 3.1415927
 
 #Region "Process acquired data. Convert to display"
 

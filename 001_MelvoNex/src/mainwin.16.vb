@@ -187,7 +187,7 @@ Partial Public Class mainwin
                     ' TS is shown in units of 256. From 255 up only the whole part (TS \ 256) is
                     ' kept, so 1000 shows 3. Below that the quotient is cut to 5 characters, so
                     ' 100 gives 0.390625 and shows "0.390".
-                    .Text = Str(IIf(DevPrReg.Register_TS >= 255, DevPrReg.Register_TS \ 256, Left(CStr(DevPrReg.Register_TS / 256), 5)))
+                    .Text = Str(IIf(DevPrReg.Register_TS >= 255, DevPrReg.Register_TS \ 256, Microsoft.VisualBasic.Left(CStr(DevPrReg.Register_TS / 256), 5)))
                 End With
                 Call UpdateWithNew_TS()
             Case "RS"       'Trigger start register
@@ -269,7 +269,7 @@ Partial Public Class mainwin
 
         Dim str1 As String
         str1 = "Device message: " & vbCrLf & message
-        InfoBox(str1, nmsf)
+        InfoBox(str1, DefaultCaption)
     End Sub
 
     Private Sub ObexLinkDLL1_StartSessionEvent() Handles ObexLinkDLL1.StartSessionEvent

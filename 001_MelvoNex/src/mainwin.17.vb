@@ -79,7 +79,7 @@ Partial Public Class mainwin
                     End If
                     LastFileName = namefile
                 Else
-                    InfoBox("This is not welvovia file", nmsf)
+                    InfoBox("This is not welvovia file", DefaultCaption)
                 End If
             End If
         End If
@@ -402,7 +402,7 @@ toshow:
                     LastFileName = sf
                     RecorderStatus.Text = LastFileName & "," & Str(FrameQTY) & " frames"
                 Else
-                    InfoBox("Nothing to save", nmsf)
+                    InfoBox("Nothing to save", DefaultCaption)
                 End If
             Else
                  If UBound(lastsampledata) >= 0 Then
@@ -413,7 +413,7 @@ toshow:
                     myfile2.Close()
                     InfoBox("Last packet saved in" & Chr(13) & Chr(10) & sf, "BinFileWrited")
                 Else
-                    InfoBox("Nothing to save", nmsf)
+                    InfoBox("Nothing to save", DefaultCaption)
                 End If
 
             End If

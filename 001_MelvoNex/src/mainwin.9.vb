@@ -112,7 +112,7 @@ Partial Public Class mainwin
             ' Stops when the time per division exceeds HPointsPerDiv samples of 2^24 longest clock
             ' periods each. With HPointsPerDiv at 0 this holds for any non-negative request.
             If UserNeedSecPerDiv >= HPointsPerDiv * A1 * 16777216 Then
-                AnyBox.InfoBox("Time/div not supported.", AnyBox.nmsf)
+                AnyBox.InfoBox("Time/div not supported.", AnyBox.DefaultCaption)
                 Exit While
             End If
 
@@ -143,7 +143,7 @@ Partial Public Class mainwin
                     ' These branches give up at 16 points per division. The TPl and TOl branches
                     ' have no such stop.
                     If HPointsPerDiv = 16 Then
-                        AnyBox.InfoBox("Time/div not supported." & vbCrLf & "Select other value.", AnyBox.nmsf)
+                        AnyBox.InfoBox("Time/div not supported." & vbCrLf & "Select other value.", AnyBox.DefaultCaption)
                         Exit While
                     Else
                         GoTo try_again
@@ -157,7 +157,7 @@ Partial Public Class mainwin
                     GoTo try_again
                 Else
                     If HPointsPerDiv = 16 Then
-                        AnyBox.InfoBox("Time/div not supported." & vbCrLf & "Use high speed oscilloscope.", AnyBox.nmsf)
+                        AnyBox.InfoBox("Time/div not supported." & vbCrLf & "Use high speed oscilloscope.", AnyBox.DefaultCaption)
                         Exit While
                     Else
                         GoTo try_again
@@ -169,7 +169,7 @@ Partial Public Class mainwin
                     GoTo try_again
                 Else
                     If HPointsPerDiv = 16 Then
-                        AnyBox.InfoBox("Time/div not supported." & vbCrLf & "Use RIS for repetitive sig.", AnyBox.nmsf)
+                        AnyBox.InfoBox("Time/div not supported." & vbCrLf & "Use RIS for repetitive sig.", AnyBox.DefaultCaption)
                         Exit While
                     Else
                         GoTo try_again

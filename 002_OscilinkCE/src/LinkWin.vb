@@ -487,7 +487,7 @@ FAIL:   CloseCOMport() : If hUSBDevice > 0 Then CloseSilabs()
         If OnOff Then
             Me.Height = 280
             ' The window is maximised only when Desktop is False.
-            If Not Desktop Then Me.WindowState = FormWindowState.Maximized
+            If Not OsFramework.Desktop Then Me.WindowState = FormWindowState.Maximized
         Else
             Me.Height = 80
             Me.WindowState = FormWindowState.Normal
