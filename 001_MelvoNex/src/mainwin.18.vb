@@ -6,11 +6,6 @@ Partial Public Class mainwin
     End Function
 
     Private Sub CloseSplash()
-        ' The splash is created on its own thread; KillMe must run there once its window exists.
-        Dim WaitUntil As Integer = Environment.TickCount + 10000
-        Do While (splash Is Nothing OrElse Not splash.IsHandleCreated) And Environment.TickCount < WaitUntil
-            System.Threading.Thread.Sleep(10)
-        Loop
         If splash IsNot Nothing AndAlso splash.IsHandleCreated Then splash.Invoke(New EventHandler(AddressOf splash.KillMe), New Object() {Me, EventArgs.Empty})
     End Sub
 

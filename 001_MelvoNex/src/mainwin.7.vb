@@ -29,10 +29,10 @@ Partial Public Class mainwin
     Private Sub Form_load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
 
-        ' The splash runs its own message loop on a separate thread so it can paint while this
-        ' thread loads settings. CloseSplash below ends it before the main window is shown.
-        Dim MakeScreenThread As New System.Threading.Thread(AddressOf StartSplash)
-        MakeScreenThread.Start()
+        ' The splash is shown on this thread: under Mono's X11 driver a second thread running its
+        ' own message loop deadlocks with this one. CloseSplash below ends it before the main
+        ' window is shown.
+        splash = New MelvoNex.IntroWin(300) : splash.Show() : splash.Refresh()
 
         strAppDir = AppFolder
 

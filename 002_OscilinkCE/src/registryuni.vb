@@ -270,7 +270,7 @@ LoadValue_Error:
 
         ' open a registry key 
         rc = RegCreateKeyEx(KeyRoot, KeyName, 0, _
-            vbNullString, 0, RegRights.KEY_WRITE, 0, hKey, lPosition)
+            "", 0, RegRights.KEY_WRITE, 0, hKey, lPosition)
         ' the value must be null terminated, 
         ' setting the value here - then 
         ' the null byte is set automatically
