@@ -43,10 +43,15 @@ Module CommPort
 
     Public Function GetFromCOMportB(ByRef InData() As Byte) As Integer
         If ComPort Is Nothing OrElse Not ComPort.IsOpen Then Return 0
-        Dim Count As Integer = ComPort.BytesToRead
-        ReDim InData(Count - 1)
-        If Count > 0 Then Count = ComPort.Read(InData, 0, Count) : ReDim Preserve InData(Count - 1)
-        Return Count
+        Try
+            Dim Count As Integer = ComPort.BytesToRead
+            ReDim InData(Count - 1)
+            If Count > 0 Then Count = ComPort.Read(InData, 0, Count) : ReDim Preserve InData(Count - 1)
+            Return Count
+        Catch ex As IO.IOException
+            ' A lost line reads as silence; the link's no-answer handling takes over.
+            Return 0
+        End Try
     End Function
 
 End Module

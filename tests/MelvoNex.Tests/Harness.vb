@@ -78,7 +78,7 @@ Public Module Harness
         Public Sub New(Optional ByVal linkName As String = "COM1")
             LinkPath = Path.Combine(Directory.GetCurrentDirectory(), linkName)
             Dim device As String = Path.Combine(StubsBin(), "device", "Device.exe")
-            Socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinkPath & " EXEC:'mono " & device & "'") With {.UseShellExecute = False})
+            Socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinkPath & " ""EXEC:mono " & device & """") With {.UseShellExecute = False})
             If Not WaitFor(Function() File.Exists(LinkPath), 10000) Then Throw New InvalidOperationException("no " & LinkPath)
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
