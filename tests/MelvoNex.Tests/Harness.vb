@@ -59,6 +59,11 @@ Public Module Harness
                 If f.Modal Then
                     Texts.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & " " & f.Text)
                     f.DialogResult = Answer
+                ElseIf TypeOf f Is YesOlvNoDialog AndAlso f.Visible Then
+                    ' The program's own question box polls for its answer instead of being modal.
+                    Dim q As YesOlvNoDialog = CType(f, YesOlvNoDialog)
+                    Texts.Add(q.TextOkno.Text)
+                    If Answer = DialogResult.Yes Then q.KnopkaYes.PerformClick() Else q.NoButton.PerformClick()
                 End If
             Next
         End Sub
@@ -75,10 +80,11 @@ Public Module Harness
         Implements IDisposable
         Private ReadOnly Socat As Process
         Public ReadOnly LinkPath As String
-        Public Sub New(Optional ByVal linkName As String = "COM1")
+        ''' <param name="program">What answers on the line instead of the device, e.g. a silent one.</param>
+        Public Sub New(Optional ByVal linkName As String = "COM1", Optional ByVal program As String = Nothing)
             LinkPath = Path.Combine(Directory.GetCurrentDirectory(), linkName)
-            Dim device As String = Path.Combine(StubsBin(), "device", "Device.exe")
-            Socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinkPath & " ""EXEC:mono " & device & """") With {.UseShellExecute = False})
+            If program Is Nothing Then program = "mono " & Path.Combine(StubsBin(), "device", "Device.exe")
+            Socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinkPath & " ""EXEC:" & program & """") With {.UseShellExecute = False})
             If Not WaitFor(Function() File.Exists(LinkPath), 10000) Then Throw New InvalidOperationException("no " & LinkPath)
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -18,4 +18,32 @@ Public Class LinkTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SilentPortSaysNoAnswerAndOffersThePortSetup()
+        FreshSettings()
+        Using silent As New DeviceLink("COM1", "sleep 600"), w As New mainwin, answers As New DialogAnswerer(DialogResult.Yes)
+            w.Show()
+            w.ObexLinkDLL1.WinVisible = False
+            w.KeyConnect.PerformClick()
+            Assert.True(WaitFor(Function() w.ObexLinkDLL1.WinVisible, 15000), "the link window was not opened")
+            Assert.Contains(answers.Texts, Function(t) t.StartsWith("No answer"))
+            Assert.False(w.ObexLinkDLL1.IsSessionInProgress)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MissingPortSaysSoAndOffersThePortSetup()
+        FreshSettings()
+        Using answers As New DialogAnswerer(DialogResult.Yes), w As New mainwin
+            w.Show()
+            Assert.NotEmpty(answers.Texts) ' the "Port unavaliable" box
+            w.ObexLinkDLL1.WinVisible = False
+            w.KeyConnect.PerformClick()
+            Assert.True(WaitFor(Function() w.ObexLinkDLL1.WinVisible, 10000), "the link window was not opened")
+            Assert.Contains(answers.Texts, Function(t) t.StartsWith("Port unaccessible"))
+            w.Close()
+        End Using
+    End Sub
+
 End Class

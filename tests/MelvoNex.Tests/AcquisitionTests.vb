@@ -1,0 +1,67 @@
+<Collection("UI")>
+Public Class AcquisitionTests
+
+    Private Shared Function Span(ByVal w As mainwin) As Integer
+        Dim frame As Byte() = Field(Of Byte())(w, "lastsampledata")
+        Dim samples As Byte() = frame.Skip(4).ToArray()
+        Return CInt(samples.Max()) - samples.Min()
+    End Function
+
+    Private Shared Function Connected() As mainwin
+        Dim w As New mainwin
+        w.Show()
+        w.KeyConnect.PerformClick()
+        Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "the session never became ready")
+        Return w
+    End Function
+
+    Private Shared Sub Disconnect(ByVal w As mainwin)
+        w.LinkControl.PerformClick()
+        Assert.True(WaitFor(Function() Not w.KeyStart.Enabled, 10000), "Disconnect did not end the session")
+        w.Close()
+    End Sub
+
+    <Fact>
+    Public Sub StartDrawsOneAcquisition()
+        FreshSettings()
+        SaveSetting(RegistryFolder, "Mode", "AutoStart", "0")
+        Using device As New DeviceLink(), w As mainwin = Connected()
+            Dim blank As Integer = Field(Of Drawing.Bitmap)(w, "BitmapBuffer").GetPixel(5, 5).ToArgb()
+            w.KeyStart.PerformClick()
+            Assert.True(WaitFor(Function() Field(Of Byte())(w, "lastsampledata").Length > 8, 10000), "no acquisition arrived")
+            Dim bmp As Drawing.Bitmap = Field(Of Drawing.Bitmap)(w, "BitmapBuffer")
+            Dim drawn As Integer = 0
+            For x As Integer = 1 To bmp.Width - 2 Step 3
+                For y As Integer = 1 To bmp.Height - 2
+                    If bmp.GetPixel(x, y).ToArgb() <> blank AndAlso bmp.GetPixel(x, y).ToArgb() <> Field(Of Drawing.Color)(w, "DispGridColor").ToArgb() Then drawn += 1
+                Next
+            Next
+            Assert.True(drawn > 20, "the trace was not drawn")
+            Disconnect(w)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunKeepsAcquiringAndControlsChangeTheTrace()
+        FreshSettings()
+        Using device As New DeviceLink(), w As mainwin = Connected()
+            ' AutoStart is on by default: acquisitions keep coming and the FPS box counts.
+            Assert.True(WaitFor(Function() Val(w.FPSlabel.Text) > 0, 10000), "FPS never counted")
+            Dim before As Integer = Span(w)
+            w.scrollCH1.Value -= 3
+            Assert.True(WaitFor(Function() Span(w) > before * 2, 10000), "volts/div did not change the trace")
+
+            Dim level As Double = Field(Of Byte())(w, "lastsampledata").Skip(4).Select(Function(b) CInt(b)).Average()
+            w.VScroll1.Value = w.VScroll1.Value + 600
+            Assert.True(WaitFor(Function() Math.Abs(Field(Of Byte())(w, "lastsampledata").Skip(4).Select(Function(b) CInt(b)).Average() - level) > 10, 10000), "offset did not move the trace")
+
+            Dim samples As Integer = Field(Of Byte())(w, "lastsampledata").Length
+            Dim ts As Long = DevPrReg.Register_TS
+            w.ScrollTimeDiv.Value += 2
+            Assert.True(WaitFor(Function() DevPrReg.Register_TS <> ts, 10000), "time/div did not reach the device")
+
+            Disconnect(w)
+        End Using
+    End Sub
+
+End Class
