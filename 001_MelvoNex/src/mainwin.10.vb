@@ -174,14 +174,15 @@ Partial Public Class mainwin
         SetupNewQSh() : SetupNewTCh() : CalcEstimatedSamplingTime()
     End Sub
     Private Sub IndAveragesPeaks(ByRef Reg_AP As Byte)
-        Dim I As Integer
+        Dim I As Integer, WasPossible As Boolean = ClickPossible
         ' Searching from the top picks the largest listed count that does not exceed Reg_AP+1. A
         ' register value between two entries shows the lower entry. If no entry fits, the
         ' selection stays as it was.
         For I = AveragesPeaks.Items.Count - 1 To 0 Step -1
             If Val(AveragesPeaks.Items(I)) <= Reg_AP + 1 Then
-                ' ClickPossible is cleared so the change handler does not send AP back.
-                ClickPossible = False : AveragesPeaks.SelectedIndex = I : ClickPossible = True : Exit For
+                ' ClickPossible is cleared so the change handler does not send AP back, then
+                ' restored: during start-up it must stay False until Form_load ends.
+                ClickPossible = False : AveragesPeaks.SelectedIndex = I : ClickPossible = WasPossible : Exit For
             End If
         Next
     End Sub
@@ -247,7 +248,7 @@ Partial Public Class mainwin
         ColorPset1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "PixelColor", "6"))
         ColorPeak1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "PeakColor", "4"))
         Interpol1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "Interpolation", Str(IIf(OsFramework.CPUspeedMGZ >= 300, 3, 0))))
-        InterPoint1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "InterpolationPoints", "4"))
+        InterPoint1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "InterpolationPoints", "5")) - 1
         PeakDecimation1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "PeakDecimation", Bool2str(True)))
         AvgDecimation1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "AvgDecimation", Bool2str(False)))
         Pinterpol1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "PeakInterpolation", "0"))
@@ -332,7 +333,8 @@ Partial Public Class mainwin
         Interpol1_Click(Interpol1, New System.EventArgs())
     End Sub
     Private Sub InterPoint1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InterPoint1.Click
-        SaveSetting(RegistryFolder, "Plot1", "InterpolationPoints", Str(InterPoint1.SelectedIndex))
+        ' The list holds 2, 4, 8 ...: the stored power of two is the index plus one.
+        SaveSetting(RegistryFolder, "Plot1", "InterpolationPoints", Str(InterPoint1.SelectedIndex + 1))
     End Sub
     Private Sub Pinterpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pinterpol1.Click
         SaveSetting(RegistryFolder, "Plot1", "PeakInterpolation", Str(Pinterpol1.SelectedIndex)) : DisplaySampleData(lastsampledata)

@@ -55,6 +55,7 @@ Partial Public Class mainwin
 		Call PutGetRegisterV1()
 
 		VScroll1.Enabled = Functions.Str2bool(registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "ShiftEnable", Functions.Bool2str(True)))
+		VScroll1.Value = CInt(registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "Offset", Str(VScroll1.Value)))
 		Call PutGetRegisterP1()
 
 		If Functions.Str2checkState(registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "CloseInput", Functions.CheckState2str(System.Windows.Forms.CheckState.Checked))) = System.Windows.Forms.CheckState.Checked Then
@@ -435,7 +436,7 @@ L0:
 		' An AC bit that is clear means DC, and a set GND bit overrides the coupling label
 		' afterwards.
 		IsPaused = (DevPrReg.Register_O1 And ByteMask1(1)) = 0
-		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "CloseInput", Functions.BoolAsCheckState2str(IsPaused))
+		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "CloseInput", Functions.BoolAsCheckState2str(Not IsPaused))
 		If IsPaused Then
 			Input1.Text = "=DC"
 		Else

@@ -122,6 +122,7 @@ Partial Public Class mainwin
     End Function
 
     Private Sub PutGetRegisterS1()
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "TrigPoz", TrigLev1.Text)
         If (Online()) Then
             ObexLinkDLL1.PutGetOnebyteRegister("S1", CByte(TrigLev1.Text))
         Else
@@ -185,6 +186,7 @@ Partial Public Class mainwin
         If Val(HorZoomButton.Text) > 1 Then CurrentFolder = HorZoomButton.Text
         RowIndex = Environment.TickCount
         Call HzoomSetup(CInt(Val(HorZoomButton.Text)))
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Hor", "HorZoom", Str(Val(HorZoomButton.Text)))
     End Sub
 
     Private Sub HzoomSetup(ByRef Zoom As Integer)
@@ -259,6 +261,7 @@ Partial Public Class mainwin
         BufferOffset = Environment.TickCount
         Call Vzoom1setup(CInt(Val(VertZoomButton.Text)))
         Call VzoomChanged()
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "VertZoom", Str(Val(VertZoomButton.Text)))
     End Sub
 
     Private Sub Vzoom1setup(ByRef Zoom As Integer)

@@ -24,7 +24,7 @@ Public Class AcquisitionTests
     <Fact>
     Public Sub StartDrawsOneAcquisition()
         FreshSettings()
-        SaveSetting(RegistryFolder, "Mode", "AutoStart", "0")
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Mode", "AutoStart", "0")
         Using device As New DeviceLink(), w As mainwin = Connected()
             Dim blank As Integer = Field(Of Drawing.Bitmap)(w, "BitmapBuffer").GetPixel(5, 5).ToArgb()
             w.KeyStart.PerformClick()
