@@ -63,6 +63,7 @@ Partial Public Class mainwin
 		Else
 			Input1.Text = "=DC"
 		End If
+		If Functions.Str2checkState(registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "GroundInput", "0")) = System.Windows.Forms.CheckState.Checked Then Input1.Text = "GND"
 
 		If Functions.Str2checkState(registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "FilterInputH", Functions.CheckState2str(System.Windows.Forms.CheckState.Unchecked))) = System.Windows.Forms.CheckState.Checked Then
 			If Functions.Str2checkState(registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "FilterInputL", Functions.CheckState2str(System.Windows.Forms.CheckState.Unchecked))) = System.Windows.Forms.CheckState.Checked Then

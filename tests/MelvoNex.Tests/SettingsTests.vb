@@ -45,7 +45,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub CouplingSetOnTheDeviceComesBackTheSameWay()
+    Public Sub InputSetOnTheDeviceComesBackTheSameWay()
         FreshSettings()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
@@ -54,12 +54,15 @@ Public Class SettingsTests
             ' The default input is ~AC; one click goes to =DC and the device echoes O1.
             w.Input1.PerformClick()
             Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "CloseInput", "") = "0", 10000), "coupling not saved")
+            ' The next click grounds the input.
+            w.Input1.PerformClick()
+            Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "GroundInput", "") = "1", 10000), "ground not saved")
             w.LinkControl.PerformClick()
             WaitFor(Function() Not w.KeyStart.Enabled, 10000)
             w.Close()
         End Using
         Using answers As New DialogAnswerer(DialogResult.OK), w As mainwin = Restarted()
-            Assert.Equal("=DC", w.Input1.Text)
+            Assert.Equal("GND", w.Input1.Text)
             w.Close()
         End Using
     End Sub
