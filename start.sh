@@ -10,6 +10,8 @@ stubs="$PWD/stubs/bin"
 cd "$app"
 socat pty,raw,echo=0,link=COM1 EXEC:"mono $stubs/device/Device.exe" &
 devices=$!
+socat pty,raw,echo=0,link=USB1 EXEC:"mono $stubs/device/Device.exe" &
+devices="$devices $!"
 trap 'kill $devices 2>/dev/null' EXIT
-for i in $(seq 50); do [ -e COM1 ] && break; sleep 0.1; done
+for i in $(seq 50); do [ -e COM1 ] && [ -e USB1 ] && break; sleep 0.1; done
 LD_LIBRARY_PATH="$stubs" LD_PRELOAD="$stubs/libptypreload.so" mono MelvoNex.exe

@@ -285,7 +285,8 @@ Public Class ClassOBEX
                 If AVbytes = 2 Then
                     ReDim RsvdPack(4096)
                     If bytesRead > RsvdPack.Length Then bytesRead = RsvdPack.Length
-                    If Cp210xUsbDriver.SI_Read(Cp210xUsbDriver.hUSBDevice, RsvdPack(0), bytesRead, nbrOfBytesRead) = 0 Then ReDim Preserve RsvdPack(bytesRead - 1)
+                    If Cp210xUsbDriver.SI_Read(Cp210xUsbDriver.hUSBDevice, RsvdPack(0), bytesRead, nbrOfBytesRead) <> 0 Then nbrOfBytesRead = 0
+                    bytesRead = nbrOfBytesRead : ReDim Preserve RsvdPack(bytesRead - 1)
                 End If
             End If
         End If

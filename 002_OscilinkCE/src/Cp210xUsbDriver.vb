@@ -1,3 +1,5 @@
+Imports System.Runtime.InteropServices
+
 ''' <summary>
 ''' All routines here share one device handle, hUSBDevice, and the string and return-code constants
 ''' the bridge driver uses.
@@ -96,6 +98,7 @@ Module Cp210xUsbDriver
     Public Const FT_MSG_SIZE As Short = 3
 
 
+    <DllImport(Si_DllName)>
     Public Function SI_GetNumDevices(ByRef lpwdNumDevices As Integer) As Integer
     End Function
 
@@ -103,36 +106,47 @@ Module Cp210xUsbDriver
     ''' The string buffer is passed as its first element by reference; dwflags picks the string with
     ''' one of the SI_RETURN_ values.
     ''' </summary>
+    <DllImport(Si_DllName)>
     Public Function SI_GetProductString(ByVal dwDeviceNum As Integer, ByRef lpvDeviceString As Byte, ByVal dwflags As Integer) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_GetPartNumber(ByVal dwDeviceNum As Integer, ByRef lpvDeviceString As Byte) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_Open(ByVal dwDevice As Integer, ByRef cyHandle As Integer) As Integer
     End Function
 
-    Public Function SI_Close(ByRef cyHandle As Integer) As Integer
+    <DllImport(Si_DllName)>
+    Public Function SI_Close(ByVal cyHandle As Integer) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_Read(ByVal cyHandle As Integer, ByRef lpBuffer As Byte, ByVal dwBytesToRead As Integer, ByRef lpdwBytesReturned As Integer) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_Write(ByVal cyHandle As Integer, ByRef lpBuffer As Byte, ByVal dwBytesToWrite As Integer, ByRef lpdwBytesWritten As Integer) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_SetTimeouts(ByVal dwReadTimeout As Integer, ByVal dwWriteTimeout As Integer) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_CheckRXQueue(ByVal cyHandle As Integer, ByRef lpdwNumBytesInQueue As Integer, ByRef lpdwQueueStatus As Integer) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_SetFlowControl(ByVal cyHandle As Integer, ByVal bCTS_MaskCode As Byte, ByVal bRTS_MaskCode As Byte, ByVal bDTR_MaskCode As Byte, ByVal bDSR_MaskCode As Byte, ByVal bDCD_MaskCode As Byte, ByVal bFlowXonXoff As Byte) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_SetLineControl(ByVal cyHandle As Integer, ByVal wlinecontrol As Short) As Integer
     End Function
 
+    <DllImport(Si_DllName)>
     Public Function SI_SetBaudRate(ByVal cyHandle As Integer, ByVal dwBaudRate As Integer) As Integer
     End Function
 
