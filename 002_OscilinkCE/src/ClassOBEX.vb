@@ -61,6 +61,7 @@ Public Class ClassOBEX
         common.AutoConnectFlag = registryuni.BoolFromReg(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "AutoConnect", "False"))
         common.AutoReConnectFlag = registryuni.BoolFromReg(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "AutoReConnect", "False"))
         common.ComResEventFlag = registryuni.BoolFromReg(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "COM events", "False"))
+        common.AutoDisconnectInterval = CInt(Val(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "AutoDisConnect", "No")) * 60 * 1000)
 
     End Sub
 
@@ -404,12 +405,12 @@ Public Class ClassOBEX
     End Sub
 
     Private Sub TimerActivity_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TimerActivity.Tick
-        If common.AutoDisconnectInterval > 0 And Environment.TickCount - common.LastActivityTime > common.AutoDisconnectInterval Then
+        If common.SessionInProgress = True And common.AutoDisconnectInterval > 0 And Environment.TickCount - common.LastActivityTime > common.AutoDisconnectInterval Then
             linkwiF.IndTimeout()
             AnyBox.InfoBox("Session ended by timeout", "Session timeout")
             EndSession()
         End If
-        If linkwiF.AutoReConnect.Checked = True And common.NoAnswerCounter >= 4 Then
+        If common.AutoReConnectFlag = True And common.NoAnswerCounter >= 4 Then
             linkwiF.IndReconnect() : AnyBox.InfoBox("Link lost. Auto Reconnect", "Reconnect") : CloseLink() : funobex.Delay(1000) : StartSession()
         End If
         Static PeriodicCommander As Integer

@@ -34,11 +34,15 @@ Public Class LinkWin
         AutoReConnect.Checked = AutoReConnectFlag
         AutoConnect.Checked = AutoConnectFlag
         COMresEvent.Checked = ComResEventFlag
+        For Each item As MenuItem In AutoDisConnectMenu.MenuItems
+            item.Checked = (item.Text = GetSetting(RegistryFolder, "Link", "AutoDisConnect", ""))
+        Next
         MarkPortByIndex(WorkComPort)
         MarkSpeedByItValue(MaxComUSBspeed)
     End Sub
     '#################
     Public Sub SelectPort()
+        MainWinVisible = True : Me.Show()
     End Sub
     '######### INDICATORS ##############
     Public Sub IndRXon()
@@ -301,8 +305,9 @@ FAIL:   CloseCOMport() : If hUSBDevice > 0 Then CloseSilabs()
     End Sub
 
     Public Sub AutoReConnect_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AutoReConnect.Click
-        AutoReConnect.Checked = Not AutoReConnect.Checked
-        SaveSetting(RegistryFolder, "Link", "AutoReConnect", AutoReConnect.Checked)
+        AutoReConnectFlag = Not AutoReConnectFlag
+        AutoReConnect.Checked = AutoReConnectFlag
+        SaveSetting(RegistryFolder, "Link", "AutoReConnect", AutoReConnectFlag)
     End Sub
 
     Private Sub AutoDisConnectTimeout0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoDisConnectTimeout0.Click
@@ -373,9 +378,9 @@ FAIL:   CloseCOMport() : If hUSBDevice > 0 Then CloseSilabs()
         If packet Is Nothing Then packet = ClrArray
         ' отфильтруем слишком частые пакеты обновления сенсоров
         If ShowAcqPackets.Checked = False And UBound(packet) > 30 Then
-            ' Packets whose bytes 5 to 8 match this pattern are dropped unless "Show acquisitions"
-            ' is checked.
-            If packet(5) = &H72 And packet(6) = 0 And packet(7) = 4 And packet(8) = &H44 Then Exit Sub
+            ' Packets whose first header (bytes 3 to 6) is the command name "D" are dropped unless
+            ' "Show acquisitions" is checked.
+            If packet(3) = &H72 And packet(4) = 0 And packet(5) = 4 And packet(6) = &H44 Then Exit Sub
         End If
 
         ' Keeps only the tail of the log. Mid from position Len - 800 returns 801 characters, so a
