@@ -9,7 +9,7 @@ Partial Public Class mainwin
         Dim nn As Integer
         Dim QQ As Integer
         RestorePacket = False
-        Dim sattrib() As Byte
+        Dim sattrib(-1) As Byte
         If Len(namefile) > 0 Then
             If IO.File.Exists(namefile) = True Then
                 Dim myDir As New IO.FileInfo(namefile)
@@ -21,18 +21,18 @@ Partial Public Class mainwin
                 Dim mstream3 As New IO.FileStream(namefile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                 mstream3.Read(FileData, 0, MyFileLength)
                 mstream3.Close()
-                ' A file must be longer than 50 bytes and start with "welvovia". Byte 6 holds the
+                ' A file must be longer than 50 bytes and start with "welvovia". Byte 8 holds the
                 ' attribute length, and a single byte limits the attribute block to 255 bytes.
-                If UBound(FileData) > 49 And ASCarray2string(FileData, 0, 6) = "welvovia" Then
+                If UBound(FileData) > 49 And ASCarray2string(FileData, 0, 8) = "welvovia" Then
                     Dim lenattrib As Integer
-                    lenattrib = CInt(FileData(6))
+                    lenattrib = CInt(FileData(8))
                     If lenattrib > 0 Then
-                        sattrib = MidArray(FileData, 7, lenattrib)
+                        sattrib = MidArray(FileData, 9, lenattrib)
                     End If
                     ' A multiframe file stores "multi" as the attribute block of its header.
                     If ASCarray2string(sattrib, 0, 5) = "multi" Then
                         'multiframe file
-                        FramePtr = 7 + lenattrib
+                        FramePtr = 9 + lenattrib
                         ' Each frame record is a two-byte field, a one-byte attribute length, the
                         ' attribute bytes, a two-byte packet length and the packet. A frame with
                         ' no attributes and a 100-byte packet takes 2+1+0+2+100 = 105 bytes. The
@@ -70,7 +70,7 @@ Partial Public Class mainwin
                         SetupAttribForPacket(sattrib, False)
                         ' In a one-frame file the raw packet fills the rest of the file after the
                         ' attribute block.
-                        lastsampledata = MidArray(FileData, 7 + lenattrib, 0)
+                        lastsampledata = MidArray(FileData, 9 + lenattrib, 0)
                         DisplaySampleData(lastsampledata)
                         ' True is returned only for a one-frame file. The multiframe branch leaves
                         ' the result False.
@@ -287,7 +287,7 @@ toshow:
         Static ErrorCount As Integer
         Static LastAttribPacket() As Byte
         Dim fr As Integer
-        Dim bf() As Byte
+        Dim bf(-1) As Byte
 
         If Val(FrameSkip.Text) > 1 Then
             ErrorCount += 1
@@ -367,7 +367,7 @@ toshow:
                     Dim sw3 As New IO.BinaryWriter(fs3)
                     sw3.Write(st)
                     For FramePtr = 0 To FrameQTY - 1
-                        RR = Nothing
+                        ReDim RR(-1)
                         If FramePtr = 0 Then 'первый кадр пишется всегда полный и с аттрибутами (с нулевой задержкой)
                             ' The count is written only if it fits below 32768. Otherwise 0 is
                             ' written and the loader counts the frames itself.
