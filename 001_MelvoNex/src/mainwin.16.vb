@@ -24,6 +24,7 @@ Partial Public Class mainwin
                     End If
                     ' The packet is kept even when roll mode skipped drawing it.
                     lastsampledata = PRSM
+                    If MultiBinFileRecording Then RecordFrame(PRSM, CreateAttribForPacket())
                 Else
                     With ModeTransparant
                         .ForeColor = Color.Red
