@@ -50,6 +50,8 @@ Partial Public Class mainwin
                             lenattrib = CInt(FileData(FramePtr + 2))
                             If lenattrib > 0 Then
                                 AttribArray(nn) = MidArray(FileData, FramePtr + 2 + 1, lenattrib)
+                            ElseIf nn > 0 Then
+                                AttribArray(nn) = AttribArray(nn - 1)
                             End If
                             QQ = IntFromTwoByteOfArray(FileData, FramePtr + 2 + 1 + lenattrib)
                             PacketArray(nn) = MidArray(FileData, FramePtr + 2 + 1 + lenattrib + 2, QQ)
@@ -325,8 +327,7 @@ toshow:
             Else
                 ' This compares references, not contents. Only a frame that reuses the same
                 ' attribute array instance is written without attributes. When loaded, such a
-                ' frame has Nothing as its attributes, and ShowFrame then keeps the attributes of
-                ' the previous frame.
+                ' frame shares the attribute array of the previous frame.
                 If PackAttrib Is LastAttribPacket Then
                     AddTwoBytesUIntToArray(bf, fr)
                     AddByteToArray(bf, 0)
