@@ -193,9 +193,9 @@ Module Functions
     End Function
     'выделение имени файла из полного имени
     Public Function OnlyFileName(ByRef filename As String) As String
-        ' With no backslash, InStrRev returns 0 and the whole string comes back. "dir\name.ext"
-        ' gives "name.ext".
-        Return Mid(filename, 1 + InStrRev(filename, "\"))
+        ' With no directory separator, InStrRev returns 0 and the whole string comes back.
+        ' "dir/name.ext" gives "name.ext".
+        Return Mid(filename, 1 + InStrRev(filename, IO.Path.DirectorySeparatorChar))
     End Function
 #End Region
 

@@ -244,7 +244,7 @@ toshow:
             If RecordingFileN IsNot Nothing Then
                 RecordingFileN.Close()
                 RecordingFileN = Nothing
-                RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameQTY) & " frames"
+                RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameFileQTY) & " frames"
             Else
                 RecorderStatus.Text = "New record:" & Str(FrameQTY) & " frames"
             End If
@@ -401,7 +401,7 @@ toshow:
                     fs3.Close()
                     InfoBox("Multipacket saved" & Chr(13) & "in " & sf, "MultiFileWrited")
                     LastFileName = sf
-                    RecorderStatus.Text = LastFileName & "," & Str(FrameQTY) & " frames"
+                    RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameQTY) & " frames"
                 Else
                     InfoBox("Nothing to save", DefaultCaption)
                 End If
