@@ -440,6 +440,14 @@ toshow:
     eventArgs As System.EventArgs) Handles PlayAfterLoading.Click
         SaveSetting(RegistryFolder, "Recorder", "AutoPlay", CheckState2str(PlayAfterLoading.CheckState))
     End Sub
+    Private Sub FrameSkip_TextChanged(ByVal eventSender As System.Object, ByVal _
+    eventArgs As System.EventArgs) Handles FrameSkip.TextChanged
+        SaveSetting(RegistryFolder, "Recorder", "FrameSkip", FrameSkip.Text)
+    End Sub
+    Private Sub FrameInterval_TextChanged(ByVal eventSender As System.Object, ByVal _
+    eventArgs As System.EventArgs) Handles FrameInterval.TextChanged
+        SaveSetting(RegistryFolder, "Recorder", "FrameInterval", FrameInterval.Text)
+    End Sub
     Private Sub PlayTimer_Tick(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles PlayTimer.Tick
         Dim periodPlay As Integer
@@ -529,6 +537,8 @@ toshow:
         If RecorderSW.Checked Then
             PlayAfterLoading.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "AutoPlay", "1"))
             LoopedPlay.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "LoopedPlay", "0"))
+            FrameSkip.Text = GetSetting(RegistryFolder, "Recorder", "FrameSkip", "1")
+            FrameInterval.Text = GetSetting(RegistryFolder, "Recorder", "FrameInterval", "0")
             ' Opening the panel starts with one empty slot per array and no frames.
             ReDim Preserve PacketArray(0)
             ReDim Preserve AttribArray(0)

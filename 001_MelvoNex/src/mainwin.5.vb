@@ -503,7 +503,7 @@ Partial Public Class mainwin
         Me.RecorderStatus.Size = New System.Drawing.Size(141, 15)
         Me.RecorderStatus.Text = "Recorder"
         Me.PanelPlayStp.BackColor = System.Drawing.Color.FromArgb(CType(224, Byte), CType(224, Byte), CType(224, Byte))
-        Me.PanelPlayStp.Controls.Add(Me.FrameSkip)
+        Me.PanelPlayStp.Controls.Add(Me.FrameInterval)
         Me.PanelPlayStp.Controls.Add(Me.LoopedPlay)
         Me.PanelPlayStp.Controls.Add(Me.PlayAfterLoading)
         Me.PanelPlayStp.Controls.Add(Me.Label71)
@@ -511,9 +511,9 @@ Partial Public Class mainwin
         Me.PanelPlayStp.Location = New System.Drawing.Point(3, 74)
         Me.PanelPlayStp.Size = New System.Drawing.Size(96, 59)
         Me.FrameSkip.AcceptsReturn = True
-        Me.FrameSkip.Location = New System.Drawing.Point(41, 34)
+        Me.FrameSkip.Location = New System.Drawing.Point(5, 19)
         Me.FrameSkip.MaxLength = 0
-        Me.FrameSkip.Size = New System.Drawing.Size(26, 21)
+        Me.FrameSkip.Size = New System.Drawing.Size(31, 21)
         Me.LoopedPlay.BackColor = System.Drawing.Color.Transparent
         Me.LoopedPlay.ForeColor = System.Drawing.Color.Black
         Me.LoopedPlay.Location = New System.Drawing.Point(1, 19)
@@ -537,7 +537,7 @@ Partial Public Class mainwin
         Me.Panel8.BackColor = System.Drawing.Color.FromArgb(CType(224, Byte), CType(224, Byte), CType(224, Byte))
         Me.Panel8.Controls.Add(Me.Label29)
         Me.Panel8.Controls.Add(Me.Label70)
-        Me.Panel8.Controls.Add(Me.FrameInterval)
+        Me.Panel8.Controls.Add(Me.FrameSkip)
         Me.Panel8.Location = New System.Drawing.Point(103, 74)
         Me.Panel8.Size = New System.Drawing.Size(67, 46)
         Me.Label29.BackColor = System.Drawing.Color.Transparent
@@ -551,9 +551,9 @@ Partial Public Class mainwin
         Me.Label70.Size = New System.Drawing.Size(64, 17)
         Me.Label70.Text = "Save every"
         Me.FrameInterval.AcceptsReturn = True
-        Me.FrameInterval.Location = New System.Drawing.Point(5, 19)
+        Me.FrameInterval.Location = New System.Drawing.Point(41, 34)
         Me.FrameInterval.MaxLength = 0
-        Me.FrameInterval.Size = New System.Drawing.Size(31, 21)
+        Me.FrameInterval.Size = New System.Drawing.Size(26, 21)
         Me.CloseKey.BackColor = System.Drawing.Color.White
         Me.CloseKey.ForeColor = System.Drawing.Color.FromArgb(CType(0, Byte), CType(0, Byte), CType(0, Byte))
         Me.CloseKey.Location = New System.Drawing.Point(162, -1)
