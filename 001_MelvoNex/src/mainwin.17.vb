@@ -87,6 +87,10 @@ Partial Public Class mainwin
         End If
     End Function
     
+    Private Sub KeyOpen_Click(ByVal eventSender As System.Object, ByVal _
+    eventArgs As System.EventArgs) Handles KeyOpen.Click
+        RestorePacket(FileOpenDialog("Welvovia data files (*.osc)| *.osc"))
+    End Sub
     Private Sub KeyPlay_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles KeyPlay.Click
         ' Playback is refused while recording is active.
