@@ -9,7 +9,7 @@ Partial Public Class mainwin
         Dim nn As Integer
         Dim QQ As Integer
         RestorePacket = False
-        Dim sattrib() As Byte
+        Dim sattrib(-1) As Byte
         If Len(namefile) > 0 Then
             If IO.File.Exists(namefile) = True Then
                 Dim myDir As New IO.FileInfo(namefile)
@@ -21,18 +21,18 @@ Partial Public Class mainwin
                 Dim mstream3 As New IO.FileStream(namefile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                 mstream3.Read(FileData, 0, MyFileLength)
                 mstream3.Close()
-                ' A file must be longer than 50 bytes and start with "welvovia". Byte 6 holds the
+                ' A file must be longer than 50 bytes and start with "welvovia". Byte 8 holds the
                 ' attribute length, and a single byte limits the attribute block to 255 bytes.
-                If UBound(FileData) > 49 And ASCarray2string(FileData, 0, 6) = "welvovia" Then
+                If UBound(FileData) > 49 And ASCarray2string(FileData, 0, 8) = "welvovia" Then
                     Dim lenattrib As Integer
-                    lenattrib = CInt(FileData(6))
+                    lenattrib = CInt(FileData(8))
                     If lenattrib > 0 Then
-                        sattrib = MidArray(FileData, 7, lenattrib)
+                        sattrib = MidArray(FileData, 9, lenattrib)
                     End If
                     ' A multiframe file stores "multi" as the attribute block of its header.
                     If ASCarray2string(sattrib, 0, 5) = "multi" Then
                         'multiframe file
-                        FramePtr = 7 + lenattrib
+                        FramePtr = 9 + lenattrib
                         ' Each frame record is a two-byte field, a one-byte attribute length, the
                         ' attribute bytes, a two-byte packet length and the packet. A frame with
                         ' no attributes and a 100-byte packet takes 2+1+0+2+100 = 105 bytes. The
@@ -50,6 +50,8 @@ Partial Public Class mainwin
                             lenattrib = CInt(FileData(FramePtr + 2))
                             If lenattrib > 0 Then
                                 AttribArray(nn) = MidArray(FileData, FramePtr + 2 + 1, lenattrib)
+                            ElseIf nn > 0 Then
+                                AttribArray(nn) = AttribArray(nn - 1)
                             End If
                             QQ = IntFromTwoByteOfArray(FileData, FramePtr + 2 + 1 + lenattrib)
                             PacketArray(nn) = MidArray(FileData, FramePtr + 2 + 1 + lenattrib + 2, QQ)
@@ -70,7 +72,7 @@ Partial Public Class mainwin
                         SetupAttribForPacket(sattrib, False)
                         ' In a one-frame file the raw packet fills the rest of the file after the
                         ' attribute block.
-                        lastsampledata = MidArray(FileData, 7 + lenattrib, 0)
+                        lastsampledata = MidArray(FileData, 9 + lenattrib, 0)
                         DisplaySampleData(lastsampledata)
                         ' True is returned only for a one-frame file. The multiframe branch leaves
                         ' the result False.
@@ -85,6 +87,10 @@ Partial Public Class mainwin
         End If
     End Function
     
+    Private Sub KeyOpen_Click(ByVal eventSender As System.Object, ByVal _
+    eventArgs As System.EventArgs) Handles KeyOpen.Click
+        RestorePacket(FileOpenDialog("Welvovia data files (*.osc)| *.osc"))
+    End Sub
     Private Sub KeyPlay_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles KeyPlay.Click
         ' Playback is refused while recording is active.
@@ -242,7 +248,7 @@ toshow:
             If RecordingFileN IsNot Nothing Then
                 RecordingFileN.Close()
                 RecordingFileN = Nothing
-                RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameQTY) & " frames"
+                RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameFileQTY) & " frames"
             Else
                 RecorderStatus.Text = "New record:" & Str(FrameQTY) & " frames"
             End If
@@ -287,7 +293,7 @@ toshow:
         Static ErrorCount As Integer
         Static LastAttribPacket() As Byte
         Dim fr As Integer
-        Dim bf() As Byte
+        Dim bf(-1) As Byte
 
         If Val(FrameSkip.Text) > 1 Then
             ErrorCount += 1
@@ -325,8 +331,7 @@ toshow:
             Else
                 ' This compares references, not contents. Only a frame that reuses the same
                 ' attribute array instance is written without attributes. When loaded, such a
-                ' frame has Nothing as its attributes, and ShowFrame then keeps the attributes of
-                ' the previous frame.
+                ' frame shares the attribute array of the previous frame.
                 If PackAttrib Is LastAttribPacket Then
                     AddTwoBytesUIntToArray(bf, fr)
                     AddByteToArray(bf, 0)
@@ -367,7 +372,7 @@ toshow:
                     Dim sw3 As New IO.BinaryWriter(fs3)
                     sw3.Write(st)
                     For FramePtr = 0 To FrameQTY - 1
-                        RR = Nothing
+                        ReDim RR(-1)
                         If FramePtr = 0 Then 'первый кадр пишется всегда полный и с аттрибутами (с нулевой задержкой)
                             ' The count is written only if it fits below 32768. Otherwise 0 is
                             ' written and the loader counts the frames itself.
@@ -400,7 +405,7 @@ toshow:
                     fs3.Close()
                     InfoBox("Multipacket saved" & Chr(13) & "in " & sf, "MultiFileWrited")
                     LastFileName = sf
-                    RecorderStatus.Text = LastFileName & "," & Str(FrameQTY) & " frames"
+                    RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameQTY) & " frames"
                 Else
                     InfoBox("Nothing to save", DefaultCaption)
                 End If
@@ -438,6 +443,14 @@ toshow:
     Private Sub PlayAfterLoading_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles PlayAfterLoading.Click
         SaveSetting(RegistryFolder, "Recorder", "AutoPlay", CheckState2str(PlayAfterLoading.CheckState))
+    End Sub
+    Private Sub FrameSkip_TextChanged(ByVal eventSender As System.Object, ByVal _
+    eventArgs As System.EventArgs) Handles FrameSkip.TextChanged
+        SaveSetting(RegistryFolder, "Recorder", "FrameSkip", FrameSkip.Text)
+    End Sub
+    Private Sub FrameInterval_TextChanged(ByVal eventSender As System.Object, ByVal _
+    eventArgs As System.EventArgs) Handles FrameInterval.TextChanged
+        SaveSetting(RegistryFolder, "Recorder", "FrameInterval", FrameInterval.Text)
     End Sub
     Private Sub PlayTimer_Tick(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles PlayTimer.Tick
@@ -528,6 +541,8 @@ toshow:
         If RecorderSW.Checked Then
             PlayAfterLoading.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "AutoPlay", "1"))
             LoopedPlay.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "LoopedPlay", "0"))
+            FrameSkip.Text = GetSetting(RegistryFolder, "Recorder", "FrameSkip", "1")
+            FrameInterval.Text = GetSetting(RegistryFolder, "Recorder", "FrameInterval", "0")
             ' Opening the panel starts with one empty slot per array and no frames.
             ReDim Preserve PacketArray(0)
             ReDim Preserve AttribArray(0)
@@ -570,7 +585,9 @@ toshow:
         OpenFileDialog.FileName = "record.osc"
         OpenFileDialog.Filter = filemask
         OpenFileDialog.FilterIndex = 1
-        OpenFileDialog.ShowDialog()
+        If OpenFileDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            Return ""
+        End If
         Return OpenFileDialog.FileName
     End Function
     Private Sub CloseKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseKey.Click
