@@ -27,6 +27,8 @@ Public Class YesOlvNoDialog
         Me.Show()
     End Sub
     Private Sub NoButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles NoButton.Click
+        ' Dispose raises no Closed under Mono, so the answer is set here as Yes and Always do.
+        UserAnswer = MsgBoxResult.No
         Me.Dispose()
     End Sub
     Private Sub AlwaysButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AlwaysButton.Click
