@@ -49,4 +49,18 @@ Public Class LinkTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AnsweringNoLeavesThePortSetupClosedAtOnce()
+        FreshSettings()
+        Using answers As New DialogAnswerer(DialogResult.No), w As New mainwin
+            w.Show()
+            w.ObexLinkDLL1.WinVisible = False
+            Dim started As Integer = Environment.TickCount
+            w.KeyConnect.PerformClick()
+            Assert.True(Environment.TickCount - started < 5000, "the question waited for its timeout")
+            Assert.False(w.ObexLinkDLL1.WinVisible)
+            w.Close()
+        End Using
+    End Sub
+
 End Class
