@@ -451,6 +451,7 @@ Partial Class mainwin
         Me.NormAvgPage.Controls.Add(Me.Interpol1)
         Me.NormAvgPage.Controls.Add(Me.ColorPset1)
         Me.NormAvgPage.Controls.Add(Me.PeakDecimation1)
+        Me.NormAvgPage.Controls.Add(Me.AvgDecimation1)
         Me.NormAvgPage.Controls.Add(Me.PsetPlot1)
         Me.NormAvgPage.Controls.Add(Me.ColorLine1)
         Me.NormAvgPage.Controls.Add(Me.LinePlot1)
@@ -553,7 +554,7 @@ Partial Class mainwin
         Me.PeakDecimation1.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
         Me.PeakDecimation1.ForeColor = System.Drawing.Color.Black
         Me.PeakDecimation1.Location = New System.Drawing.Point(3, 46)
-        Me.PeakDecimation1.Size = New System.Drawing.Size(140, 19)
+        Me.PeakDecimation1.Size = New System.Drawing.Size(110, 19)
         Me.PeakDecimation1.Text = "Peak decimation"
         '
         'PsetPlot1
@@ -777,8 +778,11 @@ Partial Class mainwin
         '
         'AvgDecimation1
         '
-        Me.AvgDecimation1.Location = New System.Drawing.Point(0, 0)
-        Me.AvgDecimation1.Size = New System.Drawing.Size(100, 20)
+        Me.AvgDecimation1.Font = New System.Drawing.Font("Tahoma", 8.0!, System.Drawing.FontStyle.Regular)
+        Me.AvgDecimation1.ForeColor = System.Drawing.Color.Black
+        Me.AvgDecimation1.Location = New System.Drawing.Point(115, 46)
+        Me.AvgDecimation1.Size = New System.Drawing.Size(115, 19)
+        Me.AvgDecimation1.Text = "Avg decimation"
         '
         'BackForDevTab
         '

@@ -320,7 +320,7 @@ Partial Public Class mainwin
         If ClickPossible = False Then Exit Sub
         SaveSetting(RegistryFolder, "Plot1", "Speed" & Str(ZoomType), Str(PlotSpeed1.SelectedIndex))
     End Sub
-    Private Sub Interpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Interpol1.Click
+    Private Sub Interpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Interpol1.SelectedIndexChanged
         SaveSetting(RegistryFolder, "Plot1", "Interpolation", Str(Interpol1.SelectedIndex)) : DisplaySampleData(lastsampledata)
     End Sub
     Private Sub NextInterpolation1()
@@ -331,13 +331,13 @@ Partial Public Class mainwin
         End If
         Interpol1_Click(Interpol1, New System.EventArgs())
     End Sub
-    Private Sub InterPoint1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InterPoint1.Click
+    Private Sub InterPoint1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InterPoint1.SelectedIndexChanged
         SaveSetting(RegistryFolder, "Plot1", "InterpolationPoints", Str(InterPoint1.SelectedIndex))
     End Sub
-    Private Sub Pinterpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pinterpol1.Click
+    Private Sub Pinterpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pinterpol1.SelectedIndexChanged
         SaveSetting(RegistryFolder, "Plot1", "PeakInterpolation", Str(Pinterpol1.SelectedIndex)) : DisplaySampleData(lastsampledata)
     End Sub
-    Private Sub DividerMenu1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DividerMenu1.Click
+    Private Sub DividerMenu1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DividerMenu1.SelectedIndexChanged
         SaveSetting(RegistryFolder, "Plot1", "ExternalDivider", Str(DividerMenu1.SelectedIndex)) : GetExtDivider1()
         CalcExtVoltPerDivVoltOnCenterDiv1() : CalcZoomedVoltPerDivVoltOnCenterDiv1() : VertLabelCalc1()
     End Sub

@@ -502,7 +502,7 @@ L0:
 		Call PutGetRegisterM1()
 	End Sub
 	'--------
-	Private Sub PutGetRegisterM1()
+	Private Sub PutGetRegisterM1() Handles NIpeak1.Click
 		Dim tempVal As Byte
 		Dim tempStr As String
 

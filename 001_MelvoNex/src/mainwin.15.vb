@@ -418,7 +418,7 @@ Partial Public Class mainwin
 	Private Sub CLRbyKeyStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CLRbyKeyStart.Click
 		registryuni.SaveSetting(registryuni.RegistryFolder, "View", "StartKeyClear", Functions.Bool2str(CLRbyKeyStart.Checked))
 	End Sub
-	Private Sub CLRbyNoTriggerOccurs_Click()
+	Private Sub CLRbyNoTriggerOccurs_Click() Handles CLRbyNoTriggerOccurs.Click
 		registryuni.SaveSetting(registryuni.RegistryFolder, "View", "NoTriggerClear", Functions.Bool2str(CLRbyNoTriggerOccurs.Checked))
 	End Sub
 	Private Sub AutoDim_click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AutoDim.Click

@@ -1,0 +1,94 @@
+Imports System.IO
+
+''' <summary>
+''' The controls of issue 7, each worked the way a user works it: the page opened, the control
+''' clicked, picked or typed into, then the setting and (online) the register the device echoes.
+''' </summary>
+<Collection("UI")>
+Public Class JoinedControlsTests
+    Implements IDisposable
+
+    ' Beside the program: the test host runs a shadow copy, so the folder comes from CodeBase.
+    Private ReadOnly DefaultOsc As String = Path.Combine(Path.GetDirectoryName(New Uri(GetType(mainwin).Assembly.CodeBase).LocalPath), "default.osc")
+
+    Public Sub New()
+        FreshSettings()
+        File.Delete(DefaultOsc)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        File.Delete(DefaultOsc)
+    End Sub
+
+    Private Shared Function Setting(ByVal section As String, ByVal key As String) As String
+        Return registryuni.GetSetting(registryuni.RegistryFolder, section, key, "unset")
+    End Function
+
+    Private Shared Sub Connect(ByVal w As mainwin)
+        w.Show()
+        w.KeyConnect.PerformClick()
+        Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "the session never became ready")
+    End Sub
+
+    Private Shared Sub Disconnect(ByVal w As mainwin)
+        w.LinkControl.PerformClick()
+        Assert.True(WaitFor(Function() Not w.KeyStart.Enabled, 10000), "Disconnect did not end the session")
+    End Sub
+
+    Private Shared Sub OpenDevicePage(ByVal w As mainwin, ByVal page As TabPage)
+        w.MenuDevice.PerformClick()
+        w.DeviceTab.SelectedTab = page
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub Click(ByVal c As Control)
+        CallPrivate(c, "OnClick", EventArgs.Empty)
+    End Sub
+
+    Private Shared Sub TypeAndEnter(ByVal box As TextBox, ByVal text As String)
+        box.Text = text
+        CallPrivate(box, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    <Fact>
+    Public Sub InterlacedPeakdetIsSentInM1()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.CH1page)
+            ' Peak mode without interlacing is M1 = 3; interlaced it is 2.
+            Assert.True(WaitFor(Function() DevPrReg.Register_M1 = 3), "not in peak mode")
+            Click(w.NIpeak1)
+            Assert.True(WaitFor(Function() DevPrReg.Register_M1 = 2), "M1 not sent")
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClearOnNoTriggerIsSaved()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            w.MenuDisplay.PerformClick()
+            w.CHtab.SelectedTab = w.PlotPage
+            Click(w.CLRbyNoTriggerOccurs)
+            Assert.Equal("True", Setting("View", "NoTriggerClear"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DisplayListsSaveTheItemPickedAndTheProbeApplies()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            w.Interpol1.SelectedIndex = 2
+            w.InterPoint1.SelectedIndex = 6
+            w.Pinterpol1.SelectedIndex = 1
+            w.DividerMenu1.SelectedIndex = 2
+            Assert.Equal("2", Setting("Plot1", "Interpolation"))
+            Assert.Equal("6", Setting("Plot1", "InterpolationPoints"))
+            Assert.Equal("1", Setting("Plot1", "PeakInterpolation"))
+            Assert.Equal("2", Setting("Plot1", "ExternalDivider"))
+            Assert.Equal(10.0F, Field(Of Single)(w, "ExtDivider1"))
+        End Using
+    End Sub
+
+End Class
