@@ -6,9 +6,9 @@ Module systemfun
     Public ReadOnly Property AppFolder() As String
         Get
             Dim codeBase As String = System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase
-            ' CodeBase is a URI. The scheme is removed so GetDirectoryName receives a plain file
-            ' path.
-            If codeBase.StartsWith("file:///") Then codeBase = codeBase.Substring("file:///".Length)
+            ' CodeBase is a URI. Its local path is the plain file path GetDirectoryName needs, with
+            ' the leading "/" of a Linux path kept.
+            codeBase = New Uri(codeBase).LocalPath
             Return System.IO.Path.GetDirectoryName(codeBase)
         End Get
     End Property

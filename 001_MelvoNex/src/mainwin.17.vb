@@ -570,7 +570,9 @@ toshow:
         OpenFileDialog.FileName = "record.osc"
         OpenFileDialog.Filter = filemask
         OpenFileDialog.FilterIndex = 1
-        OpenFileDialog.ShowDialog()
+        If OpenFileDialog.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            Return ""
+        End If
         Return OpenFileDialog.FileName
     End Function
     Private Sub CloseKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseKey.Click

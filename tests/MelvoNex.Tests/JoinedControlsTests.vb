@@ -51,6 +51,41 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub ColourKeysSaveThePickedColoursAndRedraw()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            w.MenuDisplay.PerformClick()
+            w.CHtab.SelectedTab = w.DispPage
+            ' The dialog opens on the current colours and is answered OK.
+            GetType(mainwin).GetField("DispBackColor", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(w, Drawing.Color.FromArgb(0, 0, 128))
+            Using New DialogAnswerer(DialogResult.OK)
+                w.BackColorKey.PerformClick()
+            End Using
+            Assert.Equal("00800000", Setting("View", "Color"))
+            Dim shown As Drawing.Bitmap = CType(w.Display.Image, Drawing.Bitmap)
+            Assert.Equal(Drawing.Color.FromArgb(0, 0, 128).ToArgb(), shown.GetPixel(3, 3).ToArgb())
+            Using New DialogAnswerer(DialogResult.OK)
+                w.GridColorKey.PerformClick()
+            End Using
+            Assert.Equal("00303030", Setting("View", "GridColor"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitWritesTheLastPacketBesideTheProgramAndEndsTheSession()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            Assert.True(WaitFor(Function() Field(Of Byte())(w, "lastsampledata").Length > 0), "no packet arrived")
+            w.MenuExit.PerformClick()
+            Dim packet() As Byte = Field(Of Byte())(w, "lastsampledata")
+            Dim saved() As Byte = File.ReadAllBytes(DefaultOsc)
+            Assert.Equal("welvovia", Text.Encoding.ASCII.GetString(saved, 0, 8))
+            Assert.Equal(8 + 1 + saved(8) + packet.Length, saved.Length)
+            Assert.True(WaitFor(Function() Not w.ObexLinkDLL1.IsSessionInProgress, 10000), "the session did not end")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InterlacedPeakdetIsSentInM1()
         Using device As New DeviceLink(), w As New mainwin
             Connect(w)
