@@ -34,6 +34,18 @@ Partial Public Class mainwin
         SaveFileDialog.FilterIndex = 1
         If SaveFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then BitmapBuffer.Save(SaveFileDialog.FileName, Imaging.ImageFormat.Jpeg)
     End Sub
+
+    Private Sub ResetAllSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetAllSetting.Click
+        DeleteSettings(RegistryFolder)
+        ' As in Form_load, the handlers neither save nor send while the defaults are put back.
+        ClickPossible = False
+        StartupSetupAll()
+        ClickPossible = True
+        MakeScreenWithDivXpossibleChange()
+        ' The registers that loading leaves alone, as at the start of a session.
+        PutGetRegisterO1() : PutGetRegisterM1() : PutGetRegisterS1() : PutGetRegisterRT() : PutGetRegisterAP()
+        PutGetRegisterAR() : PutGetRegisterTA() : PutGetRegisterTW() : PutGetRegisterTD() : PutGetRegisterRS()
+    End Sub
 #End Region
 
 #Region "Display"

@@ -335,7 +335,6 @@ Partial Public Class mainwin
         Me.Save2jpeg.Text = "Save to JPEG"
         Me.RecorderSW.Text = "Recorder"
         Me.SystemInfo.Text = "System info"
-        Me.ResetAllSetting.Enabled = False
         Me.ResetAllSetting.Text = "Reset all setting"
         Me.MenuExit.Text = "Exit"
         Me.FirstTimeTimer.Interval = 2000

@@ -56,6 +56,47 @@ Partial Public Class mainwin
         ' configured link.
         ObexLinkDLL1initialised = True
 
+        StartupSetupAll()
+        MakeScreen()
+
+        Dim i As Integer
+        ' Both tables stay within 0..255, so CByte never overflows. With i = 0 the entry is 255;
+        ' with i = 255 the log entry is 255 - 25*ln(256) = 116.4, stored as 116, and the peak
+        ' entry is 255 - 127 = 128.
+        For i = 0 To 255
+            BrightnessTable(i) = CByte(255 - 25 * Math.Log(i + 1))
+            BrightnessPeakTable(i) = CByte(255 - i \ 2)
+        Next
+
+        ' Only direct children of the form get this handler, so a shortcut works while one of them
+        ' has focus.
+        For Each itCont As Control In Me.Controls
+            AddHandler itCont.KeyDown, AddressOf mainwin_KeyDown
+        Next
+
+        If Desktop = True Then ObexLinkDLL1.WinVisible = True
+
+        ' Resize events raised while the form is loading are ignored until this point, so
+        ' MakeScreen never runs before the settings above are loaded.
+        ClickPossible = True
+
+        CloseSplash()
+
+        Me.Show()
+        Me.BringToFront()
+        Me.Refresh()
+
+        ' This runs after the window is shown and painted, so the saved packet is applied to a
+        ' visible screen.
+        RestorePacket(Path.Combine(strAppDir, "default.osc"))
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads every saved setting into the controls, at start and after Reset all setting.
+    ''' </summary>
+    Private Sub StartupSetupAll()
         SetRecorderHeight(False)
         RecorderPanel.Left = GetSetting(RegistryFolder, "Startup Position", "Recorder Left", "10")
         RecorderPanel.Top = GetSetting(RegistryFolder, "Startup Position", "Recorder Top", "10")
@@ -95,40 +136,6 @@ Partial Public Class mainwin
         StartupSetupMODE()
         StartupSetupHor()
         ShowGraphCentedAndDelay()
-        MakeScreen()
-
-        Dim i As Integer
-        ' Both tables stay within 0..255, so CByte never overflows. With i = 0 the entry is 255;
-        ' with i = 255 the log entry is 255 - 25*ln(256) = 116.4, stored as 116, and the peak
-        ' entry is 255 - 127 = 128.
-        For i = 0 To 255
-            BrightnessTable(i) = CByte(255 - 25 * Math.Log(i + 1))
-            BrightnessPeakTable(i) = CByte(255 - i \ 2)
-        Next
-
-        ' Only direct children of the form get this handler, so a shortcut works while one of them
-        ' has focus.
-        For Each itCont As Control In Me.Controls
-            AddHandler itCont.KeyDown, AddressOf mainwin_KeyDown
-        Next
-
-        If Desktop = True Then ObexLinkDLL1.WinVisible = True
-
-        ' Resize events raised while the form is loading are ignored until this point, so
-        ' MakeScreen never runs before the settings above are loaded.
-        ClickPossible = True
-
-        CloseSplash()
-
-        Me.Show()
-        Me.BringToFront()
-        Me.Refresh()
-
-        ' This runs after the window is shown and painted, so the saved packet is applied to a
-        ' visible screen.
-        RestorePacket(Path.Combine(strAppDir, "default.osc"))
-
-
     End Sub
 
     Private Sub mainwin_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown, MyBase.KeyUp

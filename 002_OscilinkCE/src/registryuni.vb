@@ -259,6 +259,14 @@ LoadValue_Error:
                               regKey, regValue)
     End Sub
 
+    ''' <summary>
+    ''' Deletes Software\PRITAREX\regFolder with all its sections, so every GetSetting in it returns
+    ''' its default again. A folder that does not exist is left as it is.
+    ''' </summary>
+    Public Sub DeleteSettings(ByVal regFolder As String)
+        RegDeleteKeyEx(RegHkey, SWregPathStart + Company + "\" + regFolder)
+    End Sub
+
     Private Sub RegSetKeyValue(ByRef KeyRoot As HKEY_TYPE, _
             ByRef KeyName As String, ByRef ValueName As String, ByRef ValueData As String)
         'save registry value in current user hkey

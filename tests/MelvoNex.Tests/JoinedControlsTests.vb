@@ -100,6 +100,21 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub ResetAllSettingClearsTheSettingsAndPutsTheDefaultsBack()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            w.MenuDisplay.PerformClick()
+            w.CHtab.SelectedTab = w.DispPage
+            Click(w.GridVisible)
+            Assert.Equal("False", Setting("View", "GridVisible"))
+            Assert.True(w.ResetAllSetting.Enabled)
+            w.ResetAllSetting.PerformClick()
+            Assert.Equal("unset", Setting("View", "GridVisible"))
+            Assert.True(w.GridVisible.Checked)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClearOnNoTriggerIsSaved()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
