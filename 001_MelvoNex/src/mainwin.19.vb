@@ -70,4 +70,111 @@ Partial Public Class mainwin
     End Sub
 #End Region
 
+#Region "Calibration"
+    Private Sub CalibrAt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CalibrAtKeyStart.Click, CalibrAtStartRIS.Click, CalibrAtStartAC.Click, CalibrAtRunPeriodic.Click, CalibrAtRunRIS.Click, CalibrAtRunAC.Click
+        SaveSetting(RegistryFolder, "Calibration", "AtKeyStart", Bool2str(CalibrAtKeyStart.Checked))
+        SaveSetting(RegistryFolder, "Calibration", "AtStartRIS", Bool2str(CalibrAtStartRIS.Checked))
+        SaveSetting(RegistryFolder, "Calibration", "AtStartAC", Bool2str(CalibrAtStartAC.Checked))
+        SaveSetting(RegistryFolder, "Calibration", "AtRunPeriodic", Bool2str(CalibrAtRunPeriodic.Checked))
+        SaveSetting(RegistryFolder, "Calibration", "AtRunRIS", Bool2str(CalibrAtRunRIS.Checked))
+        SaveSetting(RegistryFolder, "Calibration", "AtRunAC", Bool2str(CalibrAtRunAC.Checked))
+        SetupPeriodicCalibration()
+    End Sub
+
+    Private Sub CalibrAtStartDelay_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CalibrAtStartDelay.SelectedIndexChanged
+        ' The text "0" set below for "No" has no list index and comes back here with -1.
+        If Not ClickPossible Or CalibrAtStartDelay.SelectedIndex < 0 Then Exit Sub
+        SaveSetting(RegistryFolder, "Calibration", "AtStartDelay", CStr(CalibrAtStartDelay.SelectedIndex))
+        ' As in CalibrationInitialise: ForceSingleCalibration multiplies the text by 1000.
+        If Not IsNumeric(CalibrAtStartDelay.Text) Then CalibrAtStartDelay.Text = "0"
+        SetupPeriodicCalibration()
+    End Sub
+
+    Private Sub PeriodicCalibrInterval_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PeriodicCalibrInterval.SelectedIndexChanged
+        If Not ClickPossible Then Exit Sub
+        SaveSetting(RegistryFolder, "Calibration", "PeriodicInterval", CStr(PeriodicCalibrInterval.SelectedIndex))
+        SetupPeriodicCalibration()
+    End Sub
+#End Region
+
+#Region "Sampling clock"
+    Private Sub ClockUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClockUpdate.Click
+        ' The boxes show MC in ps (MC * 10) and TS in clocks per sample (TS / 256).
+        Dim NewMC As Integer = CInt(Val(ClockPeriodMCUcur.Text) / 10)
+        Dim NewTS As Long = CLng(Val(ClockPerSampleCur.Text) * 256)
+        ' The clock period stays within the device's limits once they have arrived.
+        If DevPrReg.Property_MCl > 0 And NewMC < DevPrReg.Property_MCl Then NewMC = DevPrReg.Property_MCl
+        If DevPrReg.Property_MCh > 0 And NewMC > DevPrReg.Property_MCh Then NewMC = DevPrReg.Property_MCh
+        If Online() Then
+            ' TS goes first, as in the time/div setups.
+            PutGetRegisterTS(NewTS) : PutGetRegisterMC(NewMC)
+        Else
+            DevPrReg.Register_TS = NewTS : DevPrReg.Register_MC = NewMC
+            ClockPeriodMCUcur.Text = CStr(NewMC * 10)
+            If NewMC > 9 Then ClockMCUcurF.Text = Int(100000 / NewMC)
+            UpdateWithNew_TS() : UpdateWithNew_MC()
+        End If
+    End Sub
+
+    Private Sub MaximizeClock_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaximizeClock.Click
+        SetupTimeDiv()
+    End Sub
+
+    Private Sub RisAveragesPeaks_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RisAveragesPeaks.SelectedIndexChanged
+        ' IndRisAveragesPeaks disables the list while it shows the register, which is not sent back.
+        If ClickPossible And RisAveragesPeaks.Enabled Then PutGetRegisterAR()
+    End Sub
+#End Region
+
+#Region "Channel 1 and its trigger"
+    Private Sub Hysteresis1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles HysteresisF1.SelectedIndexChanged, HysteresisR1.SelectedIndexChanged
+        If Not ClickPossible Then Exit Sub
+        SaveSetting(RegistryFolder, "Ch1", "TrigFallHist", Str(HysteresisF1.SelectedIndex))
+        SaveSetting(RegistryFolder, "Ch1", "TrigRiseHist", Str(HysteresisR1.SelectedIndex))
+        PutGetRegisterT1()
+    End Sub
+
+    Private Sub TriggerCompensation1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TriggerCompensation1.ValueChanged
+        If Not ClickPossible Then Exit Sub
+        ' In nanoseconds, per trigger filter and slope, under the key SetupTriggerCompensation reads.
+        SaveSetting(RegistryFolder, "Ch1", "TrigCompens" & Format(TrigFilter1.SelectedIndex) & TrigPolar1.Text, Str(TriggerCompensation1.Value))
+        SetupTriggerCompensation()
+    End Sub
+
+    Private Sub Offs1cur_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Offs1cur.KeyDown
+        ' Only the Enter key (code 13) sends the typed offset, and only once the device has told its
+        ' reach P1l..P1h, to which the text is held. Non-numeric text reads as 0.
+        If e.KeyCode <> 13 Then Exit Sub
+        If DevPrReg.Property_P1h <= DevPrReg.Property_P1l Then Exit Sub
+        If Val(Offs1cur.Text) > DevPrReg.Property_P1h Then Offs1cur.Text = CStr(DevPrReg.Property_P1h)
+        If Val(Offs1cur.Text) < DevPrReg.Property_P1l Then Offs1cur.Text = CStr(DevPrReg.Property_P1l)
+        ' UpdateWithNew_P1 saves the offset, online when the device answers.
+        If Online() Then
+            ObexLinkDLL1.PutGetTwobyteRegister("P1", CInt(Val(Offs1cur.Text)))
+        Else
+            DevPrReg.Register_P1 = CShort(Val(Offs1cur.Text)) : UpdateWithNew_P1()
+        End If
+    End Sub
+
+    Private Sub Vdiv1cur_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vdiv1cur.KeyDown
+        If e.KeyCode <> 13 Then Exit Sub
+        ' V1 counts mV per division, held to the knob's 1 mV .. 10 V.
+        Vdiv1cur.Text = CStr(CInt(Math.Max(1, Math.Min(10000, Val(Vdiv1cur.Text)))))
+        ' UpdateWithNew_V1 saves the knob that matches, online when the device answers.
+        If Online() Then
+            ObexLinkDLL1.PutGetTwobyteRegister("V1", CInt(Vdiv1cur.Text))
+        Else
+            DevPrReg.Register_V1 = CInt(Vdiv1cur.Text) : UpdateWithNew_V1()
+        End If
+    End Sub
+
+    Private Sub TrigLev1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TrigLev1.KeyDown
+        If e.KeyCode <> 13 Then Exit Sub
+        ' The level is one byte, as PutGetRegisterS1 converts it.
+        TrigLev1.Text = CStr(CInt(Math.Max(0, Math.Min(255, Val(TrigLev1.Text)))))
+        PutGetRegisterS1()
+        SaveSetting(RegistryFolder, "Ch1", "TrigPoz", TrigLev1.Text)
+    End Sub
+#End Region
+
 End Class

@@ -237,7 +237,7 @@ Partial Public Class mainwin
         Me.TriggerCompensation1.Increment = New Decimal(New Integer() {10, 0, 0, 0})
         Me.TriggerCompensation1.Location = New System.Drawing.Point(70, 29)
         Me.TriggerCompensation1.Maximum = New Decimal(New Integer() {3000, 0, 0, 0})
-        Me.TriggerCompensation1.Minimum = New Decimal(New Integer() {10, 0, 0, 0})
+        Me.TriggerCompensation1.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.TriggerCompensation1.Size = New System.Drawing.Size(55, 22)
         Me.TriggerCompensation1.Value = New Decimal(New Integer() {10, 0, 0, 0})
         ' 

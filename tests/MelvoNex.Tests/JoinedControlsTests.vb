@@ -72,6 +72,68 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub CalibrationChoicesAreSavedAndPeriodicCalibrationFollows()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            OpenDevicePage(w, w.CalibrationPage)
+            Click(w.CalibrAtRunPeriodic)
+            ' The input starts on AC, which is calibrated while running only with its own box.
+            Click(w.CalibrAtRunAC)
+            w.PeriodicCalibrInterval.SelectedIndex = 4
+            Assert.Equal("True", Setting("Calibration", "AtRunPeriodic"))
+            Assert.Equal("4", Setting("Calibration", "PeriodicInterval"))
+            Assert.True(Field(Of Boolean)(w.ObexLinkDLL1, "PeriodicPacketing"))
+            Assert.Equal(100, Field(Of Integer)(w.ObexLinkDLL1, "PeriodicPackInterval"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NoPauseAfterCalibrationLeavesANumberForStart()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            OpenDevicePage(w, w.CalibrationPage)
+            w.CalibrAtStartDelay.SelectedIndex = 0
+            Assert.Equal("0", Setting("Calibration", "AtStartDelay"))
+            ' Start multiplies the text by 1000, which "No" would not survive.
+            CallPrivate(w, "ForceSingleCalibration")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClockUpdateSendsMCandTSAndHoldsTheClockOfflineToTheDeviceLimits()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.FsamplingPage)
+            w.ClockPeriodMCUcur.Text = "20000"
+            w.ClockPerSampleCur.Text = "100"
+            w.ClockUpdate.PerformClick()
+            Assert.True(WaitFor(Function() DevPrReg.Register_MC = 2000 And DevPrReg.Register_TS = 25600), "MC/TS not sent")
+            Disconnect(w)
+            ' The stand-in's fastest clock is MCl = 1000, 10 ns.
+            w.ClockPeriodMCUcur.Text = "10"
+            w.ClockUpdate.PerformClick()
+            Assert.Equal(1000, DevPrReg.Register_MC)
+            Assert.Equal("10000", w.ClockPeriodMCUcur.Text)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HysteresisIsSavedAndSentInT1()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.CH1page)
+            w.HysteresisF1.SelectedIndex = 3
+            w.HysteresisR1.SelectedIndex = 1
+            Assert.True(WaitFor(Function() (DevPrReg.Register_T1 And &HF) = 3 + 4), "T1 not sent")
+            Assert.Equal("3", Setting("Ch1", "TrigFallHist"))
+            Assert.Equal("1", Setting("Ch1", "TrigRiseHist"))
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExitWritesTheLastPacketBesideTheProgramAndEndsTheSession()
         Using device As New DeviceLink(), w As New mainwin
             Connect(w)
@@ -100,6 +162,37 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub EnterSendsTheTypedVoltsPerDivOffsetAndTriggerLevel()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.CH1page)
+            TypeAndEnter(w.Vdiv1cur, "200")
+            Assert.True(WaitFor(Function() DevPrReg.Register_V1 = 200), "V1 not sent")
+            Assert.Equal("7", Setting("Ch1", "VoltPerDiv"))
+            Assert.True(WaitFor(Function() DevPrReg.Property_P1h > 0), "no offset reach")
+            TypeAndEnter(w.Offs1cur, "-40")
+            Assert.True(WaitFor(Function() DevPrReg.Register_P1 = -40), "P1 not sent")
+            TypeAndEnter(w.TrigLev1, "100")
+            Assert.True(WaitFor(Function() DevPrReg.Register_S1 = 100), "S1 not sent")
+            Assert.Equal("100", Setting("Ch1", "TrigPoz"))
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATypedTriggerLevelOutsideAByteIsHeldToIt()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            OpenDevicePage(w, w.CH1page)
+            TypeAndEnter(w.TrigLev1, "300")
+            Assert.Equal(255, DevPrReg.Register_S1)
+            TypeAndEnter(w.TrigLev1, "low")
+            Assert.Equal(0, DevPrReg.Register_S1)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ResetAllSettingClearsTheSettingsAndPutsTheDefaultsBack()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
@@ -115,6 +208,35 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub RisAveragesAreSentInAR()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.SamplingSetupPage)
+            w.RisAveragesPeaks.SelectedIndex = 2
+            Assert.True(WaitFor(Function() DevPrReg.Register_AR = 3), "AR not sent")
+            Assert.Equal("3", Setting("Sampling", "RisAveragesPeaks"))
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TriggerCompensationIsSavedAndMovesTheTimeLabels()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            OpenDevicePage(w, w.CH1page)
+            Dim centre As Single = Field(Of Single)(w, "TimeOfCenterDiv")
+            w.TriggerCompensation1.Value = 500
+            Assert.Equal("500", Setting("Ch1", "TrigCompens0/"))
+            ' The time labels are taken from the centre time, which the compensation moves.
+            Assert.Equal(0.0000005, CDbl(Field(Of Single)(w, "TimeOfCenterDiv") - centre), 9)
+            ' And back to none, the value it starts with.
+            w.TriggerCompensation1.Value = 0
+            Assert.Equal("0", Setting("Ch1", "TrigCompens0/"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClearOnNoTriggerIsSaved()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
@@ -122,6 +244,19 @@ Public Class JoinedControlsTests
             w.CHtab.SelectedTab = w.PlotPage
             Click(w.CLRbyNoTriggerOccurs)
             Assert.Equal("True", Setting("View", "NoTriggerClear"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MaximizeClockResendsTheSamplingClock()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.ClockPage)
+            Dim ts As Long = DevPrReg.Register_TS
+            Click(w.MaximizeClock)
+            Assert.True(WaitFor(Function() DevPrReg.Register_TS <> ts), "MC/TS not sent")
+            Disconnect(w)
+            w.Close()
         End Using
     End Sub
 
