@@ -147,14 +147,14 @@ Partial Public Class mainwin
         HScrollCenter.Enabled = Not DelayOn : VisibleUnvisibleLineTrigHor()
     End Sub
     Private Sub UpdateWithNew_TA()
-        ' This reverses the scaling in CalculateTATWTD, and Int truncates. With MC = 8333, a
-        ' register value of 417 stores 416. Nothing is saved while MC is 0.
-        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutAuto", Str(Int(DevPrReg.Register_TA * (DevPrReg.Register_MC / 8333.333333333334))))
+        ' This reverses the scaling in CalculateTATWTD, rounded so a value sent comes back whole.
+        ' With MC = 8333, a register value of 417 stores 417. Nothing is saved while MC is 0.
+        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutAuto", Str(CLng(DevPrReg.Register_TA * (DevPrReg.Register_MC / 8333.333333333334))))
         TrigTimeoutsInd() : CalcEstimatedSamplingTime()
     End Sub
     Private Sub UpdateWithNew_TW()
-        ' Same reverse scaling and truncation as TimeoutAuto.
-        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutWait", Str(Int(DevPrReg.Register_TW * (DevPrReg.Register_MC / 8333.333333333334))))
+        ' Same reverse scaling and rounding as TimeoutAuto.
+        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutWait", Str(CLng(DevPrReg.Register_TW * (DevPrReg.Register_MC / 8333.333333333334))))
         TrigTimeoutsInd() : CalcEstimatedSamplingTime()
     End Sub
     Private Sub ShowGraphCentedAndDelay()

@@ -177,4 +177,47 @@ Partial Public Class mainwin
     End Sub
 #End Region
 
+#Region "Trigger wait times and delay"
+    Private Sub TrigWaitTimeAuto_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrigWaitTimeAuto.ValueChanged
+        If Not ClickPossible Then Exit Sub
+        SaveSetting(RegistryFolder, "Mode", "TimeoutAuto", Str(TrackToMicroSec(TrigWaitTimeAuto.Value)))
+        PutGetRegisterTA() : TrigTimeoutsInd() : CalcEstimatedSamplingTime()
+    End Sub
+
+    Private Sub TrigWaitTimeNorm_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrigWaitTimeNorm.ValueChanged
+        If Not ClickPossible Then Exit Sub
+        SaveSetting(RegistryFolder, "Mode", "TimeoutWait", Str(TrackToMicroSec(TrigWaitTimeNorm.Value)))
+        PutGetRegisterTW() : TrigTimeoutsInd() : CalcEstimatedSamplingTime()
+    End Sub
+
+    Private Sub Delay_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Multiplier10000Picker.ValueChanged, Multiplier1000Picker.ValueChanged, Multiplier100Picker.ValueChanged, Multiplier10Picker.ValueChanged, Multiplier1Picker.ValueChanged, ModeRadio0.CheckedChanged, ModeRadio1.CheckedChanged, ModeRadio2.CheckedChanged, ModeRadio3.CheckedChanged
+        ' TrigDelayInd sets the pickers and the point itself. Of the two radios that change, only
+        ' the one now checked counts.
+        If DelayValueNoChange Or Not ClickPossible Then Exit Sub
+        If TypeOf sender Is RadioButton AndAlso Not CType(sender, RadioButton).Checked Then Exit Sub
+        Dim N As Long
+        For Each Picker As NumericUpDown In DelayPickers()
+            N = N * 10 + CLng(Picker.Value)
+        Next
+        Dim k As Integer = Array.FindIndex(DelayRadios(), Function(r) r.Checked)
+        ' N / 10^k ms, saved in microseconds.
+        SaveSetting(RegistryFolder, "Mode", "TrigDelay", Str(N * 10 ^ (3 - k)))
+        PutGetRegisterTD()
+    End Sub
+
+    Private Sub KeyDelayOff_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeyDelayOff.Click
+        ' Only a delay that is on is remembered, so a second OFF keeps it for Last.
+        Dim DelayUs As Double = CDbl(GetSetting(RegistryFolder, "Mode", "TrigDelay", "0"))
+        If DelayUs > 0 Then LastDelay = DelayUs : KeyDelayRestore.Enabled = True
+        SaveSetting(RegistryFolder, "Mode", "TrigDelay", "0")
+        PutGetRegisterTD()
+    End Sub
+
+    Private Sub KeyDelayRestore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeyDelayRestore.Click
+        SaveSetting(RegistryFolder, "Mode", "TrigDelay", Str(LastDelay))
+        PutGetRegisterTD()
+        KeyDelayRestore.Enabled = False
+    End Sub
+#End Region
+
 End Class

@@ -134,6 +134,45 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub DelayDigitsAndPointSaveTheDelayAndSendTD()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.DelayPage)
+            w.Multiplier1Picker.Value = 5
+            w.Multiplier10Picker.Value = 2
+            w.ModeRadio0.Checked = True
+            ' 00025 with the point after the last digit: 25 ms.
+            Assert.Equal("25000", Setting("Mode", "TrigDelay"))
+            Dim td As Long = CLng(25000 * (8333.333333333334 / DevPrReg.Register_MC))
+            Assert.True(WaitFor(Function() DevPrReg.Register_TD = td), "TD not sent")
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DelayOffAndLastTurnTheDelayOffAndBack()
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Mode", "TrigDelay", "300")
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.DelayPage)
+            Assert.False(w.KeyDelayRestore.Enabled)
+            w.KeyDelayOff.PerformClick()
+            Assert.Equal("0", Setting("Mode", "TrigDelay"))
+            Assert.True(WaitFor(Function() DevPrReg.Register_TD = 0), "TD 0 not sent")
+            ' A second OFF keeps the delay to come back to.
+            w.KeyDelayOff.PerformClick()
+            Assert.True(w.KeyDelayRestore.Enabled)
+            w.KeyDelayRestore.PerformClick()
+            Assert.Equal("300", Setting("Mode", "TrigDelay"))
+            Assert.True(WaitFor(Function() DevPrReg.Register_TD > 0), "the delay was not sent back")
+            Assert.False(w.KeyDelayRestore.Enabled)
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExitWritesTheLastPacketBesideTheProgramAndEndsTheSession()
         Using device As New DeviceLink(), w As New mainwin
             Connect(w)
@@ -215,6 +254,27 @@ Public Class JoinedControlsTests
             w.RisAveragesPeaks.SelectedIndex = 2
             Assert.True(WaitFor(Function() DevPrReg.Register_AR = 3), "AR not sent")
             Assert.Equal("3", Setting("Sampling", "RisAveragesPeaks"))
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TriggerWaitTimesAreSavedSentAndStayWhereTheyWereSet()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            OpenDevicePage(w, w.TriggerPage)
+            w.TrigWaitTimeAuto.Value = 13
+            w.TrigWaitTimeNorm.Value = 8
+            Dim ta As Long = CLng(10000 * (8333.333333333334 / DevPrReg.Register_MC))
+            Dim tw As Long = CLng(200 * (8333.333333333334 / DevPrReg.Register_MC))
+            Assert.True(WaitFor(Function() DevPrReg.Register_TA = ta And DevPrReg.Register_TW = tw), "TA/TW not sent")
+            Application.DoEvents()
+            ' The device's answer is read back into the settings without losing a step.
+            Assert.Equal("10000", Setting("Mode", "TimeoutAuto"))
+            Assert.Equal("200", Setting("Mode", "TimeoutWait"))
+            Assert.Equal(13, w.TrigWaitTimeAuto.Value)
+            Assert.Equal(8, w.TrigWaitTimeNorm.Value)
             Disconnect(w)
             w.Close()
         End Using
