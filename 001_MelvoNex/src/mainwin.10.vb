@@ -147,14 +147,14 @@ Partial Public Class mainwin
         HScrollCenter.Enabled = Not DelayOn : VisibleUnvisibleLineTrigHor()
     End Sub
     Private Sub UpdateWithNew_TA()
-        ' This reverses the scaling in CalculateTATWTD, and Int truncates. With MC = 8333, a
-        ' register value of 417 stores 416. Nothing is saved while MC is 0.
-        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutAuto", Str(Int(DevPrReg.Register_TA * (DevPrReg.Register_MC / 8333.333333333334))))
+        ' This reverses the scaling in CalculateTATWTD, rounded so a value sent comes back whole.
+        ' With MC = 8333, a register value of 417 stores 417. Nothing is saved while MC is 0.
+        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutAuto", Str(CLng(DevPrReg.Register_TA * (DevPrReg.Register_MC / 8333.333333333334))))
         TrigTimeoutsInd() : CalcEstimatedSamplingTime()
     End Sub
     Private Sub UpdateWithNew_TW()
-        ' Same reverse scaling and truncation as TimeoutAuto.
-        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutWait", Str(Int(DevPrReg.Register_TW * (DevPrReg.Register_MC / 8333.333333333334))))
+        ' Same reverse scaling and rounding as TimeoutAuto.
+        If DevPrReg.Register_MC > 0 Then SaveSetting(RegistryFolder, "Mode", "TimeoutWait", Str(CLng(DevPrReg.Register_TW * (DevPrReg.Register_MC / 8333.333333333334))))
         TrigTimeoutsInd() : CalcEstimatedSamplingTime()
     End Sub
     Private Sub ShowGraphCentedAndDelay()
@@ -321,7 +321,7 @@ Partial Public Class mainwin
         If ClickPossible = False Then Exit Sub
         SaveSetting(RegistryFolder, "Plot1", "Speed" & Str(ZoomType), Str(PlotSpeed1.SelectedIndex))
     End Sub
-    Private Sub Interpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Interpol1.Click
+    Private Sub Interpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Interpol1.SelectedIndexChanged
         SaveSetting(RegistryFolder, "Plot1", "Interpolation", Str(Interpol1.SelectedIndex)) : DisplaySampleData(lastsampledata)
     End Sub
     Private Sub NextInterpolation1()
@@ -332,14 +332,14 @@ Partial Public Class mainwin
         End If
         Interpol1_Click(Interpol1, New System.EventArgs())
     End Sub
-    Private Sub InterPoint1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InterPoint1.Click
+    Private Sub InterPoint1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InterPoint1.SelectedIndexChanged
         ' The list holds 2, 4, 8 ...: the stored power of two is the index plus one.
         SaveSetting(RegistryFolder, "Plot1", "InterpolationPoints", Str(InterPoint1.SelectedIndex + 1))
     End Sub
-    Private Sub Pinterpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pinterpol1.Click
+    Private Sub Pinterpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pinterpol1.SelectedIndexChanged
         SaveSetting(RegistryFolder, "Plot1", "PeakInterpolation", Str(Pinterpol1.SelectedIndex)) : DisplaySampleData(lastsampledata)
     End Sub
-    Private Sub DividerMenu1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DividerMenu1.Click
+    Private Sub DividerMenu1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DividerMenu1.SelectedIndexChanged
         SaveSetting(RegistryFolder, "Plot1", "ExternalDivider", Str(DividerMenu1.SelectedIndex)) : GetExtDivider1()
         CalcExtVoltPerDivVoltOnCenterDiv1() : CalcZoomedVoltPerDivVoltOnCenterDiv1() : VertLabelCalc1()
     End Sub

@@ -31,7 +31,6 @@ Public Class SettingsTests
             w.VScroll1.Value = 5000
             CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.Oemcomma))
             w.InterPoint1.SelectedIndex = 2
-            CallPrivate(w, "InterPoint1_Click", w, EventArgs.Empty)
             w.Close()
         End Using
         Using answers As New DialogAnswerer(DialogResult.OK), w As mainwin = Restarted()
