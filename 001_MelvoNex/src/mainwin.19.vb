@@ -20,10 +20,6 @@ Partial Public Class mainwin
         If Online() Then ObexLinkDLL1.EndSession()
     End Sub
 
-    Private Sub KeyOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeyOpen.Click
-        RestorePacket(FileOpenDialog("Welvovia data files (*.osc)|*.osc"))
-    End Sub
-
     Private Sub CheckSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckSetting.Click
         SetRecorderHeight(CheckSetting.Checked)
     End Sub
