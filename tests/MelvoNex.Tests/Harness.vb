@@ -21,6 +21,8 @@ Public Module Harness
         Dim dir As String = Path.Combine(Path.GetTempPath(), "melvonex-test-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         Environment.SetEnvironmentVariable("MELVONEX_REGISTRY", dir)
+        ' The packet a closed window left beside the program would be drawn at the next start.
+        File.Delete(Path.Combine(Path.GetDirectoryName(New Uri(GetType(mainwin).Assembly.CodeBase).LocalPath), "default.osc"))
         Return dir
     End Function
 
@@ -84,11 +86,13 @@ Public Module Harness
         Public Sub New(Optional ByVal linkName As String = "COM1", Optional ByVal program As String = Nothing)
             LinkPath = Path.Combine(Directory.GetCurrentDirectory(), linkName)
             If program Is Nothing Then program = "mono " & Path.Combine(StubsBin(), "device", "Device.exe")
+            File.Delete(LinkPath) ' a link left by a socat that could not clean up
             Socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & LinkPath & " ""EXEC:" & program & """") With {.UseShellExecute = False})
             If Not WaitFor(Function() File.Exists(LinkPath), 10000) Then Throw New InvalidOperationException("no " & LinkPath)
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
-            If Not Socat.HasExited Then Socat.Kill()
+            ' SIGTERM lets socat remove its link.
+            If Not Socat.HasExited Then Process.Start("kill", Socat.Id.ToString()).WaitForExit()
             Socat.WaitForExit(5000)
             WaitFor(Function() Not File.Exists(LinkPath), 5000)
         End Sub
