@@ -6,18 +6,9 @@ Imports System.IO
 ''' </summary>
 <Collection("UI")>
 Public Class JoinedControlsTests
-    Implements IDisposable
-
-    ' Beside the program: the test host runs a shadow copy, so the folder comes from CodeBase.
-    Private ReadOnly DefaultOsc As String = Path.Combine(Path.GetDirectoryName(New Uri(GetType(mainwin).Assembly.CodeBase).LocalPath), "default.osc")
 
     Public Sub New()
         FreshSettings()
-        File.Delete(DefaultOsc)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        File.Delete(DefaultOsc)
     End Sub
 
     Private Shared Function Setting(ByVal section As String, ByVal key As String) As String
@@ -179,7 +170,7 @@ Public Class JoinedControlsTests
             Assert.True(WaitFor(Function() Field(Of Byte())(w, "lastsampledata").Length > 0), "no packet arrived")
             w.MenuExit.PerformClick()
             Dim packet() As Byte = Field(Of Byte())(w, "lastsampledata")
-            Dim saved() As Byte = File.ReadAllBytes(DefaultOsc)
+            Dim saved() As Byte = File.ReadAllBytes(Path.Combine(Path.GetDirectoryName(New Uri(GetType(mainwin).Assembly.CodeBase).LocalPath), "default.osc"))
             Assert.Equal("welvovia", Text.Encoding.ASCII.GetString(saved, 0, 8))
             Assert.Equal(8 + 1 + saved(8) + packet.Length, saved.Length)
             Assert.True(WaitFor(Function() Not w.ObexLinkDLL1.IsSessionInProgress, 10000), "the session did not end")
