@@ -169,7 +169,6 @@ Partial Public Class mainwin
         ' The level is one byte, as PutGetRegisterS1 converts it.
         TrigLev1.Text = CStr(CInt(Math.Max(0, Math.Min(255, Val(TrigLev1.Text)))))
         PutGetRegisterS1()
-        SaveSetting(RegistryFolder, "Ch1", "TrigPoz", TrigLev1.Text)
     End Sub
 #End Region
 
