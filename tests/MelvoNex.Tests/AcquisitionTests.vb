@@ -7,25 +7,12 @@ Public Class AcquisitionTests
         Return CInt(samples.Max()) - samples.Min()
     End Function
 
-    Private Shared Function Connected() As mainwin
-        Dim w As New mainwin
-        w.Show()
-        w.KeyConnect.PerformClick()
-        Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "the session never became ready")
-        Return w
-    End Function
-
-    Private Shared Sub Disconnect(ByVal w As mainwin)
-        w.LinkControl.PerformClick()
-        Assert.True(WaitFor(Function() Not w.KeyStart.Enabled, 10000), "Disconnect did not end the session")
-        w.Close()
-    End Sub
-
     <Fact>
     Public Sub StartDrawsOneAcquisition()
         FreshSettings()
         registryuni.SaveSetting(registryuni.RegistryFolder, "Mode", "AutoStart", "0")
-        Using device As New DeviceLink(), w As mainwin = Connected()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
             Dim blank As Integer = Field(Of Drawing.Bitmap)(w, "BitmapBuffer").GetPixel(5, 5).ToArgb()
             w.KeyStart.PerformClick()
             Assert.True(WaitFor(Function() Field(Of Byte())(w, "lastsampledata").Length > 8, 10000), "no acquisition arrived")
@@ -38,13 +25,15 @@ Public Class AcquisitionTests
             Next
             Assert.True(drawn > 20, "the trace was not drawn")
             Disconnect(w)
+            w.Close()
         End Using
     End Sub
 
     <Fact>
     Public Sub RunKeepsAcquiringAndControlsChangeTheTrace()
         FreshSettings()
-        Using device As New DeviceLink(), w As mainwin = Connected()
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
             ' AutoStart is on by default: acquisitions keep coming and the FPS box counts.
             Assert.True(WaitFor(Function() Val(w.FPSlabel.Text) > 0, 10000), "FPS never counted")
             Dim before As Integer = Span(w)
@@ -61,6 +50,7 @@ Public Class AcquisitionTests
             Assert.True(WaitFor(Function() DevPrReg.Register_TS <> ts, 10000), "time/div did not reach the device")
 
             Disconnect(w)
+            w.Close()
         End Using
     End Sub
 

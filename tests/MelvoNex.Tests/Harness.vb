@@ -34,6 +34,18 @@ Public Module Harness
         Return Path.Combine(dir, "stubs", "bin")
     End Function
 
+    ''' <summary>Shows the window and connects; the connect key gives way to Start once the session is ready.</summary>
+    Public Sub Connect(ByVal w As mainwin)
+        w.Show()
+        w.KeyConnect.PerformClick()
+        Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "the session never became ready")
+    End Sub
+
+    Public Sub Disconnect(ByVal w As mainwin)
+        w.LinkControl.PerformClick()
+        Assert.True(WaitFor(Function() Not w.KeyStart.Enabled, 10000), "Disconnect did not end the session")
+    End Sub
+
     ''' <summary>Pumps messages until the condition holds or the time runs out.</summary>
     Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal ms As Integer = 10000) As Boolean
         Dim until As Integer = Environment.TickCount + ms

@@ -15,17 +15,6 @@ Public Class JoinedControlsTests
         Return registryuni.GetSetting(registryuni.RegistryFolder, section, key, "unset")
     End Function
 
-    Private Shared Sub Connect(ByVal w As mainwin)
-        w.Show()
-        w.KeyConnect.PerformClick()
-        Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "the session never became ready")
-    End Sub
-
-    Private Shared Sub Disconnect(ByVal w As mainwin)
-        w.LinkControl.PerformClick()
-        Assert.True(WaitFor(Function() Not w.KeyStart.Enabled, 10000), "Disconnect did not end the session")
-    End Sub
-
     Private Shared Sub OpenDevicePage(ByVal w As mainwin, ByVal page As TabPage)
         w.MenuDevice.PerformClick()
         w.DeviceTab.SelectedTab = page

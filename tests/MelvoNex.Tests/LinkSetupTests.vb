@@ -8,11 +8,6 @@ Public Class LinkSetupTests
         Return Field(Of LinkWin)(w.ObexLinkDLL1, "_linkwiF")
     End Function
 
-    Private Shared Function Connected(ByVal w As mainwin) As Boolean
-        w.KeyConnect.PerformClick()
-        Return WaitFor(Function() Not w.KeyConnect.Visible, 15000)
-    End Function
-
     <Fact>
     Public Sub PortThatCannotOpenDisablesConnectAndOneThatOpensIsStored()
         FreshSettings()
@@ -35,7 +30,7 @@ Public Class LinkSetupTests
         FreshSettings()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
-            Assert.True(Connected(w), "the session never became ready")
+            Connect(w)
             Dim link As LinkWin = LinkWindow(w)
             ' Start 9600 is on by default: the session began at 9600 and moved to the saved 115200.
             Assert.Equal("115200", link.Scorporta.Text)
@@ -60,7 +55,7 @@ Public Class LinkSetupTests
             link.MenuLogView.PerformClick() : link.ShowPacketBody.PerformClick()
             ' The stand-in answers a bad checksum with an error, so the session only gets ready when
             ' the sums are right.
-            Assert.True(Connected(w), "the session never became ready")
+            Connect(w)
             Assert.Matches("(?m)^>.* B0 [0-9A-F]{2}\r?$", link.OknoLog.Text)
             w.LinkControl.PerformClick()
             w.Close()
@@ -107,11 +102,10 @@ Public Class LinkSetupTests
             Dim link As LinkWin = LinkWindow(w)
             link.USBport1.PerformClick()
             Assert.Equal("101", GetSetting(RegistryFolder, "Link", "ComPort", ""))
-            Assert.True(Connected(w), "the session never became ready")
+            Connect(w)
             Assert.Equal("USB1", link.Nomerporta.Text)
             Assert.True(WaitFor(Function() Field(Of Byte())(w, "lastsampledata").Length > 8, 10000), "no acquisition arrived")
-            w.LinkControl.PerformClick()
-            Assert.True(WaitFor(Function() Not w.KeyStart.Enabled, 10000), "Disconnect did not end the session")
+            Disconnect(w)
             w.Close()
         End Using
     End Sub

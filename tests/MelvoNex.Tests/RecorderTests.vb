@@ -36,17 +36,10 @@ Public Class RecorderTests
     End Class
 
     Private Shared Function Connected(ByVal w As mainwin) As mainwin
-        w.Show()
-        w.KeyConnect.PerformClick()
-        Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "the session never became ready")
+        Connect(w)
         w.RecorderSW.PerformClick()
         Return w
     End Function
-
-    Private Shared Sub Disconnect(ByVal w As mainwin)
-        w.LinkControl.PerformClick()
-        Assert.True(WaitFor(Function() Not w.KeyStart.Enabled, 10000), "Disconnect did not end the session")
-    End Sub
 
     Private Shared Function Pixels(ByVal w As mainwin) As Integer()
         Dim bmp As Drawing.Bitmap = CType(w.Display.Image, Drawing.Bitmap)

@@ -47,17 +47,14 @@ Public Class SettingsTests
     Public Sub InputSetOnTheDeviceComesBackTheSameWay()
         FreshSettings()
         Using device As New DeviceLink(), w As New mainwin
-            w.Show()
-            w.KeyConnect.PerformClick()
-            Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "the session never became ready")
+            Connect(w)
             ' The default input is ~AC; one click goes to =DC and the device echoes O1.
             w.Input1.PerformClick()
             Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "CloseInput", "") = "0", 10000), "coupling not saved")
             ' The next click grounds the input.
             w.Input1.PerformClick()
             Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "GroundInput", "") = "1", 10000), "ground not saved")
-            w.LinkControl.PerformClick()
-            WaitFor(Function() Not w.KeyStart.Enabled, 10000)
+            Disconnect(w)
             w.Close()
         End Using
         Using answers As New DialogAnswerer(DialogResult.OK), w As mainwin = Restarted()
