@@ -6,7 +6,7 @@ Partial Public Class mainwin
     End Function
 
     Private Sub CloseSplash()
-        If splash IsNot Nothing AndAlso splash.IsHandleCreated Then splash.Invoke(New EventHandler(AddressOf splash.KillMe), New Object() {Me, EventArgs.Empty})
+        If splash IsNot Nothing Then splash.KillMe(Me, EventArgs.Empty)
     End Sub
 
     Private Sub SetRecorderHeight(ByVal ShowSetup As Boolean)
