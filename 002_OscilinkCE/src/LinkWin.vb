@@ -474,7 +474,7 @@ FAIL:   CloseCOMport() : If hUSBDevice > 0 Then CloseSilabs()
     End Sub
 
     Private Sub HideThisWin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideThisWin.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub MenuLogView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuLogView.Click

@@ -1,6 +1,6 @@
-' Device.vb - a stand-in for the oscilloscope hardware, for tests only. It is NOT the device
-' and not its firmware: it answers the host the way /work/shared/device-protocol.md says,
-' reading requests on stdin and writing responses on stdout, so that
+' Device.vb - a stand-in for the oscilloscope hardware, for the tests and ./start.sh. It is NOT
+' the device and not its firmware: it answers the host in the device's packet protocol (summed
+' up below and in the README), reading requests on stdin and writing responses on stdout, so that
 '     socat pty,raw,echo=0,link=COM1 EXEC:'mono Device.exe'
 ' gives the host program (001_MelvoNex through ClassOBEX of 002_OscilinkCE) a COM1 to open.
 ' Nothing is canned: every answer is built from the request and from the registers the host

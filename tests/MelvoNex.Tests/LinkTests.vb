@@ -23,9 +23,11 @@ Public Class LinkTests
         FreshSettings()
         Using silent As New DeviceLink("COM1", "sleep 600"), w As New mainwin, answers As New DialogAnswerer(DialogResult.Yes)
             w.Show()
-            w.ObexLinkDLL1.WinVisible = False
+            ' Hidden with the log on, by its Hide menu: it then counts as closed, so the user is told.
+            Dim link As OscilinkCE.LinkWin = Field(Of OscilinkCE.LinkWin)(w.ObexLinkDLL1, "_linkwiF")
+            link.MenuLogView.PerformClick() : link.HideThisWin.PerformClick()
             w.KeyConnect.PerformClick()
-            Assert.True(WaitFor(Function() w.ObexLinkDLL1.WinVisible, 15000), "the link window was not opened")
+            Assert.True(WaitFor(Function() link.Visible, 15000), "the link window was not opened")
             Assert.Contains(answers.Texts, Function(t) t.StartsWith("No answer"))
             Assert.False(w.ObexLinkDLL1.IsSessionInProgress)
             w.Close()
