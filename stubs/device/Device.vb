@@ -6,6 +6,7 @@
 ' Nothing is canned: every answer is built from the request and from the registers the host
 ' has put. The acquisition frame ("D") is a 1 kHz sine of 1 V amplitude on 0.5 V DC, sampled
 ' at the rate the clock registers MC/TS imply and scaled by V1 (mV/div) and P1 (offset).
+' With real-time drawing (RS bit 1) a frame slower than one piece is sent in pieces as it is taken.
 ' Start with "-v" to log each request and answer on stderr.
 Imports System.Collections.Generic
 Imports System.IO
@@ -30,6 +31,7 @@ Module Device
     Dim LastResp() As Byte = {&HD0, 0, 3}
     Dim Speed As Integer = 9600                               ' nominal only: stdin/stdout of a pty
     Dim Verbose As Boolean
+    Dim TakeMs As Double                                      ' time the last frame takes when sent as taken
 
     Sub Main(args() As String)
         Verbose = args.Length > 0 AndAlso args(0) = "-v"
@@ -50,8 +52,17 @@ Module Device
                 buf.RemoveRange(0, plen)
                 Dim resp() As Byte = Answer(req)
                 If req(0) <> &H92 Then LastResp = resp
-                If Verbose Then Console.Error.WriteLine("< " & Hex8(req) & vbLf & "> " & Hex8(resp))
-                outp.Write(resp, 0, resp.Length) : outp.Flush()
+                If Verbose Then Console.Error.WriteLine("< " & Hex8(req) & vbLf & "> " & Hex8(resp) & If(TakeMs > 0, " in pieces over " & CInt(TakeMs) & " ms", ""))
+                ' A frame sent as taken: the headers up to the samples at once (the host checks the
+                ' first data byte), then what is sampled by then every half of the 5120000/baud ms
+                ' the host waits for the rest of a packet.
+                Dim sent As Integer = 0, t0 As Integer = Environment.TickCount
+                Do
+                    Dim upto As Integer = If(TakeMs > 0, Math.Min(resp.Length, 14 + CInt((resp.Length - 14) * (Environment.TickCount - t0) / TakeMs)), resp.Length)
+                    outp.Write(resp, sent, upto - sent) : outp.Flush() : sent = upto
+                    If sent < resp.Length Then Threading.Thread.Sleep(2560000 \ Speed)
+                Loop While sent < resp.Length
+                TakeMs = 0
             End While
         Loop
     End Sub
@@ -177,8 +188,10 @@ Module Device
         ' Time of sample 0: TC samples before the trigger, or after the trigger delay TD.
         Dim t0 As Double = If(Regs("TD") > 0, Regs("TD") * Regs("MC") * 0.00000000012, -Math.Min(Regs("TC"), n - 1) * dt)
         Dim lvl = Function(t As Double) 128 + (dc + amp * Math.Sin(2 * Math.PI * SigHz * t + phi)) * 32 / v1 - p1
+        ' Real-time drawing (RS bit 1): a frame slower than one piece is sent as taken, header bit 9 set.
+        TakeMs = If((Regs("RS") And 2) <> 0 AndAlso n * dt * 1000 > 2560000 \ Speed, n * dt * 1000, 0)
         Dim mode As Integer = If(m1 = 1, &H100, If(m1 = 2, &H200, If(m1 = 3, &H300, If(m1 = 4, &H400, 0))))
-        Dim hdr As Integer = If(trig, &H1000, 0) Or If((Regs("RS") And 1) <> 0 AndAlso Regs("TS") < 256, &H100, 0)
+        Dim hdr As Integer = If(trig, &H1000, 0) Or If((Regs("RS") And 1) <> 0 AndAlso Regs("TS") < 256, &H100, 0) Or If(TakeMs > 0, &H200, 0)
         Dim f As New List(Of Byte) From {CByte(hdr >> 8), CByte(hdr And 255), CByte(mode >> 8), 0}
         Select Case mode
             Case &H100                                        ' high resolution: 2 bytes, level * 256

@@ -54,4 +54,23 @@ Public Class AcquisitionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RealTimeDrawingShowsASlowFrameWhileItArrives()
+        FreshSettings()
+        Using device As New DeviceLink(), w As New mainwin
+            ' The real-time drawing box is on by default. Each frame tells whether it was drawn as it came in.
+            Connect(w)
+            Dim asRoll As New List(Of Boolean)
+            AddHandler w.ObexLinkDLL1.HeaderEvent, Sub(ByRef name As String, data() As Byte, ByRef roll As Boolean) If name = "D" Then asRoll.Add(roll)
+            w.ScrollTimeDiv.Value = 22 ' 20 ms/div
+            Assert.True(WaitFor(Function() asRoll.Contains(True), 15000), "no frame was drawn while it arrived")
+            CallPrivate(w.RealtmDraw, "OnClick", EventArgs.Empty) ' the box off
+            asRoll.Clear()
+            Assert.True(WaitFor(Function() asRoll.Count >= 2, 15000), "no frames after the box was cleared")
+            Assert.False(asRoll.Last())
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
 End Class
