@@ -96,7 +96,7 @@ Partial Public Class mainwin
         ' Playback is refused while recording is active.
         If MultiBinFileRecording = True Then Exit Sub
         If FrameQTY > 0 Then
-            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked
+            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked : SetupWorkMode()
             PlayingInProgress = True
             ' An interval of 1 shows the first frame almost at once. Later ticks take their
             ' intervals from the recorded delays.
@@ -501,7 +501,7 @@ toshow:
     Private Sub ShowFrame(ByRef FrNm As Integer)
         If FrNm < 0 Then Exit Sub
         If WorkMode.CheckState = System.Windows.Forms.CheckState.Checked Then
-            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked 'Off
+            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked : SetupWorkMode() 'Off
         End If
         ' Both arrays may be shorter than the requested frame, so each one is checked on its own.
         If FrNm <= UBound(AttribArray) Then
@@ -568,7 +568,7 @@ toshow:
         End If
         ' WorkMode is restored only if it was on when the panel opened and Online() is true.
         If WasAutoCommandOnStartRecorder And Online() Then
-            WorkMode.CheckState = System.Windows.Forms.CheckState.Checked
+            WorkMode.CheckState = System.Windows.Forms.CheckState.Checked : SetupWorkMode()
         End If
         RecorderPanel.Visible = False
     End Sub

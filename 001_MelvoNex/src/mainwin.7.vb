@@ -228,6 +228,7 @@ Partial Public Class mainwin
 
                     Case Keys.OemPipe
                         WorkMode.Checked = Not WorkMode.Checked
+                        WorkMode_Click(WorkMode, New System.EventArgs)
 
                     Case Keys.OemQuestion
                         Me.Focus()

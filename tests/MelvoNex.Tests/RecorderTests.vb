@@ -77,6 +77,31 @@ Public Class RecorderTests
     End Sub
 
     <Fact>
+    Public Sub StepAndPlayStopTheAcquisitionClosingThePanelAndTheMultiKeyTurnItBack()
+        FreshSettings()
+        Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
+            w.KeyRec.PerformClick()
+            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 2, 10000), "no frame was recorded")
+            w.KeyStop.PerformClick()
+            Dim acquiring As Func(Of Boolean) = Function() w.ObexLinkDLL1.AutoCommandEnable And Not w.KeyStart.Visible
+            w.KeyRev.PerformClick()
+            Assert.False(acquiring())
+            ' The \ key does what clicking Multi does.
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.OemPipe))
+            Assert.True(acquiring())
+            w.KeyPlay.PerformClick()
+            Assert.False(acquiring())
+            w.CloseKey.PerformClick()
+            Assert.True(acquiring())
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.OemPipe))
+            Assert.False(acquiring())
+            Assert.Equal("0", registryuni.GetSetting(registryuni.RegistryFolder, "Mode", "AutoStart", "unset"))
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FileRecordingOpensAgainAndSavesAgain()
         FreshSettings()
         Dim first As String = Path.Combine(Path.GetTempPath(), "melvonex-rec-" & Guid.NewGuid().ToString("N") & ".osc")
