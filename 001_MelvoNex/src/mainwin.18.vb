@@ -101,7 +101,8 @@ Partial Public Class mainwin
 #Region "Attributes of a saved or recorded packet"
     ''' <summary>
     ''' Six Singles (time per sample, trigger delay, trigger compensation, volts per ADC screen and
-    ''' on centre, external divider), TC in two bytes, then S1 and T1: 28 bytes.
+    ''' on centre, external divider), TC in two bytes, S1 and T1, then the samples per division in
+    ''' two bytes: 30 bytes.
     ''' </summary>
     Private Function CreateAttribForPacket() As Byte()
         Dim attrib(-1) As Byte
@@ -111,6 +112,7 @@ Partial Public Class mainwin
         AddTwoBytesUIntToArray(attrib, DevPrReg.Register_TC)
         AddByteToArray(attrib, DevPrReg.Register_S1)
         AddByteToArray(attrib, DevPrReg.Register_T1)
+        AddTwoBytesUIntToArray(attrib, HPointsPerDiv)
         If LastAttribPacket IsNot Nothing AndAlso LastAttribPacket.SequenceEqual(attrib) Then Return LastAttribPacket
         LastAttribPacket = attrib
         Return attrib
@@ -127,6 +129,8 @@ Partial Public Class mainwin
         DevPrReg.Register_TC = IntFromTwoByteOfArray(attrib, 24)
         DevPrReg.Register_S1 = attrib(26)
         DevPrReg.Register_T1 = attrib(27)
+        ' A 28-byte block, from before the samples per division were kept, leaves them as they are.
+        If attrib.Length >= 30 Then HPointsPerDiv = IntFromTwoByteOfArray(attrib, 28)
         CalcExtVoltPerDivVoltOnCenterDiv1() : CalcZoomedVoltPerDivVoltOnCenterDiv1() : VertLabelCalc1()
         ' ReceivedSamples is reset so DisplaySampleData places the centre for the new frame.
         ReceivedSamples = 0

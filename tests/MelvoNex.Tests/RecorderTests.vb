@@ -56,7 +56,7 @@ Public Class RecorderTests
             Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 3, 10000), "no frame was recorded")
             w.KeyStop.PerformClick()
             Dim recorded As Byte()() = Field(Of Byte()())(w, "PacketArray").ToArray()
-            Assert.Equal(28, Field(Of Byte()())(w, "AttribArray")(0).Length)
+            Assert.Equal(30, Field(Of Byte()())(w, "AttribArray")(0).Length)
             w.KeyRev.PerformClick()
             Dim drawn As Integer() = Pixels(w)
             ' Closing the recorder asks to save the frames; Yes saves them.
