@@ -30,9 +30,9 @@ Partial Public Class mainwin
 
 
         ' The splash is shown on this thread: under Mono's X11 driver a second thread running its
-        ' own message loop deadlocks with this one. CloseSplash below ends it before the main
-        ' window is shown.
-        splash = New MelvoNex.IntroWin(300) : splash.Show() : splash.Refresh()
+        ' own message loop deadlocks with this one, so DoEvents lets it paint before loading.
+        ' CloseSplash below ends it before the main window is shown.
+        splash = New MelvoNex.IntroWin(300) : splash.Show() : Application.DoEvents()
 
         strAppDir = AppFolder
 
