@@ -539,10 +539,6 @@ toshow:
     Private Sub RecorderSW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RecorderSW.Click
         RecorderSW.Checked = Not RecorderSW.Checked
         If RecorderSW.Checked Then
-            PlayAfterLoading.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "AutoPlay", "1"))
-            LoopedPlay.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "LoopedPlay", "0"))
-            FrameSkip.Text = GetSetting(RegistryFolder, "Recorder", "FrameSkip", "1")
-            FrameInterval.Text = GetSetting(RegistryFolder, "Recorder", "FrameInterval", "0")
             ' Opening the panel starts with one empty slot per array and no frames.
             ReDim Preserve PacketArray(0)
             ReDim Preserve AttribArray(0)

@@ -100,6 +100,10 @@ Partial Public Class mainwin
         SetRecorderHeight(False)
         RecorderPanel.Left = GetSetting(RegistryFolder, "Startup Position", "Recorder Left", "10")
         RecorderPanel.Top = GetSetting(RegistryFolder, "Startup Position", "Recorder Top", "10")
+        PlayAfterLoading.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "AutoPlay", "1"))
+        LoopedPlay.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "LoopedPlay", "0"))
+        FrameSkip.Text = GetSetting(RegistryFolder, "Recorder", "FrameSkip", "1")
+        FrameInterval.Text = GetSetting(RegistryFolder, "Recorder", "FrameInterval", "0")
 
         GetCPUspeedMGZ()
         MinMaxMCUclockInd()

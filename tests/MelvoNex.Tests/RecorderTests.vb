@@ -165,7 +165,7 @@ Public Class RecorderTests
     End Sub
 
     <Fact>
-    Public Sub RecorderSetupIsSavedAndRestored()
+    Public Sub RecorderSetupIsSavedRestoredAndReset()
         FreshSettings()
         Using device As New DeviceLink()
             Using w As New mainwin
@@ -183,6 +183,10 @@ Public Class RecorderTests
                 w.RecorderSW.PerformClick()
                 Assert.Equal("3", w.FrameSkip.Text)
                 Assert.Equal("200", w.FrameInterval.Text)
+                ' Reset all setting puts the open panel's defaults back too.
+                w.ResetAllSetting.PerformClick()
+                Assert.Equal("1", w.FrameSkip.Text)
+                Assert.Equal("0", w.FrameInterval.Text)
                 w.Close()
             End Using
         End Using
