@@ -17,7 +17,10 @@ Partial Public Class mainwin
             myfile2.Close()
         End If
         ObexLinkDLL1.AutoCommandToScope(False, "", False)
-        If Online() Then ObexLinkDLL1.EndSession()
+        ' Not Online(), which starts a session when Auto Connect is on: EndSession only ends one.
+        ' Its Disconnect may wait behind a pending request, so the program waits for the end.
+        ObexLinkDLL1.EndSession()
+        Do While LinkControl.Text = "Disconnect" : Delay(1) : Loop
     End Sub
 
     Private Sub CheckSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckSetting.Click

@@ -162,7 +162,8 @@ Public Class JoinedControlsTests
             Dim saved() As Byte = File.ReadAllBytes(Path.Combine(Path.GetDirectoryName(New Uri(GetType(mainwin).Assembly.CodeBase).LocalPath), "default.osc"))
             Assert.Equal("welvovia", Text.Encoding.ASCII.GetString(saved, 0, 8))
             Assert.Equal(8 + 1 + saved(8) + packet.Length, saved.Length)
-            Assert.True(WaitFor(Function() Not w.ObexLinkDLL1.IsSessionInProgress, 10000), "the session did not end")
+            ' The Disconnect waiting behind the acquisition is answered before the window is gone.
+            Assert.False(w.ObexLinkDLL1.IsSessionInProgress)
         End Using
     End Sub
 

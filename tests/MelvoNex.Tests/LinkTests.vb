@@ -19,6 +19,20 @@ Public Class LinkTests
     End Sub
 
     <Fact>
+    Public Sub ExitWithAutoConnectOnStartsNoSession()
+        FreshSettings()
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Link", "AutoConnect", "True")
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            Assert.True(WaitFor(Function() Not w.KeyConnect.Visible, 15000), "Auto Connect did not connect")
+            Disconnect(w)
+            Threading.Thread.Sleep(1100) ' Auto Connect tries at most once a second
+            w.MenuExit.PerformClick()
+            Assert.False(WaitFor(Function() w.LinkControl.Text = "Disconnect", 3000), "closing started a session")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SilentPortSaysNoAnswerAndOffersThePortSetup()
         FreshSettings()
         Using silent As New DeviceLink("COM1", "sleep 600"), w As New mainwin, answers As New DialogAnswerer(DialogResult.Yes)
