@@ -96,7 +96,7 @@ Partial Public Class mainwin
         ' Playback is refused while recording is active.
         If MultiBinFileRecording = True Then Exit Sub
         If FrameQTY > 0 Then
-            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked
+            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked : SetupWorkMode()
             PlayingInProgress = True
             ' An interval of 1 shows the first frame almost at once. Later ticks take their
             ' intervals from the recorded delays.
@@ -501,7 +501,7 @@ toshow:
     Private Sub ShowFrame(ByRef FrNm As Integer)
         If FrNm < 0 Then Exit Sub
         If WorkMode.CheckState = System.Windows.Forms.CheckState.Checked Then
-            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked 'Off
+            WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked : SetupWorkMode() 'Off
         End If
         ' Both arrays may be shorter than the requested frame, so each one is checked on its own.
         If FrNm <= UBound(AttribArray) Then
@@ -539,10 +539,6 @@ toshow:
     Private Sub RecorderSW_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RecorderSW.Click
         RecorderSW.Checked = Not RecorderSW.Checked
         If RecorderSW.Checked Then
-            PlayAfterLoading.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "AutoPlay", "1"))
-            LoopedPlay.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "LoopedPlay", "0"))
-            FrameSkip.Text = GetSetting(RegistryFolder, "Recorder", "FrameSkip", "1")
-            FrameInterval.Text = GetSetting(RegistryFolder, "Recorder", "FrameInterval", "0")
             ' Opening the panel starts with one empty slot per array and no frames.
             ReDim Preserve PacketArray(0)
             ReDim Preserve AttribArray(0)
@@ -568,7 +564,7 @@ toshow:
         End If
         ' WorkMode is restored only if it was on when the panel opened and Online() is true.
         If WasAutoCommandOnStartRecorder And Online() Then
-            WorkMode.CheckState = System.Windows.Forms.CheckState.Checked
+            WorkMode.CheckState = System.Windows.Forms.CheckState.Checked : SetupWorkMode()
         End If
         RecorderPanel.Visible = False
     End Sub

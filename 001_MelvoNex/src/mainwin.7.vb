@@ -30,9 +30,9 @@ Partial Public Class mainwin
 
 
         ' The splash is shown on this thread: under Mono's X11 driver a second thread running its
-        ' own message loop deadlocks with this one. CloseSplash below ends it before the main
-        ' window is shown.
-        splash = New MelvoNex.IntroWin(300) : splash.Show() : splash.Refresh()
+        ' own message loop deadlocks with this one, so DoEvents lets it paint before loading.
+        ' CloseSplash below ends it before the main window is shown.
+        splash = New MelvoNex.IntroWin(300) : splash.Show() : Application.DoEvents()
 
         strAppDir = AppFolder
 
@@ -100,6 +100,10 @@ Partial Public Class mainwin
         SetRecorderHeight(False)
         RecorderPanel.Left = GetSetting(RegistryFolder, "Startup Position", "Recorder Left", "10")
         RecorderPanel.Top = GetSetting(RegistryFolder, "Startup Position", "Recorder Top", "10")
+        PlayAfterLoading.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "AutoPlay", "1"))
+        LoopedPlay.CheckState = Str2checkState(GetSetting(RegistryFolder, "Recorder", "LoopedPlay", "0"))
+        FrameSkip.Text = GetSetting(RegistryFolder, "Recorder", "FrameSkip", "1")
+        FrameInterval.Text = GetSetting(RegistryFolder, "Recorder", "FrameInterval", "0")
 
         GetCPUspeedMGZ()
         MinMaxMCUclockInd()
@@ -228,6 +232,7 @@ Partial Public Class mainwin
 
                     Case Keys.OemPipe
                         WorkMode.Checked = Not WorkMode.Checked
+                        WorkMode_Click(WorkMode, New System.EventArgs)
 
                     Case Keys.OemQuestion
                         Me.Focus()

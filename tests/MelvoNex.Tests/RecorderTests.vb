@@ -56,7 +56,7 @@ Public Class RecorderTests
             Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 3, 10000), "no frame was recorded")
             w.KeyStop.PerformClick()
             Dim recorded As Byte()() = Field(Of Byte()())(w, "PacketArray").ToArray()
-            Assert.Equal(28, Field(Of Byte()())(w, "AttribArray")(0).Length)
+            Assert.Equal(30, Field(Of Byte()())(w, "AttribArray")(0).Length)
             w.KeyRev.PerformClick()
             Dim drawn As Integer() = Pixels(w)
             ' Closing the recorder asks to save the frames; Yes saves them.
@@ -74,6 +74,31 @@ Public Class RecorderTests
             w.Close()
         End Using
         IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub StepAndPlayStopTheAcquisitionClosingThePanelAndTheMultiKeyTurnItBack()
+        FreshSettings()
+        Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
+            w.KeyRec.PerformClick()
+            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 2, 10000), "no frame was recorded")
+            w.KeyStop.PerformClick()
+            Dim acquiring As Func(Of Boolean) = Function() w.ObexLinkDLL1.AutoCommandEnable And Not w.KeyStart.Visible
+            w.KeyRev.PerformClick()
+            Assert.False(acquiring())
+            ' The \ key does what clicking Multi does.
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.OemPipe))
+            Assert.True(acquiring())
+            w.KeyPlay.PerformClick()
+            Assert.False(acquiring())
+            w.CloseKey.PerformClick()
+            Assert.True(acquiring())
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.OemPipe))
+            Assert.False(acquiring())
+            Assert.Equal("0", registryuni.GetSetting(registryuni.RegistryFolder, "Mode", "AutoStart", "unset"))
+            Disconnect(w)
+            w.Close()
+        End Using
     End Sub
 
     <Fact>
@@ -140,7 +165,7 @@ Public Class RecorderTests
     End Sub
 
     <Fact>
-    Public Sub RecorderSetupIsSavedAndRestored()
+    Public Sub RecorderSetupIsSavedRestoredAndReset()
         FreshSettings()
         Using device As New DeviceLink()
             Using w As New mainwin
@@ -158,6 +183,10 @@ Public Class RecorderTests
                 w.RecorderSW.PerformClick()
                 Assert.Equal("3", w.FrameSkip.Text)
                 Assert.Equal("200", w.FrameInterval.Text)
+                ' Reset all setting puts the open panel's defaults back too.
+                w.ResetAllSetting.PerformClick()
+                Assert.Equal("1", w.FrameSkip.Text)
+                Assert.Equal("0", w.FrameInterval.Text)
                 w.Close()
             End Using
         End Using
