@@ -393,7 +393,7 @@ L0:
 	Private Sub ToggleFilter1(ByVal ftype As String)
 		Dim qualifier As String
 		' Only the named filter is flipped and the other is kept. For example, F+ toggled with "H"
-		' gives FL. Only the label changes here, and no register is written.
+		' gives FL. The new label is then sent to the device as O1.
 		qualifier = Microsoft.VisualBasic.Right(Filters1.Text, 1)
 		If qualifier = "+" Then
 			If ftype = "H" Then
@@ -408,6 +408,7 @@ L0:
 		Else
 			Filters1.Text = "F+"
 		End If
+		Call PutGetRegisterO1()
 	End Sub
 	'---------------------------------------
 	Private Sub PutGetRegisterO1()

@@ -177,7 +177,7 @@ Partial Public Class mainwin
                         NextDisplayWide()
                     Case Keys.Q
                         LargeDispl.Checked = Not LargeDispl.Checked
-                        MakeScreen()
+                        LargeDispl_Click(LargeDispl, New System.EventArgs)
 
                     Case Keys.Home
                         ' The value changes only when a full SmallChange step fits, so it never

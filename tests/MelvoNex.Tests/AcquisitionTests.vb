@@ -54,4 +54,28 @@ Public Class AcquisitionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub QAndFilterKeysReachTheDevice()
+        FreshSettings()
+        Using device As New DeviceLink(), w As New mainwin
+            ' Large displ applies at this height only; Q changes the number of divisions.
+            w.Show()
+            w.ClientSize = New Drawing.Size(640, 360)
+            Connect(w)
+            Assert.True(WaitFor(Function() Val(w.FPSlabel.Text) > 0, 10000), "no acquisition after the set-up")
+            Dim qs As Integer = DevPrReg.Register_QS, right As String = w.HorRight.Text
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.Q))
+            Assert.True(WaitFor(Function() DevPrReg.Register_QS <> qs, 10000), "Q did not set the sampling up again")
+            Assert.NotEqual(right, w.HorRight.Text)
+            ' F then L gives FL, then H gives F+; the device echoes each O1.
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.F))
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.L))
+            Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "FilterInputL", "") = "1", 10000), "F L did not reach the device")
+            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.H))
+            Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "FilterInputH", "") = "1", 10000), "F H did not reach the device")
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
 End Class
