@@ -265,14 +265,14 @@ Partial Public Class mainwin
         Dim Temp1 As Boolean : Temp1 = True
         ' Temp1 is always True, so each test reduces to PsetPlot1.Checked.
         Select Case (Temp1 = PsetPlot1.Checked) And Not LinePlot1.Checked
-            Case True : linePlot1_Click(LinePlot1, New System.EventArgs())
+            Case True : LinePlot1.Checked = Not LinePlot1.Checked : linePlot1_Click(LinePlot1, New System.EventArgs())
             Case Else
                 Select Case (Temp1 = PsetPlot1.Checked) And LinePlot1.Checked
-                    Case True : PsetPlot1_Click(PsetPlot1, New System.EventArgs())
+                    Case True : PsetPlot1.Checked = Not PsetPlot1.Checked : PsetPlot1_Click(PsetPlot1, New System.EventArgs())
                     Case Else
                         Select Case (Temp1 = Not PsetPlot1.Checked) And LinePlot1.Checked
-                            Case True : linePlot1_Click(LinePlot1, New System.EventArgs())
-                            Case Else : PsetPlot1_Click(PsetPlot1, New System.EventArgs())
+                            Case True : LinePlot1.Checked = Not LinePlot1.Checked : linePlot1_Click(LinePlot1, New System.EventArgs())
+                            Case Else : PsetPlot1.Checked = Not PsetPlot1.Checked : PsetPlot1_Click(PsetPlot1, New System.EventArgs())
                         End Select
                 End Select
         End Select

@@ -17,7 +17,7 @@ Partial Public Class mainwin
 	End Sub
 	'#######################################################################
 	Private Sub InvertColorIntenc1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InvertColorIntenc1.Click
-		UpdateMemoDepth1()
+		UpdateEmphasize1()
 		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Plot1", "Emphasize invert", Functions.Bool2str(InvertColorIntenc1.Checked))
 	End Sub
 	'#######################################################################

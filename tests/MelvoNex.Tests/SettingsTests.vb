@@ -63,4 +63,25 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PlotStyleKeyAndInvertedBoxTakeEffect()
+        FreshSettings()
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Plot1", "Pixel", "True")
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Plot1", "Line", "False")
+        Using answers As New DialogAnswerer(DialogResult.OK), w As mainwin = Restarted()
+            ' V steps points, points and lines, lines, points.
+            Dim styles As New List(Of String)
+            For i As Integer = 1 To 3
+                CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.V))
+                styles.Add(w.PsetPlot1.Checked & " " & w.LinePlot1.Checked)
+            Next
+            Assert.Equal({"True True", "False True", "True False"}, styles)
+            Assert.Equal("False", registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "Line", ""))
+            ' Inverted turns the emphasis factors over at once.
+            CallPrivate(w.InvertColorIntenc1, "OnClick", EventArgs.Empty)
+            Assert.True(Field(Of Integer)(w, "EmphazFactorI") < 0, "Inverted changed nothing")
+            w.Close()
+        End Using
+    End Sub
+
 End Class
