@@ -31,6 +31,7 @@ Partial Public Class mainwin
                     End With
                     If CLRbyNoTriggerOccurs.Checked Then
                         Call ClrDisplayAndStat()
+                        Display.Invalidate()
                     Else
                         Dim msg As Integer
                         ' The label stays hidden for the delay and is shown again below only if

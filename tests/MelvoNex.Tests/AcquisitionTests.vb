@@ -78,4 +78,21 @@ Public Class AcquisitionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub NoTriggerClearRepaintsTheDisplay()
+        FreshSettings()
+        ' A normal sweep on a grounded input never triggers.
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Mode", "Sweep", "1")
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "GroundInput", "1")
+        registryuni.SaveSetting(registryuni.RegistryFolder, "View", "NoTriggerClear", "True")
+        Using device As New DeviceLink(), w As New mainwin
+            Dim painted As Boolean
+            AddHandler w.Display.Paint, Sub(s, e) painted = w.ModeTransparant.ForeColor = Drawing.Color.Red
+            Connect(w)
+            Assert.True(WaitFor(Function() painted, 5000), "the cleared display was not repainted")
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
 End Class
