@@ -266,6 +266,9 @@ L0:
 			' LargeChange is one screen height (intVoltPerADC1) in scroll units, clamped between 1
 			' and the whole scroll range.
 			tempint = (VScroll1Max - VScroll1.Minimum - 2) * intVoltPerADC1 / (MaxVoltOnCenterADC1 - MinVoltOnCenterADC1)
+			' Mono's scrollbar pulls Value down to Maximum - LargeChange + 1 at each change of
+			' either, so Maximum first makes room for the largest LargeChange.
+			VScroll1.Maximum = VScroll1Max + VScroll1Max - VScroll1.Minimum - 1
 			If tempint < 1 Then
 				VScroll1.LargeChange = 1
 			ElseIf tempint > VScroll1Max - VScroll1.Minimum Then

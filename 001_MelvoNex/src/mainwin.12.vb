@@ -196,6 +196,9 @@ Partial Public Class mainwin
             HScrollView.Enabled = True
             ' Thumb size matches the visible fraction. Zoom 4 gives LargeChange 40 and Maximum
             ' 159, so the thumb is 40 of 160, one quarter. Zoom 8 gives CInt(120/7) = 17.
+            ' Maximum first makes room for the largest LargeChange, as Mono's scroll bar pulls
+            ' Value down to Maximum - LargeChange + 1 at each change of either.
+            HScrollView.Maximum = HScrollViewMax + HScrollViewMax - HScrollView.Minimum - 1
             HScrollView.LargeChange = CInt((HScrollViewMax - HScrollView.Minimum) / (_horizontalZoom - 1))
             ' A WinForms scroll bar's highest user value is Maximum - LargeChange + 1, so Value
             ' still tops out at HScrollViewMax.

@@ -301,6 +301,22 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub ScrollBarsStayWhereTheCodePutsThemWhenTheirThumbGrows()
+        Using device As New DeviceLink(), w As New mainwin
+            ' 10 V/div, the first knob setting, gives the offset bar its largest thumb; P1 = 0 is
+            ' its middle, give or take a step of rounding.
+            Connect(w)
+            Assert.Equal(0, DevPrReg.Register_P1)
+            Assert.Equal(4096, w.VScroll1.Value, 1.0)
+            w.HorZoomButton.PerformClick()
+            Assert.Equal(0, w.HScrollView.Value)
+            Assert.Equal("unset", Setting("Hor", "HorZoom2Poz"))
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DisplayListsSaveTheItemPickedAndTheProbeApplies()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
