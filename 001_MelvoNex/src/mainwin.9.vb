@@ -433,7 +433,7 @@ try_again:
 
     Private Function FindKnopByTimeDiv() As Short
         Dim k As Short
-        Dim T, VT As Single
+        Dim T, VT As Single, WasPossible As Boolean = ClickPossible
 
         'вычислить текущий период сэмпла и занести его в известные переменные
         SecPerSample = CSng(DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC * 0.00000000001)
@@ -450,7 +450,9 @@ try_again:
                     VT = CSng(Val(WelvoviaStepDiv(k - 17)) * 0.001)
             End Select
             If Math.Abs((VT - T) / VT) < 0.1 Then
-                ScrollTimeDiv.Value = k
+                ' ClickPossible is cleared so the knob shows the device's time base without
+                ' sending one back, as IndAveragesPeaks does.
+                ClickPossible = False : ScrollTimeDiv.Value = k : ClickPossible = WasPossible
                 Exit For
             End If
         Next k

@@ -84,10 +84,12 @@ Public Class JoinedControlsTests
         Using device As New DeviceLink(), w As New mainwin
             Connect(w)
             OpenDevicePage(w, w.FsamplingPage)
-            w.ClockPeriodMCUcur.Text = "20000"
-            w.ClockPerSampleCur.Text = "100"
+            ' New TS with the old MC, or the reverse, is a knob step of its own, which the knob only shows.
+            w.ClockPeriodMCUcur.Text = "30000"
+            w.ClockPerSampleCur.Text = "1562"
             w.ClockUpdate.PerformClick()
-            Assert.True(WaitFor(Function() DevPrReg.Register_MC = 2000 And DevPrReg.Register_TS = 25600), "MC/TS not sent")
+            Assert.True(WaitFor(Function() DevPrReg.Register_MC = 3000 And DevPrReg.Register_TS = 399872), "MC/TS not sent")
+            Assert.False(WaitFor(Function() DevPrReg.Register_MC <> 3000 Or DevPrReg.Register_TS <> 399872, 1500), "the knob sent a time base")
             Disconnect(w)
             ' The stand-in's fastest clock is MCl = 1000, 10 ns.
             w.ClockPeriodMCUcur.Text = "10"
@@ -293,8 +295,12 @@ Public Class JoinedControlsTests
             Connect(w)
             OpenDevicePage(w, w.ClockPage)
             Dim ts As Long = DevPrReg.Register_TS
+            Dim knob As Integer = w.ScrollTimeDiv.Value
             Click(w.MaximizeClock)
             Assert.True(WaitFor(Function() DevPrReg.Register_TS <> ts), "MC/TS not sent")
+            ' The knob follows TS and then MC as they come back, and ends where it was.
+            WaitFor(Function() False, 1500)
+            Assert.Equal(knob, w.ScrollTimeDiv.Value)
             Disconnect(w)
             w.Close()
         End Using
