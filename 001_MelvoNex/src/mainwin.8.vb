@@ -318,14 +318,15 @@ Partial Public Class mainwin
             ' This converts the centre time to pixels left of the middle. For example, 320 pixels,
             ' 32 per division, 1 ms/div and a 2 ms centre give 160 - 64 = 96. The guard avoids
             ' dividing by zero, and the line keeps its old place when SecPerDiv is not positive.
+            ' Both marks are on the form, where the display starts at DispShiftX.
             xWork3 = PointsPerWinX / 2 - (TimeOfCenterDiv * PointsPerDivX) / SecPerDiv
-            LineTrigHor.Left = xWork3
+            LineTrigHor.Left = DispShiftX + xWork3
             TrigIndHor.Left = LineTrigHor.Left - TrigIndHor.Width \ 2
         End If
     End Sub
     Private Sub VisibleUnvisibleLineTrigHor()
         ' The marker is shown only while inside the display and with no trigger delay.
-        TrigIndHor.Visible = (LineTrigHor.Left >= 0) And (LineTrigHor.Left <= PointsPerWinX) And (TriggerDelayTime = 0)
+        TrigIndHor.Visible = (LineTrigHor.Left >= DispShiftX) And (LineTrigHor.Left <= DispShiftX + PointsPerWinX) And (TriggerDelayTime = 0)
         LineTrigHor.Visible = TrigIndHor.Visible And SyncroLine.Checked
     End Sub
     Private Sub StartupSetupHor()

@@ -279,6 +279,21 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub TheTriggerMarkerStandsAtTimeZeroOfThePlot()
+        ' Half the samples before the trigger put time zero inside the display.
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Sampling", "PreSamples", "500")
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            ' Time zero is TimeOfCenterDiv before the display's middle, as the time labels count.
+            Dim zero As Double = w.Display.Left + Field(Of Integer)(w, "PointsPerWinX") / 2 - Field(Of Single)(w, "TimeOfCenterDiv") / Field(Of Single)(w, "SecPerDiv") * Field(Of Integer)(w, "PointsPerDivX")
+            Assert.Equal(zero, w.LineTrigHor.Left, 1.0)
+            Assert.True(w.TrigIndHor.Visible)
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClearOnNoTriggerIsSaved()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
