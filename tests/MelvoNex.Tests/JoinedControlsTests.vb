@@ -90,6 +90,9 @@ Public Class JoinedControlsTests
             w.ClockUpdate.PerformClick()
             Assert.True(WaitFor(Function() DevPrReg.Register_MC = 3000 And DevPrReg.Register_TS = 399872), "MC/TS not sent")
             Assert.False(WaitFor(Function() DevPrReg.Register_MC <> 3000 Or DevPrReg.Register_TS <> 399872, 1500), "the knob sent a time base")
+            ' 1562 clocks of 30 ns a sample.
+            Assert.Equal("0.021", w.CurMegaSamples.Text)
+            Assert.Equal("46860", w.CurNanoSecPerSample.Text)
             Disconnect(w)
             ' The stand-in's fastest clock is MCl = 1000, 10 ns.
             w.ClockPeriodMCUcur.Text = "10"
