@@ -433,10 +433,13 @@ try_again:
 
     Private Function FindKnopByTimeDiv() As Short
         Dim k As Short
-        Dim T, VT As Single
+        Dim T, VT As Single, WasPossible As Boolean = ClickPossible
 
         'вычислить текущий период сэмпла и занести его в известные переменные
         SecPerSample = CSng(DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC * 0.00000000001)
+        ' The Fsample boxes show it in MS/s and ns, from the registers in full precision; a period
+        ' of 0 leaves them as they are.
+        If SecPerSample > 0 Then CurMegaSamples.Text = Format(100000.0# / (DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC), "0.###") : CurNanoSecPerSample.Text = Format(DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC * 0.01, "0.###")
         ' TS 256 and MC 100 give 1 ns per sample, so 32 points make 32 ns/div. The knob moves only
         ' within 10% of a step, so 32 ns matches neither 20 nor 50 ns and leaves it unchanged.
         T = HPointsPerDiv * SecPerSample
@@ -450,7 +453,9 @@ try_again:
                     VT = CSng(Val(WelvoviaStepDiv(k - 17)) * 0.001)
             End Select
             If Math.Abs((VT - T) / VT) < 0.1 Then
-                ScrollTimeDiv.Value = k
+                ' ClickPossible is cleared so the knob shows the device's time base without
+                ' sending one back, as IndAveragesPeaks does.
+                ClickPossible = False : ScrollTimeDiv.Value = k : ClickPossible = WasPossible
                 Exit For
             End If
         Next k

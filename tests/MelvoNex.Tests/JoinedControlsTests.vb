@@ -84,10 +84,15 @@ Public Class JoinedControlsTests
         Using device As New DeviceLink(), w As New mainwin
             Connect(w)
             OpenDevicePage(w, w.FsamplingPage)
-            w.ClockPeriodMCUcur.Text = "20000"
-            w.ClockPerSampleCur.Text = "100"
+            ' New TS with the old MC, or the reverse, is a knob step of its own, which the knob only shows.
+            w.ClockPeriodMCUcur.Text = "30000"
+            w.ClockPerSampleCur.Text = "1562"
             w.ClockUpdate.PerformClick()
-            Assert.True(WaitFor(Function() DevPrReg.Register_MC = 2000 And DevPrReg.Register_TS = 25600), "MC/TS not sent")
+            Assert.True(WaitFor(Function() DevPrReg.Register_MC = 3000 And DevPrReg.Register_TS = 399872), "MC/TS not sent")
+            Assert.False(WaitFor(Function() DevPrReg.Register_MC <> 3000 Or DevPrReg.Register_TS <> 399872, 1500), "the knob sent a time base")
+            ' 1562 clocks of 30 ns a sample.
+            Assert.Equal("0.021", w.CurMegaSamples.Text)
+            Assert.Equal("46860", w.CurNanoSecPerSample.Text)
             Disconnect(w)
             ' The stand-in's fastest clock is MCl = 1000, 10 ns.
             w.ClockPeriodMCUcur.Text = "10"
@@ -278,6 +283,21 @@ Public Class JoinedControlsTests
     End Sub
 
     <Fact>
+    Public Sub TheTriggerMarkerStandsAtTimeZeroOfThePlot()
+        ' Half the samples before the trigger put time zero inside the display.
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Sampling", "PreSamples", "500")
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            ' Time zero is TimeOfCenterDiv before the display's middle, as the time labels count.
+            Dim zero As Double = w.Display.Left + Field(Of Integer)(w, "PointsPerWinX") / 2 - Field(Of Single)(w, "TimeOfCenterDiv") / Field(Of Single)(w, "SecPerDiv") * Field(Of Integer)(w, "PointsPerDivX")
+            Assert.Equal(zero, w.LineTrigHor.Left, 1.0)
+            Assert.True(w.TrigIndHor.Visible)
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClearOnNoTriggerIsSaved()
         Using device As New DeviceLink(), w As New mainwin
             w.Show()
@@ -294,8 +314,28 @@ Public Class JoinedControlsTests
             Connect(w)
             OpenDevicePage(w, w.ClockPage)
             Dim ts As Long = DevPrReg.Register_TS
+            Dim knob As Integer = w.ScrollTimeDiv.Value
             Click(w.MaximizeClock)
             Assert.True(WaitFor(Function() DevPrReg.Register_TS <> ts), "MC/TS not sent")
+            ' The knob follows TS and then MC as they come back, and ends where it was.
+            WaitFor(Function() False, 1500)
+            Assert.Equal(knob, w.ScrollTimeDiv.Value)
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScrollBarsStayWhereTheCodePutsThemWhenTheirThumbGrows()
+        Using device As New DeviceLink(), w As New mainwin
+            ' 10 V/div, the first knob setting, gives the offset bar its largest thumb; P1 = 0 is
+            ' its middle, give or take a step of rounding.
+            Connect(w)
+            Assert.Equal(0, DevPrReg.Register_P1)
+            Assert.Equal(4096, w.VScroll1.Value, 1.0)
+            w.HorZoomButton.PerformClick()
+            Assert.Equal(0, w.HScrollView.Value)
+            Assert.Equal("unset", Setting("Hor", "HorZoom2Poz"))
             Disconnect(w)
             w.Close()
         End Using
