@@ -49,18 +49,19 @@ Partial Public Class mainwin
 
 #Region "Display"
     Private Sub BackColorKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BackColorKey.Click
-        Dim Pick As New ColorDialog With {.Color = DispBackColor}
-        If Pick.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
-        DispBackColor = Pick.Color
-        SaveSetting(RegistryFolder, "View", "Color", Color2string(DispBackColor))
-        MakeScreen() : DisplaySampleData(lastsampledata)
+        PickDisplayColor(DispBackColor, "Color")
     End Sub
 
     Private Sub GridColorKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridColorKey.Click
-        Dim Pick As New ColorDialog With {.Color = DispGridColor}
+        PickDisplayColor(DispGridColor, "GridColor")
+    End Sub
+
+    ''' <summary>Lets the user pick the colour, saves it under View/key and redraws the display.</summary>
+    Private Sub PickDisplayColor(ByRef DispColor As System.Drawing.Color, ByVal key As String)
+        Dim Pick As New ColorDialog With {.Color = DispColor}
         If Pick.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
-        DispGridColor = Pick.Color
-        SaveSetting(RegistryFolder, "View", "GridColor", Color2string(DispGridColor))
+        DispColor = Pick.Color
+        SaveSetting(RegistryFolder, "View", key, Color2string(DispColor))
         MakeScreen() : DisplaySampleData(lastsampledata)
     End Sub
 

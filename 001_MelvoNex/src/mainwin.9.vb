@@ -433,13 +433,14 @@ try_again:
 
     Private Function FindKnopByTimeDiv() As Short
         Dim k As Short
-        Dim T, VT As Single, WasPossible As Boolean = ClickPossible
+        Dim T, VT As Single, WasPossible As Boolean = ClickPossible, NanoSecPerSample As Double
 
         'вычислить текущий период сэмпла и занести его в известные переменные
         SecPerSample = CSng(DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC * 0.00000000001)
         ' The Fsample boxes show it in MS/s and ns, from the registers in full precision; a period
         ' of 0 leaves them as they are.
-        If SecPerSample > 0 Then CurMegaSamples.Text = Format(100000.0# / (DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC), "0.###") : CurNanoSecPerSample.Text = Format(DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC * 0.01, "0.###")
+        NanoSecPerSample = DevPrReg.Register_TS / 256.0# * DevPrReg.Register_MC * 0.01
+        If SecPerSample > 0 Then CurMegaSamples.Text = Format(1000.0# / NanoSecPerSample, "0.###") : CurNanoSecPerSample.Text = Format(NanoSecPerSample, "0.###")
         ' TS 256 and MC 100 give 1 ns per sample, so 32 points make 32 ns/div. The knob moves only
         ' within 10% of a step, so 32 ns matches neither 20 nor 50 ns and leaves it unchanged.
         T = HPointsPerDiv * SecPerSample
