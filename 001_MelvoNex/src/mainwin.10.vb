@@ -280,7 +280,7 @@ Partial Public Class mainwin
     Private Sub linePlot1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LinePlot1.Click
         SaveSetting(RegistryFolder, "Plot1", "Line", Bool2str(LinePlot1.Checked))
         ' At least one of line or pixel stays checked.
-        If (PsetPlot1.Checked Or LinePlot1.Checked) = False Then PsetPlot1.Checked = True
+        If (PsetPlot1.Checked Or LinePlot1.Checked) = False Then PsetPlot1.Checked = True : SaveSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(True))
     End Sub
     Private Sub Colorline1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ColorLine1.SelectedIndexChanged
         If ClickPossible = False Then Exit Sub
@@ -303,7 +303,7 @@ Partial Public Class mainwin
     Private Sub PsetPlot1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PsetPlot1.Click
         SaveSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(PsetPlot1.Checked))
         ' At least one of line or pixel stays checked.
-        If (PsetPlot1.Checked Or LinePlot1.Checked) = False Then LinePlot1.Checked = True
+        If (PsetPlot1.Checked Or LinePlot1.Checked) = False Then LinePlot1.Checked = True : SaveSetting(RegistryFolder, "Plot1", "Line", Bool2str(True))
     End Sub
     Private Sub ColorPset1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ColorPset1.SelectedIndexChanged
         If ClickPossible = False Then Exit Sub

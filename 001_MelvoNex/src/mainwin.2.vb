@@ -7,11 +7,14 @@ Partial Public Class mainwin
     Private Shared splash As IntroWin = Nothing
 
     ''' <summary>
-    ''' Entry point. Application.Run blocks until this window closes, so closing the main window
-    ''' ends the message loop and the program.
+    ''' Entry point. Closing the main window ends the program. Under Mono a close handled inside
+    ''' Delay's DoEvents loop consumes the message that ends Application.Run, so the program ends
+    ''' once the window has closed rather than when Run returns.
     ''' </summary>
     Public Shared Sub Main()
-        System.Windows.Forms.Application.Run(New mainwin)
+        Dim w As New mainwin
+        AddHandler w.FormClosed, Sub() Environment.Exit(0)
+        System.Windows.Forms.Application.Run(w)
     End Sub
 
     ''' <summary>

@@ -77,6 +77,8 @@ Public Class SettingsTests
             Next
             Assert.Equal({"True True", "False True", "True False"}, styles)
             Assert.Equal("False", registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "Line", ""))
+            ' Points, ticked by the rule that keeps one style, is saved too.
+            Assert.Equal("True", registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "Pixel", ""))
             ' Inverted turns the emphasis factors over at once.
             CallPrivate(w.InvertColorIntenc1, "OnClick", EventArgs.Empty)
             Assert.True(Field(Of Integer)(w, "EmphazFactorI") < 0, "Inverted changed nothing")
