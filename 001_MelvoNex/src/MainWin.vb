@@ -325,6 +325,7 @@ Partial Public Class mainwin
     Private WritePosition As Integer
     Private ErrorCount As Integer
     Private LastAttribPacket() As Byte
+    Private LiveAttrib() As Byte
     Private LastChecksum As Byte
     Private ProtocolVersion As Byte
     Private SelectedFileName As String

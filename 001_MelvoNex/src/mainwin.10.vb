@@ -43,7 +43,7 @@ Partial Public Class mainwin
     Private Sub StartMultiAcquisition()
         NoTriggerTransparant.Visible = False
         ' Calibration and its pause finish before the acquisition command is sent.
-        ForceSingleCalibration() : SetupPeriodicCalibration() : ObexLinkDLL1.AutoCommandToScope(True, "D", True)
+        RestoreLiveAttrib() : ForceSingleCalibration() : SetupPeriodicCalibration() : ObexLinkDLL1.AutoCommandToScope(True, "D", True)
     End Sub
     Private Sub ForceSingleCalibration()
         ' The first call always calibrates. Later calls calibrate only when CalibrAtKeyStart is
@@ -89,7 +89,7 @@ Partial Public Class mainwin
         ObexLinkDLL1.WinVisible = True
     End Sub
     Private Sub KeyStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeyStart.Click
-        ForceSingleCalibration() : ModeTransparant.Text = "Strtd"
+        RestoreLiveAttrib() : ForceSingleCalibration() : ModeTransparant.Text = "Strtd"
         ModeTransparant.ForeColor = Color.White : NoTriggerTransparant.Visible = False
         If CLRbyKeyStart.Checked = True Then ClrDisplay() : Display.Invalidate() : Delay(1)
         ObexLinkDLL1.CommandToScope("D", False, True, True)

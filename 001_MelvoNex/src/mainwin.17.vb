@@ -557,6 +557,8 @@ toshow:
 
     End Sub
     Private Sub RecorderPanelClose()
+        ' A playback or recording still running ends as Stop ends it.
+        KeyStop_Click(KeyStop, New System.EventArgs())
         If LastFileName = "" And FrameQTY > 0 Then
             If YesOlvNoBox("Multiframe file not saved. Save?", "multisave on recorder exit") = MsgBoxResult.Yes Then
                 KeySave_Click(KeySave, New System.EventArgs())

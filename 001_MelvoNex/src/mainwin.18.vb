@@ -120,6 +120,8 @@ Partial Public Class mainwin
 
     Private Sub SetupAttribForPacket(ByVal attrib() As Byte, ByVal playing As Boolean)
         If attrib Is Nothing OrElse attrib.Length < 28 Then Exit Sub
+        ' The first played frame keeps the live attributes for the acquisition that follows.
+        If playing And LiveAttrib Is Nothing Then LiveAttrib = CreateAttribForPacket()
         SecPerSample = Array2single(attrib, 0)
         TriggerDelayTime = Array2single(attrib, 4)
         SecTriggerCompensation = Array2single(attrib, 8)
@@ -137,6 +139,12 @@ Partial Public Class mainwin
         CalcTimeOfCenterSample(DevPrReg.Register_QS, DevPrReg.Register_TC) : CalcZoomedSecPerDivSecOnCenterDiv() : HorLabelCalc()
         SetLineTrig1(DevPrReg.Register_S1)
         If Not playing Then TrigLev1.Text = Str(DevPrReg.Register_S1)
+    End Sub
+
+    ''' <summary>Puts back the attributes that were live before a playback, if one ran.</summary>
+    Private Sub RestoreLiveAttrib()
+        If LiveAttrib Is Nothing Then Exit Sub
+        SetupAttribForPacket(LiveAttrib, True) : LiveAttrib = Nothing
     End Sub
 #End Region
 

@@ -89,13 +89,34 @@ Public Class RecorderTests
             ' The \ key does what clicking Multi does.
             CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.OemPipe))
             Assert.True(acquiring())
+            w.LoopedPlay.Checked = True
             w.KeyPlay.PerformClick()
             Assert.False(acquiring())
+            ' Closing the panel ends the playback, whose next frame would stop the acquisition again.
             w.CloseKey.PerformClick()
-            Assert.True(acquiring())
+            Assert.False(WaitFor(Function() Not acquiring(), 500), "the playback went on after the close")
             CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.OemPipe))
             Assert.False(acquiring())
             Assert.Equal("0", registryuni.GetSetting(registryuni.RegistryFolder, "Mode", "AutoStart", "unset"))
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LiveFramesAfterAPlaybackGetTheLiveScalesBack()
+        FreshSettings()
+        Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
+            w.KeyRec.PerformClick()
+            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 2, 10000), "no frame was recorded")
+            w.KeyStop.PerformClick()
+            w.scrollCH1.Value -= 3
+            Assert.True(WaitFor(Function() w.Ch1VdivTransparant.Text <> "10V/"), "volts/div did not change")
+            Dim live As String = w.Ch1VdivTransparant.Text
+            w.KeyRev.PerformClick()
+            Assert.Equal("10V/", w.Ch1VdivTransparant.Text)
+            w.CloseKey.PerformClick()
+            Assert.Equal(live, w.Ch1VdivTransparant.Text)
             Disconnect(w)
             w.Close()
         End Using
