@@ -212,6 +212,8 @@ Partial Public Class mainwin
                 HScrollView.Value = RZoomPoz
             End If
         Else
+            ' At 1x the time labels are not shifted by the view, so the view goes back to its middle.
+            HScrollView.Value = (HScrollViewMax + HScrollView.Minimum) \ 2
             HScrollView.Enabled = False
         End If
         Call CalcZoomedSecPerDivSecOnCenterDiv()

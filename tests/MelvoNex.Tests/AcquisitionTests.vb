@@ -114,4 +114,31 @@ Public Class AcquisitionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ANarrowFrameAt1xAfterTheZoomedViewWasMovedIsDrawn()
+        FreshSettings()
+        Using device As New DeviceLink(), w As New mainwin
+            w.Show()
+            w.ClientSize = New Drawing.Size(640, 360) ' a window of 12 large divisions
+            Connect(w)
+            CallPrivate(w.NIpeak1, "OnClick", EventArgs.Empty) ' interlaced peakdet
+            w.HorZoomButton.PerformClick() ' 2x
+            w.HScrollView.Value = -60
+            WaitFor(Function() False, 3100) ' a later click toggles back instead of stepping on
+            w.HorZoomButton.PerformClick() ' 1x
+            w.SampleMemoDepth.SelectedIndex = 0 ' Min.(fast)
+            Dim minFrame As Byte() = Nothing
+            Assert.True(WaitFor(Function()
+                                    minFrame = Field(Of Byte())(w, "lastsampledata")
+                                    Return DevPrReg.Register_M1 = 2 AndAlso minFrame.Length > 8 AndAlso minFrame.Length < 300
+                                End Function, 10000), "no Min.(fast) frame")
+            w.SampleMemoDepth.SelectedIndex = 1 ' Norm
+            Assert.True(WaitFor(Function() Field(Of Byte())(w, "lastsampledata").Length > minFrame.Length, 10000), "no Norm frame")
+            ' A frame taken at Min.(fast) that arrives after the change.
+            CallPrivate(w, "ObexLinkDLL1_HeaderEvent", "D", minFrame, False)
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
 End Class
