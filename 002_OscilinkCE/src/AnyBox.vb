@@ -47,7 +47,8 @@ Module AnyBox
         UserAnswer = 0
         YesOlvNoCOM.Show()
         YesOlvNoCOM.TextOkno.Text = soob
-        ' With no answer after 200 polls, the function returns its default value, 0.
+        ' With no answer after 200 polls, the dialog is closed and the answer is No, as at the
+        ' dialog's own timeout.
         For I = 1 To 200
             If UserAnswer = MsgBoxResult.No Then
                 YesOlvNoBox = CType(MsgBoxResult.No, MsgBoxResult)
@@ -58,6 +59,7 @@ Module AnyBox
             End If
             Delay(100)
         Next I
+        YesOlvNoCOM.Dispose() : YesOlvNoBox = MsgBoxResult.No
     End Function
 
     Public Function YesNoOlvNothBox(ByRef soob As String, ByRef regKey As String) As MsgBoxResult
@@ -89,5 +91,6 @@ Module AnyBox
             End If
             Delay(100)
         Next I
+        YesNoOlvNothCOM.Dispose() : YesNoOlvNothBox = MsgBoxResult.No
     End Function
 End Module

@@ -101,7 +101,7 @@ Public Class ClassOBEX
         End If
         RequestOnCloseLink = True
     End Sub
-    Dim instance As System.Version
+    Dim instance As System.Version = GetType(ClassOBEX).Assembly.GetName().Version
     Public ReadOnly Property DLLname() As String
         Get
             DLLname = instance.ToString
@@ -679,7 +679,7 @@ PortProblem:
         '---------------------- Error in opening Port ---------------------------------
         '------------------------------------------------------------------------------------
 OpenErr:
-        Cp210xUsbDriver.hUSBDevice = 0
+        If Cp210xUsbDriver.hUSBDevice > 0 Then Cp210xUsbDriver.CloseSilabs()
         If common.Logging = True Then linkwiF.AddToLog("!! Port " + NewNomerPorta + " failed at" & Str(common.CurComUSBspeed) & "!!", Nothing)
     End Function
     Private Sub PortClose()

@@ -11,7 +11,7 @@ Public Class InfoBoxOkno
     Private Sub Check1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Check1.Click
 
         If Len(Title) > 0 Then
-            registryuni.SaveSetting(registryuni.RegistryFolder, "HideInfoWin", Title, True)
+            registryuni.SaveSetting(registryuni.RegistryFolder, "HideInfoWin", Title, Check1.Checked)
         End If
     End Sub
     Public Title As String

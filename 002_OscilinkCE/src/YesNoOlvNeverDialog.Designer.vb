@@ -2,6 +2,7 @@ Partial Class YesNoOlvNeverDialog
 	Inherits System.Windows.Forms.Form
 
 	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then Timer1.Dispose()
 		MyBase.Dispose(Disposing)
 	End Sub
 

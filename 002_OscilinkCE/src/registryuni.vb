@@ -228,6 +228,8 @@ Module registryuni
                 ' then we actually make the call to read the string
                 sValue = Space(bValueSize)
                 rc = RegQueryValueEx(hKey, ValueName, 0, 0, sValue, bValueSize)
+                ' The buffer holds a character per byte, so the text ends at its NUL.
+                If InStr(sValue, Chr(0)) > 0 Then sValue = Left(sValue, InStr(sValue, Chr(0)))
             End If
             ' Closed only when the open succeeded.
             RegCloseKey(hKey)
@@ -287,7 +289,7 @@ LoadValue_Error:
             ' written; it reads back as the default.
             sValue = LTrim(ValueData)
             If Len(sValue) = 0 Then sValue = " "
-            lValueLength = Len(sValue) * LenCoef
+            lValueLength = (Len(sValue) + 1) * LenCoef
             rc = RegSetValueEx(hKey, ValueName, _
                                   0, REG_SZ, sValue, lValueLength)
             RegCloseKey(hKey)

@@ -21,10 +21,10 @@
  *    ArgumentException after the call has done its work. So input strings are "settled" after
  *    use: their non-ASCII bytes are overwritten with '?' (registryuni discards them, except
  *    RegQueryValueExW's lpValueName, so a non-ASCII value name can be written but not read back).
- *  - RegSetValueExW's cbData is Len(s)*2 (UTF-16 bytes), not the length of the UTF-8 data, so
- *    it is ignored and strlen(lpData) bytes are stored.
- *  - RegQueryValueExW reports the size in bytes of the stored UTF-8 text, without a NUL (registryuni
- *    writes none either: its cbData is Len*2). The caller then passes Space(size), which Mono hands
+ *  - RegSetValueExW's cbData is (Len(s)+1)*2 (UTF-16 bytes with the NUL), not the length of the
+ *    UTF-8 data, so it is ignored and strlen(lpData) bytes are stored.
+ *  - RegQueryValueExW reports the size in bytes of the stored UTF-8 text, without a NUL (none is
+ *    stored: see above). The caller then passes Space(size), which Mono hands
  *    over as size bytes plus a NUL; the text fills it exactly and the copy-back gives the very
  *    string written. A NUL is added only when the buffer is larger. (Counting a NUL would return
  *    s & Chr(0), which registryuni strips, but then its " " test for "empty" would not match.)
