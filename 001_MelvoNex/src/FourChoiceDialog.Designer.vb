@@ -4,6 +4,7 @@ Partial Class FourChoiceDialog
 #Region "Windows Form Designer generated code "
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+        If Disposing Then Timer1.Dispose()
         MyBase.Dispose(Disposing)
     End Sub
 

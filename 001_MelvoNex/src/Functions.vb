@@ -184,8 +184,9 @@ Module Functions
         For ind = fstindex To fstindex + bqty - 1
             TmpRes = TmpRes * &H100 + arr(ind)
         Next ind
-        If Not Signed Then ArrayToNumber = TmpRes : Exit Function
-        If UBound(arr) = 3 Then
+        ' Signed, a clear top bit leaves the value positive: {&H01, &H02} still gives 258.
+        If Not Signed Or TmpRes < 2 ^ (8 * bqty - 1) Then ArrayToNumber = TmpRes : Exit Function
+        If bqty = 4 Then
             ArrayToNumber = TmpRes - &H100000000
         Else
             ArrayToNumber = TmpRes - &H10000
@@ -686,7 +687,7 @@ Module Functions
     Public Function CalcAddPrefix4(ByVal val As Single, ByVal Div As Single, ByVal Vel As String, Optional ByVal FixLen As Boolean = False) As String
         ' Limits at 9.995, 99.95 and 999.5 of each unit give four significant digits.
         If FixLen Then
-            If Math.Abs(val) < Div / &H20 Then : Return " 000.0" & Space(Len(Vel) + 1) : End If
+            If Math.Abs(val) < Div / &H20 Then : Return "000.0" & Space(Len(Vel) + 1) : End If
             Select Case Math.Abs(val)
                 Case Is < 0.000000009995F
                     Return Format(val * 1000000000, "0.000") & "n" & Vel

@@ -14,6 +14,7 @@ Public Class IntroWin
         timerInterval_ms = timerInterval
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        Timer1.Interval = timerInterval_ms
 
         Dim temp, temp2 As String
         temp = Str(DpiHelper.SystemDPI) & "    " & Str(LastDPI)

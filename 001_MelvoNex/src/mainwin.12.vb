@@ -87,7 +87,7 @@ Partial Public Class mainwin
         If e.Button = Windows.Forms.MouseButtons.Left Then
             ' e.Y is relative to the indicator, so this puts its centre under the cursor. The
             ' result is then kept one pixel inside the graph on both sides.
-            newtop = TrigInd1.Top + e.Y - TrigInd1.Height \ 2 - 1
+            newtop = TrigInd1.Top + e.Y - 1
             If newtop <= DispShiftY Then newtop = DispShiftY + 1 ' graph up limit
             If newtop >= (DispHeight + DispShiftY) Then newtop = DispHeight + DispShiftY - 1 'graph down limit
             TrigInd1.Top = newtop - TrigInd1.Height \ 2

@@ -162,6 +162,7 @@ Partial Public Class mainwin
                         ' At vertical zoom 1 the shift is 128, the midpoint of the 0-255 level
                         ' range.
                         LowForLevelH = CShort(128 - (LevelPerWinY * (_verticalZoom - 1) * (ScrollVzoom1.Value / (ScrollVzoom1Max - ScrollVzoom1.Minimum))))
+                        coef1 = CShort(_verticalZoom)
 
 
                         Select Case (ch_meas(1) And &H700)
@@ -198,7 +199,7 @@ Partial Public Class mainwin
                         DrawDisplayGrid()
 
                         Display.Image = BitmapBuffer
-                        _displayGraphics = Drawing.Graphics.FromImage(Display.Image)
+                        _displayGraphics?.Dispose() : _displayGraphics = Drawing.Graphics.FromImage(Display.Image)
 
                     End If
 
@@ -547,6 +548,7 @@ Partial Public Class mainwin
                 ' higher levels appear higher.
                 _displayGraphics.DrawLine(GrendOval1, x - 1, DispHeight - (UZOOMD \ DispDiv), x, DispHeight - (y \ DispDiv))
             End If
+            GrendOval1.Dispose()
             ' UZOOMD persists across calls and channels as the start of the next segment.
             UZOOMD = y
         End If
@@ -565,6 +567,7 @@ Partial Public Class mainwin
             If (y Mod 255) > 0 Then
                 _displayGraphics.DrawRectangle(ColorDots, x, DispHeight - (y \ DispDiv), UsedLineWid, UsedLineWid)
             End If
+            ColorDots.Dispose()
         End If
     End Sub
 
@@ -612,6 +615,7 @@ Partial Public Class mainwin
 
             _displayGraphics.DrawLine(grenline, x, DispHeight - (HorZoomHalfDiv2 \ DispDiv), x, DispHeight - (HorZoomHalfDiv \ DispDiv))
         End If
+        grenline.Dispose()
 
 
     End Sub

@@ -97,9 +97,9 @@ Partial Public Class mainwin
                         For CalibMed = CurrentSample To CurrentSample + pointstepp - 1
                             AccumulateAverage = AccumulateAverage + ShortArray(CalibMed)
                         Next
-                        ' Sum times zoomstep is the group mean. For example, four samples summing
-                        ' to 4000, times 0.25, give 1000.
-                        BigTempArray(CurrentPoint) = (AccumulateAverage * zoomstep)
+                        ' The sum over the pointstepp samples, divided by their count, is the group
+                        ' mean. For example, four samples summing to 4000 give 1000.
+                        BigTempArray(CurrentPoint) = (AccumulateAverage / pointstepp)
                     Next
                 Else 'Decimation (overview)
                     ' Trims the count to a whole number of groups so the last column reads a full
@@ -115,7 +115,7 @@ Partial Public Class mainwin
                         For CalibMed = CurrentSample To CurrentSample + pointstepp - 1
                             AccumulateAverage = AccumulateAverage + ShortArray(CalibMed)
                         Next
-                        BigTempArray(CurrentPoint) = (AccumulateAverage * zoomstep)
+                        BigTempArray(CurrentPoint) = (AccumulateAverage / pointstepp)
                     Next
                 End If
             Else
@@ -213,7 +213,7 @@ Partial Public Class mainwin
                 If OverSample > countarray Then OverSample = countarray
                 If zoomstep * countarray >= PointsPerWinX Then
                     WindowStart = 0
-                    WindowEnd = PointsPerWinX
+                    WindowEnd = PointsPerWinX - 1
                 Else
                     WindowStart = ((PointsPerWinX - zoomstep * countarray)) \ 2
                     WindowEnd = (PointsPerWinX + (zoomstep * countarray)) \ 2 - 1
@@ -478,7 +478,7 @@ Partial Public Class mainwin
             If GridFore.Checked = False Then DrawDisplayGrid()
         End If
         Display.Image = BitmapBuffer
-        _displayGraphics = Graphics.FromImage(Display.Image)
+        _displayGraphics?.Dispose() : _displayGraphics = Graphics.FromImage(Display.Image)
 
         'LineStyle stuff
         If LinePlot1.Checked And MemoKey1.SelectedIndex = 0 Then 'DrawingLine begin

@@ -145,7 +145,8 @@ Partial Public Class mainwin
 				For i2 = Lowsample To Highsample Step horstep
 					hpos = i2 / horzoom + lastlowsampdate
 					temp2 = CShort(2 * Int(hpos))
-					If hpos = temp2 / 2 Then
+					' The last pair has no next one, so it is used as it is, as in the sampled case.
+					If hpos = temp2 / 2 OrElse temp2 >= hs.Length - 2 Then
 						interpbuffer(i2 + i2) = hs(temp2)
 						interpbuffer(i2 + i2 + 1) = hs(temp2 + 1)
 					Else
@@ -238,7 +239,7 @@ Partial Public Class mainwin
 		End If
 
 		Display.Image = BitmapBuffer
-		_displayGraphics = Graphics.FromImage(Display.Image)
+		_displayGraphics?.Dispose() : _displayGraphics = Graphics.FromImage(Display.Image)
 
 		' The width is at least horstep, so stepped columns leave no gaps.
 		PeakWidth = CInt(registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "PeakWidth" & Str(ZoomType), CStr(IIf(ZoomType < 1, 1, ZoomType))))

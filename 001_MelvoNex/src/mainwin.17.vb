@@ -368,7 +368,7 @@ toshow:
                     AppendArray(st, String2ascArray("multi"))
 
 
-                    Dim fs3 As New IO.FileStream(sf, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.ReadWrite)
+                    Using fs3 As New IO.FileStream(sf, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.ReadWrite)
                     Dim sw3 As New IO.BinaryWriter(fs3)
                     sw3.Write(st)
                     For FramePtr = 0 To FrameQTY - 1
@@ -402,7 +402,7 @@ toshow:
 
                     Next
                     sw3.Close()
-                    fs3.Close()
+                    End Using
                     InfoBox("Multipacket saved" & Chr(13) & "in " & sf, "MultiFileWrited")
                     LastFileName = sf
                     RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameQTY) & " frames"
@@ -483,9 +483,11 @@ toshow:
             If FrameNumber <= UBound(TimeArray) Then
                 If TimeArray(FrameNumber + 1) > periodPlay Then
                     ' A fixed FrameInterval replaces the recorded delays, but only when the
-                    ' recorded gap is longer than the drawing time.
+                    ' recorded gap is longer than the drawing time. An interval no longer than
+                    ' the drawing time gives 20 ms too.
                     If Val(FrameInterval.Text) > 0 Then
                         periodPlay = CInt(Val(FrameInterval.Text)) - periodPlay
+                        If periodPlay <= 0 Then periodPlay = 20
                     Else
                         periodPlay = TimeArray(FrameNumber + 1) - periodPlay
                     End If

@@ -44,6 +44,8 @@ Partial Public Class mainwin
 
     'Für die Klasse überschriebene Dispose-Methode, um die Komponentenliste zu bereinigen.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' The timers, pens and brush are in no component list, so they are released here.
+        If disposing Then FirstTimeTimer.Dispose() : TimerRecBlink.Dispose() : PlayTimer.Dispose() : LinePen.Dispose() : LineBrush.Dispose() : PsetPen.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 

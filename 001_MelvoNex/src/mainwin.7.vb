@@ -142,7 +142,7 @@ Partial Public Class mainwin
         ShowGraphCentedAndDelay()
     End Sub
 
-    Private Sub mainwin_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown, MyBase.KeyUp
+    Private Sub mainwin_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Static SelectedFileName As String
         Static RetryCount As Integer
         Dim KeyCode As Keys = eventArgs.KeyCode

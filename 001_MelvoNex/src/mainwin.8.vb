@@ -403,7 +403,7 @@ Partial Public Class mainwin
         registryuni.SaveSetting(RegistryFolder, "Sampling", "RIS", vi)
         If vi <> EnableRIS.CheckState Then EnableRIS.CheckState = Int2checkstate(vi)
         vi = Math.Sign(DevPrReg.Register_RS And 2)
-        registryuni.SaveSetting(RegistryFolder, "Sampling", "Paral", vi)
+        registryuni.SaveSetting(RegistryFolder, "Sampling", "ROLL", vi)
         If vi <> RealtmDraw.CheckState Then RealtmDraw.CheckState = Int2checkstate(vi)
 
         ObexLinkDLL1.RollEnabled = RealtmDraw.CheckState And ParallPlotEn.Checked
@@ -481,7 +481,7 @@ Partial Public Class mainwin
                         Case 1
                             HorZoomButton.Text = "5x"
                             HzoomSetup(5)
-                        Case 4
+                        Case 2
                             HorZoomButton.Text = "4x"
                             HzoomSetup(4)
                         Case 3

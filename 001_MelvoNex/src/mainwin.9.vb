@@ -68,7 +68,7 @@ Partial Public Class mainwin
         Dim r, m As Integer
 
         For r = 0 To 31
-            If (DevPrReg.Property_TOv And CInt(2 ^ r)) > 0 Then Exit For
+            If (DevPrReg.Property_TOv And CLng(2 ^ r)) > 0 Then Exit For
         Next r
         m = r * LevelPerWinY
         If m = 0 Then m = 128
@@ -515,7 +515,7 @@ try_again:
             CalcZoomedSecPerDivSecOnCenterDiv()
             HorLabelCalc()
             registryuni.SaveSetting(registryuni.RegistryFolder,
-                            "Sampling", "PreSamples", CStr(1000 * HScrollCenter.Value \ HScrollCenter.Maximum))
+                            "Sampling", "PreSamples", CStr(CShort(1000 * HScrollCenter.Value / (HScrollCenter.Maximum - HScrollCenter.LargeChange + 1))))
         End If
     End Sub
 

@@ -7,6 +7,19 @@ Public Class AcquisitionTests
         Return CInt(samples.Max()) - samples.Min()
     End Function
 
+    ''' <summary>The top row drawn in a column between grid lines, below the grid's colour.</summary>
+    Private Shared Function TraceTop(ByVal w As mainwin) As Integer
+        Dim bmp As Drawing.Bitmap = Field(Of Drawing.Bitmap)(w, "BitmapBuffer")
+        Dim x As Integer = Field(Of Integer)(w, "PointsPerDivX") * 9 \ 4
+        Dim blank As Integer = Field(Of Drawing.Color)(w, "DispBackColor").ToArgb(), grid As Integer = Field(Of Drawing.Color)(w, "DispGridColor").ToArgb()
+        Return Enumerable.Range(0, bmp.Height).First(Function(y) bmp.GetPixel(x, y).ToArgb() <> blank AndAlso bmp.GetPixel(x, y).ToArgb() <> grid)
+    End Function
+
+    ''' <summary>A triggered one-channel frame whose samples all sit at level.</summary>
+    Private Shared Function Flat(ByVal level As Byte, ByVal count As Integer) As Byte()
+        Return New Byte() {&H10, 0, 0, 0}.Concat(Enumerable.Repeat(level, count)).ToArray()
+    End Function
+
     <Fact>
     Public Sub StartDrawsOneAcquisition()
         FreshSettings()
@@ -87,8 +100,11 @@ Public Class AcquisitionTests
             Assert.True(WaitFor(Function() DevPrReg.Register_QS <> qs, 10000), "Q did not set the sampling up again")
             Assert.NotEqual(right, w.HorRight.Text)
             ' F then L gives FL, then H gives F+; the device echoes each O1.
-            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.F))
-            CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.L))
+            ' Each key is pressed and let go.
+            For Each k As Keys In {Keys.F, Keys.L}
+                CallPrivate(w, "OnKeyDown", New KeyEventArgs(k))
+                CallPrivate(w, "OnKeyUp", New KeyEventArgs(k))
+            Next
             Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "FilterInputL", "") = "1", 10000), "F L did not reach the device")
             CallPrivate(w, "mainwin_KeyDown", w, New KeyEventArgs(Keys.H))
             Assert.True(WaitFor(Function() registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "FilterInputH", "") = "1", 10000), "F H did not reach the device")
@@ -136,6 +152,37 @@ Public Class AcquisitionTests
             Assert.True(WaitFor(Function() Field(Of Byte())(w, "lastsampledata").Length > minFrame.Length, 10000), "no Norm frame")
             ' A frame taken at Min.(fast) that arrives after the change.
             CallPrivate(w, "ObexLinkDLL1_HeaderEvent", "D", minFrame, False)
+            ' Peak columns drawn again from that frame end on its last pair.
+            w.Pinterpol1.SelectedIndex = 1
+            Assert.Equal("LnMx", w.Ch1InterpTransparant.Text)
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFlatFrameIsDrawnAtOneHeightByEachWayOfDrawing()
+        FreshSettings()
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Mode", "AutoStart", "0")
+        ' A saved 5x zoom at 128 points per division: 0.625 columns per sample.
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Hor", "HorZoom", "5")
+        registryuni.SaveSetting(registryuni.RegistryFolder, "Sampling", "MemoDepth", "3")
+        Using device As New DeviceLink(), w As New mainwin
+            Connect(w)
+            Assert.Equal(0.625, Field(Of Integer)(w, "PointsPerDivX") / w.HPointsPerDiv * 5)
+            Dim frame As Byte() = Flat(160, 1000)
+            CallPrivate(w, "ObexLinkDLL1_HeaderEvent", "D", frame, False)
+            Dim peaks As Integer = TraceTop(w)
+            CallPrivate(w.AvgDecimation1, "OnClick", EventArgs.Empty)
+            CallPrivate(w, "ObexLinkDLL1_HeaderEvent", "D", frame, False)
+            Assert.Equal(peaks, TraceTop(w))
+            ' At 2x about the middle, a frame drawn as it arrives is zoomed as a whole one is.
+            w.VertZoomButton.PerformClick()
+            CallPrivate(w, "ObexLinkDLL1_HeaderEvent", "D", frame, False)
+            Dim whole As Integer = TraceTop(w)
+            Assert.NotEqual(peaks, whole)
+            CallPrivate(w, "ObexLinkDLL1_rollevent", frame, frame.Length)
+            Assert.Equal(whole, TraceTop(w))
             Disconnect(w)
             w.Close()
         End Using

@@ -104,6 +104,21 @@ Public Class RecorderTests
     End Sub
 
     <Fact>
+    Public Sub AFixedIntervalShorterThanTheDrawingPlaysToTheEnd()
+        FreshSettings()
+        Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
+            w.KeyRec.PerformClick()
+            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 4, 10000), "no frame was recorded")
+            w.KeyStop.PerformClick()
+            w.FrameInterval.Text = "1"
+            w.KeyPlay.PerformClick()
+            Assert.True(WaitFor(Function() Not Field(Of Boolean)(w, "PlayingInProgress"), 10000), "the playback did not end")
+            Disconnect(w)
+            w.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LiveFramesAfterAPlaybackGetTheLiveScalesBack()
         FreshSettings()
         Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
