@@ -7,7 +7,7 @@ Public Class AcquisitionTests
         Return CInt(samples.Max()) - samples.Min()
     End Function
 
-    ''' <summary>The top row drawn in a column between grid lines, below the grid's colour.</summary>
+    ''' <summary>The top row of a column between grid lines in neither the background's nor the grid's colour.</summary>
     Private Shared Function TraceTop(ByVal w As mainwin) As Integer
         Dim bmp As Drawing.Bitmap = Field(Of Drawing.Bitmap)(w, "BitmapBuffer")
         Dim x As Integer = Field(Of Integer)(w, "PointsPerDivX") * 9 \ 4
