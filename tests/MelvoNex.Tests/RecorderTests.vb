@@ -41,6 +41,13 @@ Public Class RecorderTests
         Return w
     End Function
 
+    ''' <summary>Rec until count frames are in memory, then Stop.</summary>
+    Private Shared Sub RecordFrames(ByVal w As mainwin, ByVal count As Integer)
+        w.KeyRec.PerformClick()
+        Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= count, 10000), "no frame was recorded")
+        w.KeyStop.PerformClick()
+    End Sub
+
     Private Shared Function Pixels(ByVal w As mainwin) As Integer()
         Dim bmp As Drawing.Bitmap = CType(w.Display.Image, Drawing.Bitmap)
         Return Enumerable.Range(0, bmp.Width * bmp.Height).Select(Function(i) bmp.GetPixel(i Mod bmp.Width, i \ bmp.Width).ToArgb()).ToArray()
@@ -52,9 +59,7 @@ Public Class RecorderTests
         Dim file As String = Path.Combine(Path.GetTempPath(), "melvonex-rec-" & Guid.NewGuid().ToString("N") & ".osc")
         Using device As New DeviceLink(), w As mainwin = Connected(New mainwin)
             ' Rec takes the acquisitions the device sends through HeaderEvent.
-            w.KeyRec.PerformClick()
-            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 3, 10000), "no frame was recorded")
-            w.KeyStop.PerformClick()
+            RecordFrames(w, 3)
             Dim recorded As Byte()() = Field(Of Byte()())(w, "PacketArray").ToArray()
             Assert.Equal(30, Field(Of Byte()())(w, "AttribArray")(0).Length)
             w.KeyRev.PerformClick()
@@ -80,9 +85,7 @@ Public Class RecorderTests
     Public Sub StepAndPlayStopTheAcquisitionClosingThePanelAndTheMultiKeyTurnItBack()
         FreshSettings()
         Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
-            w.KeyRec.PerformClick()
-            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 2, 10000), "no frame was recorded")
-            w.KeyStop.PerformClick()
+            RecordFrames(w, 2)
             Dim acquiring As Func(Of Boolean) = Function() w.ObexLinkDLL1.AutoCommandEnable And Not w.KeyStart.Visible
             w.KeyRev.PerformClick()
             Assert.False(acquiring())
@@ -107,9 +110,7 @@ Public Class RecorderTests
     Public Sub AFixedIntervalShorterThanTheDrawingPlaysToTheEnd()
         FreshSettings()
         Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
-            w.KeyRec.PerformClick()
-            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 4, 10000), "no frame was recorded")
-            w.KeyStop.PerformClick()
+            RecordFrames(w, 4)
             w.FrameInterval.Text = "1"
             w.KeyPlay.PerformClick()
             Assert.True(WaitFor(Function() Not Field(Of Boolean)(w, "PlayingInProgress"), 10000), "the playback did not end")
@@ -122,9 +123,7 @@ Public Class RecorderTests
     Public Sub LiveFramesAfterAPlaybackGetTheLiveScalesBack()
         FreshSettings()
         Using device As New DeviceLink(), w As mainwin = Connected(New mainwin), answers As New DialogAnswerer(DialogResult.No)
-            w.KeyRec.PerformClick()
-            Assert.True(WaitFor(Function() Field(Of Integer)(w, "FrameQTY") >= 2, 10000), "no frame was recorded")
-            w.KeyStop.PerformClick()
+            RecordFrames(w, 2)
             w.scrollCH1.Value -= 3
             Assert.True(WaitFor(Function() w.Ch1VdivTransparant.Text <> "10V/"), "volts/div did not change")
             Dim live As String = w.Ch1VdivTransparant.Text
