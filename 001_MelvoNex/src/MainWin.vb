@@ -286,7 +286,6 @@ Partial Public Class mainwin
     Private FrameNumber As Integer
     Private FrameFileQTY As Integer
     Private PlayingInProgress As Boolean
-    ''' <summary>
     Private LastFileName As String
     Private RecordingTime As Integer
     ''' <summary>
@@ -313,10 +312,10 @@ Partial Public Class mainwin
     Private CurrentFolder As String
     Private DeviceName As String
     Private HorizontalPosition As Integer
-    Private VerticalPosition As Integer
-    Private PreSampleCount As Integer
+    Private LastTimeDivIndex As Integer
+    Private LastQSh As Integer
     Private PostSampleCount As Integer
-    Private CalibrationStep As Integer
+    Private LastTCh As Integer
     Private SampleHistogram() As Integer
     Private LineThickness As Short
     Private PeakThreshold As Short
@@ -329,9 +328,9 @@ Partial Public Class mainwin
     Private LastChecksum As Byte
     Private ProtocolVersion As Byte
     Private SelectedFileName As String
-    Private IsConnected As Boolean
+    Private LastFilterHOn As Boolean
     Private RetryCount As Integer
-    Private IsPaused As Boolean
+    Private O1BitSet As Boolean
     Private TimeoutMs As Integer
     Private BaudRate As Integer
     Private GainCode As Short

@@ -440,42 +440,42 @@ L0:
 
 		' An AC bit that is clear means DC, and a set GND bit overrides the coupling label
 		' afterwards.
-		IsPaused = (DevPrReg.Register_O1 And ByteMask1(1)) = 0
-		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "CloseInput", Functions.BoolAsCheckState2str(Not IsPaused))
-		If IsPaused Then
+		O1BitSet = (DevPrReg.Register_O1 And ByteMask1(1)) = 0
+		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "CloseInput", Functions.BoolAsCheckState2str(Not O1BitSet))
+		If O1BitSet Then
 			Input1.Text = "=DC"
 		Else
 			Input1.Text = "~AC"
 		End If
 
-		IsPaused = ((DevPrReg.Register_O1 And ByteMask1(0)) > 0)
-		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "GroundInput", Functions.BoolAsCheckState2str(IsPaused))
-		If IsPaused Then Input1.Text = "GND"
+		O1BitSet = ((DevPrReg.Register_O1 And ByteMask1(0)) > 0)
+		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "GroundInput", Functions.BoolAsCheckState2str(O1BitSet))
+		If O1BitSet Then Input1.Text = "GND"
 
-		IsPaused = (DevPrReg.Register_O1 And ByteMask1(2)) > 0
-		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "FilterInputH", Functions.BoolAsCheckState2str(IsPaused))
+		O1BitSet = (DevPrReg.Register_O1 And ByteMask1(2)) > 0
+		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "FilterInputH", Functions.BoolAsCheckState2str(O1BitSet))
 
-		' IsConnected keeps the previous high-filter state here. A change of that state forces a
+		' LastFilterHOn keeps the previous high-filter state here. A change of that state forces a
 		' calibration when auto commands are enabled.
-		If IsConnected <> IsPaused And ObexLinkDLL1.AutoCommandEnable Then Call ForceRunCalibration()
-		IsConnected = IsPaused
+		If LastFilterHOn <> O1BitSet And ObexLinkDLL1.AutoCommandEnable Then Call ForceRunCalibration()
+		LastFilterHOn = O1BitSet
 
-		IsPaused = (DevPrReg.Register_O1 And ByteMask1(3)) > 0
+		O1BitSet = (DevPrReg.Register_O1 And ByteMask1(3)) > 0
 
-		If IsConnected Then
-			If IsPaused Then
+		If LastFilterHOn Then
+			If O1BitSet Then
 				Filters1.Text = "F+"
 			Else
 				Filters1.Text = "FH"
 			End If
 		Else
-			If IsPaused Then
+			If O1BitSet Then
 				Filters1.Text = "FL"
 			Else
 				Filters1.Text = "F-"
 			End If
 		End If
-		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "FilterInputL", Functions.BoolAsCheckState2str(IsPaused))
+		Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "FilterInputL", Functions.BoolAsCheckState2str(O1BitSet))
 
 		Ch1modeChanged = False
 	End Sub

@@ -1,7 +1,7 @@
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
 
-    Private Sub InitializeComponentPart3()
+    Private Sub InitializeDeviceTabs()
         Me.VersionPage.Controls.Add(Me.DevProperty_VSW)
         Me.VersionPage.Controls.Add(Me.DevProperty_TMl)
         Me.VersionPage.Controls.Add(Me.DevClockMCUmax)

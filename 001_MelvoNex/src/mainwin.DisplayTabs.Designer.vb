@@ -4,7 +4,7 @@ Partial Class mainwin
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
-    Private Sub InitializeComponentPart2()
+    Private Sub InitializeDisplayTabs()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(mainwin))
         '
         'PictureBoxRFL

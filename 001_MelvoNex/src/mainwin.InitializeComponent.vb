@@ -695,9 +695,9 @@ Partial Public Class mainwin
         Me.HScrollCenter.Location = New System.Drawing.Point(15, 161)
         Me.HScrollCenter.Maximum = 196
         Me.HScrollCenter.Size = New System.Drawing.Size(210, 13)
-        Me.InitializeComponentPart2()
-        Me.InitializeComponentPart3()
-        Me.InitializeComponentPart4()
+        Me.InitializeDisplayTabs()
+        Me.InitializeDeviceTabs()
+        Me.InitializeTriggerCalibrationDelayTabs()
 
     End Sub
 

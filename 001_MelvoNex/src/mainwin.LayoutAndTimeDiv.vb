@@ -451,22 +451,22 @@ Partial Public Class mainwin
 
     Private Sub HorExpandOff()
 
-        ' VerticalPosition holds the previous scroll value. When moving from below 8 back to 8 or
+        ' LastTimeDivIndex holds the previous scroll value. When moving from below 8 back to 8 or
         ' more, the zoom is stepped down according to the distance moved.
-        If ScrollTimeDiv.Value >= 8 And VerticalPosition < 8 And EnableRIS.CheckState = CheckState.Unchecked Then
+        If ScrollTimeDiv.Value >= 8 And LastTimeDivIndex < 8 And EnableRIS.CheckState = CheckState.Unchecked Then
 
             Select Case HorZoomButton.Text
                 Case "2x"
                     HorUnZoom()
                 Case "4x"
-                    If ScrollTimeDiv.Value - VerticalPosition > 1 Then
+                    If ScrollTimeDiv.Value - LastTimeDivIndex > 1 Then
                         HorUnZoom()
                     Else
                         HorZoomButton.Text = "2x"
                         HzoomSetup(2)
                     End If
                 Case "5x"
-                    Select Case (ScrollTimeDiv.Value - VerticalPosition)
+                    Select Case (ScrollTimeDiv.Value - LastTimeDivIndex)
                         Case 1
                             HorZoomButton.Text = "4x"
                             HzoomSetup(4)
@@ -477,7 +477,7 @@ Partial Public Class mainwin
                             HorUnZoom()
                     End Select
                 Case "8x", "10x"
-                    Select Case (ScrollTimeDiv.Value - VerticalPosition)
+                    Select Case (ScrollTimeDiv.Value - LastTimeDivIndex)
                         Case 1
                             HorZoomButton.Text = "5x"
                             HzoomSetup(5)
@@ -494,7 +494,7 @@ Partial Public Class mainwin
             End Select
         End If
         ' This is recorded on every call so the next change is measured from here.
-        VerticalPosition = ScrollTimeDiv.Value
+        LastTimeDivIndex = ScrollTimeDiv.Value
     End Sub
     Private Sub FirstTimeSetupMCTSRS()
         If RegisterMCTSRSneedUpdated Then

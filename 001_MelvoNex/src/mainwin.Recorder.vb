@@ -290,16 +290,16 @@ toshow:
     End Sub
     Public Sub RecordFrame(ByRef Packet() As Byte, ByVal PackAttrib() As Byte)
         Static LastTickCount As Integer
-        Static ErrorCount As Integer
-        Static LastAttribPacket() As Byte
+        Static ArrivedFrameCount As Integer
+        Static LastWrittenAttrib() As Byte
         Dim fr As Integer
         Dim bf(-1) As Byte
 
         If Val(FrameSkip.Text) > 1 Then
-            ErrorCount += 1
-            ' ErrorCount counts incoming frames, not errors. With FrameSkip = 3, only every third
-            ' call gets past this check and is recorded.
-            If ErrorCount Mod Val(FrameSkip.Text) Then 'пропускаем каждый второй, третий или четвертый кадр
+            ArrivedFrameCount += 1
+            ' With FrameSkip = 3, only every third arrived frame gets past this check and is
+            ' recorded.
+            If ArrivedFrameCount Mod Val(FrameSkip.Text) Then 'пропускаем каждый второй, третий или четвертый кадр
                 Exit Sub
             End If
         End If
@@ -327,19 +327,19 @@ toshow:
                 AddTwoBytesUIntToArray(bf, 0) 'первый кадр пишется всегда полный и с аттрибутами (с нулевой задержкой)
                 AddByteToArray(bf, UBound(PackAttrib) + 1)
                 AppendArray(bf, PackAttrib)
-                LastAttribPacket = PackAttrib
+                LastWrittenAttrib = PackAttrib
             Else
                 ' This compares references, not contents. Only a frame that reuses the same
                 ' attribute array instance is written without attributes. When loaded, such a
                 ' frame shares the attribute array of the previous frame.
-                If PackAttrib Is LastAttribPacket Then
+                If PackAttrib Is LastWrittenAttrib Then
                     AddTwoBytesUIntToArray(bf, fr)
                     AddByteToArray(bf, 0)
                 Else 'добавка с новыми аттрибутами
                     AddTwoBytesUIntToArray(bf, fr)
                     AddByteToArray(bf, UBound(PackAttrib) + 1)
                     AppendArray(bf, PackAttrib)
-                    LastAttribPacket = PackAttrib
+                    LastWrittenAttrib = PackAttrib
                 End If
             End If
             AddTwoBytesUIntToArray(bf, UBound(Packet) + 1)

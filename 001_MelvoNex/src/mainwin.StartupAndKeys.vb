@@ -143,30 +143,30 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub mainwin_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        Static SelectedFileName As String
-        Static RetryCount As Integer
+        Static KeyPrefix As String
+        Static PrefixStartTick As Integer
         Dim KeyCode As Keys = eventArgs.KeyCode
         Dim KeyNotHandled As Boolean
-        Const AvrgThresholdTime As Integer = 4000
+        Const PrefixWindowMs As Integer = 4000
 
 
-        ' M, F or B starts a prefix window of AvrgThresholdTime ms, which is 4 s. RetryCount holds
+        ' M, F or B starts a prefix window of PrefixWindowMs, which is 4 s. PrefixStartTick holds
         ' the tick count when that window started. Within the window the next key is read under
-        ' the chosen prefix. Any key the prefix does not handle sets RetryCount to 0, which closes
-        ' the window.
+        ' the chosen prefix. Any key the prefix does not handle sets PrefixStartTick to 0, which
+        ' closes the window.
         If Not (eventArgs.Control Or eventArgs.Alt Or eventArgs.Shift) Then
-            If Environment.TickCount - RetryCount > AvrgThresholdTime Then
+            If Environment.TickCount - PrefixStartTick > PrefixWindowMs Then
                 Select Case KeyCode
 
                     Case Keys.M
-                        RetryCount = Environment.TickCount
-                        SelectedFileName = "Meter"
+                        PrefixStartTick = Environment.TickCount
+                        KeyPrefix = "Meter"
                     Case Keys.F
-                        RetryCount = Environment.TickCount
-                        SelectedFileName = "Filter"
+                        PrefixStartTick = Environment.TickCount
+                        KeyPrefix = "Filter"
                     Case Keys.B
-                        RetryCount = Environment.TickCount
-                        SelectedFileName = "Picture"
+                        PrefixStartTick = Environment.TickCount
+                        KeyPrefix = "Picture"
 
                     Case Keys.Escape
                         Me.Close()
@@ -254,18 +254,18 @@ Partial Public Class mainwin
                 End Select
 
             Else
-                Select Case SelectedFileName
+                Select Case KeyPrefix
 
                     Case "Meter"
                         KeyNotHandled = True
-                        RetryCount = 0 ' set to almost idle time with key
+                        PrefixStartTick = 0 ' set to almost idle time with key
                     Case "Picture"
                         KeyNotHandled = True
-                        RetryCount = 0
+                        PrefixStartTick = 0
                     Case "Filter"
                         Select Case KeyCode
 
-                            ' RetryCount is not reset after L or H, so more filter keys are
+                            ' PrefixStartTick is not reset after L or H, so more filter keys are
                             ' accepted until the 4 s window runs out.
                             Case Keys.L
                                 ToggleFilter1("L")
@@ -275,11 +275,11 @@ Partial Public Class mainwin
 
                             Case Else
                                 KeyNotHandled = True
-                                RetryCount = 0
+                                PrefixStartTick = 0
                         End Select
                     Case Else
                         KeyNotHandled = True
-                        RetryCount = 0
+                        PrefixStartTick = 0
                 End Select
             End If
 
@@ -299,7 +299,7 @@ Partial Public Class mainwin
 
                 Case Else
                     KeyNotHandled = True
-                    RetryCount = 0
+                    PrefixStartTick = 0
             End Select
 
         ElseIf eventArgs.Alt Then
@@ -307,7 +307,7 @@ Partial Public Class mainwin
                 Me.Close()
             Else
                 KeyNotHandled = True
-                RetryCount = 0
+                PrefixStartTick = 0
             End If
         End If
 

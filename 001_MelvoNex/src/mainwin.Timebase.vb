@@ -546,7 +546,7 @@ try_again:
         'контроль переполнения кадра
         If DevPrReg.Register_QS > DevPrReg.Property_QSh Then PutGetRegisterMCTSRS(CalcUserNeedSecPerDiv())
 
-        PreSampleCount = DevPrReg.Property_QSh
+        LastQSh = DevPrReg.Property_QSh
     End Sub
 
     Private Sub UpdateWithNew_TCh()
@@ -563,10 +563,10 @@ try_again:
         UpdateHorCenterScrollView()
 
         ' With KeepPropPresmp on, the old position is rescaled to the new TCh, so 100 of an old
-        ' 400 becomes 50 of 200. CalibrationStep still holds the previous TCh here. The flag guard
+        ' 400 becomes 50 of 200. LastTCh still holds the previous TCh here. The flag guard
         ' is already cleared, so the change handler sends this TC whenever ClickPossible is set.
-        If Str2checkState(registryuni.GetSetting(registryuni.RegistryFolder, "Sampling", "KeepPropPresmp", "1")) = CheckState.Checked And CalibrationStep > 0 Then HScrollCenter.Value = TempTC * DevPrReg.Property_TCh / CalibrationStep
-        CalibrationStep = DevPrReg.Property_TCh
+        If Str2checkState(registryuni.GetSetting(registryuni.RegistryFolder, "Sampling", "KeepPropPresmp", "1")) = CheckState.Checked And LastTCh > 0 Then HScrollCenter.Value = TempTC * DevPrReg.Property_TCh / LastTCh
+        LastTCh = DevPrReg.Property_TCh
     End Sub
 
     Private Sub SetupNewQSh()

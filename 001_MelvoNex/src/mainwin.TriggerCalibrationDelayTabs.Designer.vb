@@ -1,7 +1,7 @@
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
     ' Windows Forms Designer generated code
-    Private Sub InitializeComponentPart4()
+    Private Sub InitializeTriggerCalibrationDelayTabs()
 
 
         Me.TimeDivExpCur.Items.Add("ms/div")

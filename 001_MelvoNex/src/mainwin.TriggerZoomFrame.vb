@@ -164,13 +164,13 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub xHzoom_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HorZoomButton.Click
-        Static CurrentFolder As String = "2x"
-        Static RowIndex As Integer
+        Static LastHorZoomText As String = "2x"
+        Static LastHorClickTick As Integer
 
         ' Clicks more than 3 s apart toggle between 1x and the last zoom above 1x. Quicker clicks
         ' step 1, 2, 4, 8 and back to 1.
-        If (Environment.TickCount - RowIndex) > 3000 Then
-            If Val(HorZoomButton.Text) = 1 Then HorZoomButton.Text = CurrentFolder Else HorZoomButton.Text = "1x"
+        If (Environment.TickCount - LastHorClickTick) > 3000 Then
+            If Val(HorZoomButton.Text) = 1 Then HorZoomButton.Text = LastHorZoomText Else HorZoomButton.Text = "1x"
         Else
             Select Case Val(HorZoomButton.Text)
                 Case 1
@@ -183,8 +183,8 @@ Partial Public Class mainwin
                     HorZoomButton.Text = "1x"
             End Select
         End If
-        If Val(HorZoomButton.Text) > 1 Then CurrentFolder = HorZoomButton.Text
-        RowIndex = Environment.TickCount
+        If Val(HorZoomButton.Text) > 1 Then LastHorZoomText = HorZoomButton.Text
+        LastHorClickTick = Environment.TickCount
         Call HzoomSetup(CInt(Val(HorZoomButton.Text)))
         registryuni.SaveSetting(registryuni.RegistryFolder, "Hor", "HorZoom", Str(Val(HorZoomButton.Text)))
     End Sub
@@ -245,11 +245,11 @@ Partial Public Class mainwin
 
 
     Private Sub xVzoom1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles VertZoomButton.Click
-        Static DeviceName As String = "2x"
-        Static BufferOffset As Integer
+        Static LastVertZoomText As String = "2x"
+        Static LastVertClickTick As Integer
         ' Same timing as horizontal zoom, stepping 1, 2, 5, 10.
-        If (Environment.TickCount - BufferOffset) > 3000 Then
-            If Val(VertZoomButton.Text) = 1 Then VertZoomButton.Text = DeviceName Else VertZoomButton.Text = "1x"
+        If (Environment.TickCount - LastVertClickTick) > 3000 Then
+            If Val(VertZoomButton.Text) = 1 Then VertZoomButton.Text = LastVertZoomText Else VertZoomButton.Text = "1x"
         Else
             Select Case Val(VertZoomButton.Text)
                 Case 1
@@ -262,8 +262,8 @@ Partial Public Class mainwin
                     VertZoomButton.Text = "1x"
             End Select
         End If
-        If Val(VertZoomButton.Text) > 1 Then DeviceName = VertZoomButton.Text
-        BufferOffset = Environment.TickCount
+        If Val(VertZoomButton.Text) > 1 Then LastVertZoomText = VertZoomButton.Text
+        LastVertClickTick = Environment.TickCount
         Call Vzoom1setup(CInt(Val(VertZoomButton.Text)))
         Call VzoomChanged()
         registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "VertZoom", Str(Val(VertZoomButton.Text)))
@@ -306,8 +306,8 @@ Partial Public Class mainwin
 
 
     Public Sub DisplaySampleData(ByRef sampledata As Byte())
-        Static FrameBufferSize As Integer
-        Static WritePosition As Integer
+        Static LastFrameTick As Integer
+        Static AvgFramePeriodMs As Integer
         Dim RegSMP As Integer
         Dim adctimes(4) As Integer
         Dim ChValBytes(4) As Byte
@@ -320,16 +320,16 @@ Partial Public Class mainwin
         ' the speed of program is calculated
         Dim pt As Integer
         pt = Environment.TickCount And &HFFFFFF
-        ' FrameBufferSize keeps the previous tick and WritePosition the averaged frame period in
+        ' LastFrameTick keeps the previous tick and AvgFramePeriodMs the averaged frame period in
         ' ms. The weight 300\tdel makes short gaps average over more frames. Example: a 47 ms gap
         ' gives tdel 50 and weight 6, so the new average is (old*6+50)\7. At a steady 50 ms the
         ' label shows 1000\50 = 20.
-        Dim tdel As Integer = 3 + pt - FrameBufferSize
-        FrameBufferSize = pt
+        Dim tdel As Integer = 3 + pt - LastFrameTick
+        LastFrameTick = pt
         ' A gap of more than 300 ms gives weight 0, so the average jumps straight to the new gap.
         pt = 300 \ tdel
-        WritePosition = (WritePosition * pt + tdel) \ (pt + 1)
-        If WritePosition > 0 Then FPSlabel.Text = CStr(1000 \ WritePosition)
+        AvgFramePeriodMs = (AvgFramePeriodMs * pt + tdel) \ (pt + 1)
+        If AvgFramePeriodMs > 0 Then FPSlabel.Text = CStr(1000 \ AvgFramePeriodMs)
 
         RegSMP = CInt(ArrayToNumber(sampledata, 0, 2, False))
         ' The top two bits of the header word hold the channel count minus one, so 0..3 gives 1..4
@@ -447,14 +447,14 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub ChTransparantUpdate(ByRef chnl As Byte, Optional ByRef TransparantIndex As Short = Nothing)
-        Static InterpolatedSamples(4) As Short
+        Static LastTransparantIndex(4) As Short
         Dim ChMode As String
         If TransparantIndex = Nothing Then
             ' Nothing for a Short is 0, so index 0 reuses the last index stored for that channel.
             ' That covers an omitted argument and a mode ChTransparantSelect does not match.
-            TransparantIndex = InterpolatedSamples(chnl)
+            TransparantIndex = LastTransparantIndex(chnl)
         Else
-            InterpolatedSamples(chnl) = TransparantIndex
+            LastTransparantIndex(chnl) = TransparantIndex
         End If
         Select Case TransparantIndex
             Case Is = 1
