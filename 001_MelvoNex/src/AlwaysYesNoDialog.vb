@@ -31,9 +31,8 @@ Public Class AlwaysYesNoDialog
     End Sub
     Private Sub AlwaysButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AlwaysButton.Click
         AnyBox.UserAnswer = MsgBoxResult.Yes
-        ' Len of Nothing is 0, so with no tag nothing is saved. 6 is the value of
-        ' MsgBoxResult.Yes, stored under zTag in HideQuestWin.
-        If Len(zTag) > 0 Then registryuni.SaveSetting(registryuni.RegistryFolder, "HideQuestWin", zTag, 6)
+        ' Len of Nothing is 0, so with no tag nothing is saved.
+        If Len(zTag) > 0 Then registryuni.SaveSetting(registryuni.RegistryFolder, "HideQuestWin", zTag, MsgBoxResult.Yes)
 
         Dispose()
     End Sub

@@ -102,7 +102,7 @@ Friend Module DevPrReg
 
 
     Public Const Register_Gx_varbrg As Byte = 4 'legenda na vnutrenney storone
-    Public Const Register_Gx_invbrg As Byte = 5 'kdiugcjr ytn;fybot
+    Public Const Register_Gx_invbrg As Byte = 5
 
     Public Const Register_Gx_enable As Byte = 7
 
@@ -122,7 +122,7 @@ Friend Module DevPrReg
     ''' <summary>
     ''' VB bounds are upper indices, so each array holds 40 x 16 elements, indices 0..39 and 0..15.
     ''' </summary>
-    Public Cashe_TCh(39, 15) As Integer, Cashe_QSh(39, 15) As Integer
+    Public Cache_TCh(39, 15) As Integer, Cache_QSh(39, 15) As Integer
     ''' <summary>
     ''' Each array has 33 elements, indices 0..32. Each value array is paired with the Boolean array
     ''' of the same bound that holds its hit flag.

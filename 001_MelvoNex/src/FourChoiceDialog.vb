@@ -29,16 +29,16 @@ Public Class FourChoiceDialog
         Dispose()
     End Sub
     Private Sub KnopkaNoth_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles KnopkaNoth.Click
-        ' 7 is the value of MsgBoxResult.No, saved only when zTag is non-empty, since Len of
-        ' Nothing is 0. UserAnswer is left for the Closed handler to turn into No.
-        If Len(zTag) > 0 Then registryuni.SaveSetting(registryuni.RegistryFolder, "HideQuestWin", zTag, 7)
+        ' No is saved only when zTag is non-empty, since Len of Nothing is 0. UserAnswer is left
+        ' for the Closed handler to turn into No.
+        If Len(zTag) > 0 Then registryuni.SaveSetting(registryuni.RegistryFolder, "HideQuestWin", zTag, MsgBoxResult.No)
 
         Dispose()
     End Sub
     Private Sub AlwaysButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles AlwaysButton.Click
         AnyBox.UserAnswer = MsgBoxResult.Yes
-        ' 6 is the value of MsgBoxResult.Yes. Saving is skipped when zTag is Nothing or empty.
-        If Len(zTag) > 0 Then registryuni.SaveSetting(registryuni.RegistryFolder, "HideQuestWin", zTag, 6)
+        ' Saving is skipped when zTag is Nothing or empty.
+        If Len(zTag) > 0 Then registryuni.SaveSetting(registryuni.RegistryFolder, "HideQuestWin", zTag, MsgBoxResult.Yes)
 
         Dispose()
     End Sub

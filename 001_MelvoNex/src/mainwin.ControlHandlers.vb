@@ -144,7 +144,7 @@ Partial Public Class mainwin
     Private Sub Offs1cur_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Offs1cur.KeyDown
         ' Only the Enter key (code 13) sends the typed offset, and only once the device has told its
         ' reach P1l..P1h, to which the text is held. Non-numeric text reads as 0.
-        If e.KeyCode <> 13 Then Exit Sub
+        If e.KeyCode <> Keys.Enter Then Exit Sub
         If DevPrReg.Property_P1h <= DevPrReg.Property_P1l Then Exit Sub
         If Val(Offs1cur.Text) > DevPrReg.Property_P1h Then Offs1cur.Text = CStr(DevPrReg.Property_P1h)
         If Val(Offs1cur.Text) < DevPrReg.Property_P1l Then Offs1cur.Text = CStr(DevPrReg.Property_P1l)
@@ -157,7 +157,7 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub Vdiv1cur_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Vdiv1cur.KeyDown
-        If e.KeyCode <> 13 Then Exit Sub
+        If e.KeyCode <> Keys.Enter Then Exit Sub
         ' V1 counts mV per division, held to the knob's 1 mV .. 10 V.
         Vdiv1cur.Text = CStr(CInt(Math.Max(1, Math.Min(10000, Val(Vdiv1cur.Text)))))
         ' UpdateWithNew_V1 saves the knob that matches, online when the device answers.
@@ -169,7 +169,7 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub TrigLev1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TrigLev1.KeyDown
-        If e.KeyCode <> 13 Then Exit Sub
+        If e.KeyCode <> Keys.Enter Then Exit Sub
         ' The level is one byte, as PutGetRegisterS1 converts it.
         TrigLev1.Text = CStr(CInt(Math.Max(0, Math.Min(255, Val(TrigLev1.Text)))))
         PutGetRegisterS1()

@@ -3,10 +3,10 @@ Imports OscilinkCE
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
     Private Sub MakeScreen()
-        Dim i, HScrollBar1Y, xPosDescrar2, dts, boarderW As Integer
+        Dim i, HScrollBar1Y, SpareWidthX, borderW As Integer
         Dim WorkPointY As Point
         Dim IsLandscapeMode, ManySepPanels As Boolean
-        Dim ControlVdivHeightLargeSize As Boolean = False
+        Dim UseCompactPanels As Boolean = False
         Dim ButtSpWidth, LeftHorPos As Integer
 
         IsLandscapeMode = False
@@ -35,7 +35,6 @@ Partial Public Class mainwin
             ClientSizeHeight = Me.ClientSize.Height
             ScreenDPI = DpiHelper.SystemDPI
         End If
-        dts = (ScreenDPI - 96) \ LevelPerDivY
 
         ' Height 240 or less always uses zoom 0 and 480 or more uses zoom 1. In between, the
         ' user's choice applies only when the width is at least 400.
@@ -61,41 +60,41 @@ Partial Public Class mainwin
         End Select
         If ZoomType = 0 Then
             ' Small controls are used below 320x320 at zoom 0 or below 480x400 at zoom 1.
-            ControlVdivHeightLargeSize = (ScreenHeight < 320) And ScreenWidth < 320
+            UseCompactPanels = (ScreenHeight < 320) And ScreenWidth < 320
         Else
-            ControlVdivHeightLargeSize = (ScreenHeight < 400) And ScreenWidth < 480
+            UseCompactPanels = (ScreenHeight < 400) And ScreenWidth < 480
         End If
         ' When fewer than 3 divisions fit, the pass is repeated with the small-control layout
         ' (PanelKey shown, PanelHor and PanelCH1 hidden). The landscape branch then no longer
         ' subtracts PanelHor.Width, so more width is left for divisions.
         Do
-            PanelKey.Visible = ControlVdivHeightLargeSize
+            PanelKey.Visible = UseCompactPanels
             '------------------- put right panelkey to place---------------------
             PanelKey.Left = ScreenWidth - PanelKey.Width
             PanelKey.Top = ClientSizeHeight - PanelKey.Height
-            PanelHor.Visible = Not ControlVdivHeightLargeSize
-            PanelCH1.Visible = Not ControlVdivHeightLargeSize
+            PanelHor.Visible = Not UseCompactPanels
+            PanelCH1.Visible = Not UseCompactPanels
             ' At zoom 0 this gives a border of 13, a spin extra of 2 and a display start of 30. At
             ' zoom 1 it gives 19, 3 and 43.
-            boarderW = 13 + ZoomType * 6  ' calculate boarder width of divitions
+            borderW = 13 + ZoomType * 6  ' calculate border width of divisions
             ButtSpWidth = 2 + ZoomType 'the extra width of spin buttons for changing horisontal and vertical
-            DispShiftX = boarderW + 17 + ZoomType * 7   '17,24  start point ech divition at Piccto view
+            DispShiftX = borderW + 17 + ZoomType * 7   '17,24  start point ech divition at Piccto view
             ' Landscape layout applies when 128 or 256 grid rows plus PanelHor and a 40-pixel
             ' margin do not fit vertically.
             IsLandscapeMode = (ZoomType + 1) * 128 + PanelHor.Height + 40 > ClientSizeHeight
-            ManySepPanels = (ZoomType + 1) * 128 + 2 * boarderW > ClientSizeHeight 'Vertical Controls begin touch at the bottom center
-            If IsLandscapeMode And Not ControlVdivHeightLargeSize Then
+            ManySepPanels = (ZoomType + 1) * 128 + 2 * borderW > ClientSizeHeight 'Vertical Controls begin touch at the bottom center
+            If IsLandscapeMode And Not UseCompactPanels Then
                 ' Each division is 16 pixels at zoom 0 and 32 at zoom 1. For example, width 640 at
                 ' zoom 1 gives (640-43-19-1)\32 = 18 divisions with 1 pixel left over.
-                DivPerWinX = (ScreenWidth - DispShiftX - PanelHor.Width - boarderW - 1) \ (ZoomType * 16 + 16) '7,12  number division per x Picto view
-                xPosDescrar2 = (ScreenWidth - DispShiftX - PanelHor.Width - boarderW - 1 - DivPerWinX * (ZoomType * 16 + 16)) \ 2  'dividing additional pixels between buttons
+                DivPerWinX = (ScreenWidth - DispShiftX - PanelHor.Width - borderW - 1) \ (ZoomType * 16 + 16) '7,12  number division per x Picto view
+                SpareWidthX = (ScreenWidth - DispShiftX - PanelHor.Width - borderW - 1 - DivPerWinX * (ZoomType * 16 + 16)) \ 2  'dividing additional pixels between buttons
             Else
-                DivPerWinX = (ScreenWidth - DispShiftX - boarderW - 1) \ (ZoomType * 16 + 16) '7,12  number division per x Picto view
-                xPosDescrar2 = (ScreenWidth - DispShiftX - boarderW - 1 - DivPerWinX * (ZoomType * 16 + 16))  'dividing additional pixels between buttons
+                DivPerWinX = (ScreenWidth - DispShiftX - borderW - 1) \ (ZoomType * 16 + 16) '7,12  number division per x Picto view
+                SpareWidthX = (ScreenWidth - DispShiftX - borderW - 1 - DivPerWinX * (ZoomType * 16 + 16))  'dividing additional pixels between buttons
             End If
             DivPerWinX = Math.Min(CShort(VB.Val(Hdiv.SelectedItem)), DivPerWinX) 'set number division zoom
             If DivPerWinX >= 3 Then Exit Do
-            ControlVdivHeightLargeSize = True
+            UseCompactPanels = True
         Loop
         WorkPointY = New Point(0, ClientSizeHeight - CHtab.Height)
         ' X uses the same pixels per division as Y, so grid cells are square. DispWidth below
@@ -103,14 +102,14 @@ Partial Public Class mainwin
         PointsPerDivY = ((ZoomType + 1) * LevelPerDivY) \ 2
         PointsPerDivX = PointsPerDivY
         '-------------VerticalWidth------Size all Controls In Up part
-        VertZoomButton.Height = boarderW
-        HorZoomButton.Height = boarderW
-        HScrollView.Height = boarderW
-        HScrollCenter.Height = boarderW
-        KeyNulOffset1.Height = boarderW
-        KeyNulOffset1.Width = boarderW
-        VScroll1.Width = boarderW
-        ScrollVzoom1.Width = boarderW
+        VertZoomButton.Height = borderW
+        HorZoomButton.Height = borderW
+        HScrollView.Height = borderW
+        HScrollCenter.Height = borderW
+        KeyNulOffset1.Height = borderW
+        KeyNulOffset1.Width = borderW
+        VScroll1.Width = borderW
+        ScrollVzoom1.Width = borderW
         If ZoomType = 0 Then  ' 'calculate window shift y for small Display
             ' Small displays use a fixed top offset. Large displays with many separate panels use
             ' a smaller one because the controls move to the side.
@@ -119,7 +118,7 @@ Partial Public Class mainwin
             If ManySepPanels Then ' calculate window shift y for Large landscape screen
                 DispShiftY = 15
             Else
-                DispShiftY = boarderW + 20
+                DispShiftY = borderW + 20
             End If
         End If
         ' At zoom 0 the display has half the height.
@@ -140,20 +139,20 @@ Partial Public Class mainwin
 
         ' The vertical scroll bar gets at most ButtSpWidth extra pixels, and never more than the
         ' leftover width.
-        LeftHorPos = DispShiftX + DispWidth + 1 + Math.Min(ButtSpWidth, xPosDescrar2)
+        LeftHorPos = DispShiftX + DispWidth + 1 + Math.Min(ButtSpWidth, SpareWidthX)
 
         LineTrig1.Left = DispShiftX
         LineTrig1.Width = DispWidth + 1
-        ScrollVzoom1.Top = boarderW
+        ScrollVzoom1.Top = borderW
         If ManySepPanels Then
             ScrollVzoom1.Height = HScrollBar1Y - ScrollVzoom1.Top
         Else
-            ScrollVzoom1.Height = HScrollBar1Y + boarderW - ScrollVzoom1.Top
+            ScrollVzoom1.Height = HScrollBar1Y + borderW - ScrollVzoom1.Top
         End If
 
-        VertTop1.Left = boarderW
-        VertCenter1.Left = boarderW
-        VertDown1.Left = boarderW
+        VertTop1.Left = borderW
+        VertCenter1.Left = borderW
+        VertDown1.Left = borderW
         VertTop1.Width = DispShiftX - VertTop1.Left
         VertCenter1.Width = DispShiftX - VertCenter1.Left
         VertDown1.Width = DispShiftX - VertDown1.Left
@@ -165,20 +164,20 @@ Partial Public Class mainwin
         VertZoomButton.Width = 27
         HorZoomButton.Width = 27
         If ManySepPanels Then
-            HorZoomButton.Left = LeftHorPos + boarderW + ButtSpWidth
-            HScrollView.Left = LeftHorPos + boarderW + ButtSpWidth + 27
+            HorZoomButton.Left = LeftHorPos + borderW + ButtSpWidth
+            HScrollView.Left = LeftHorPos + borderW + ButtSpWidth + 27
             HScrollView.Width = ScreenWidth - HScrollView.Left
         Else
             HorZoomButton.Left = 27 + ButtSpWidth
             HScrollView.Left = 54 + ButtSpWidth
-            HScrollView.Width = LeftHorPos + boarderW - HScrollView.Left
+            HScrollView.Width = LeftHorPos + borderW - HScrollView.Left
         End If
         If ManySepPanels Then
-            HScrollCenter.Left = LeftHorPos + boarderW + ButtSpWidth
+            HScrollCenter.Left = LeftHorPos + borderW + ButtSpWidth
             HScrollCenter.Width = ScreenWidth - HScrollCenter.Left
-            HScrollCenter.Top = HScrollBar1Y - boarderW
+            HScrollCenter.Top = HScrollBar1Y - borderW
         Else
-            HScrollCenter.Left = boarderW + ButtSpWidth
+            HScrollCenter.Left = borderW + ButtSpWidth
             HScrollCenter.Width = LeftHorPos - ButtSpWidth - HScrollCenter.Left
             HScrollCenter.Top = HScrollBar1Y
         End If
@@ -186,10 +185,10 @@ Partial Public Class mainwin
         NoTriggerTransparant.Left = (HScrollCenter.Width - NoTriggerTransparant.Width) \ 2
         If ManySepPanels Then
             VScroll1.Top = 0
-            VScroll1.Height = HScrollBar1Y - boarderW
-            KeyNulOffset1.Top = HScrollBar1Y - boarderW
+            VScroll1.Height = HScrollBar1Y - borderW
+            KeyNulOffset1.Top = HScrollBar1Y - borderW
         Else
-            VScroll1.Top = boarderW + 3
+            VScroll1.Top = borderW + 3
             VScroll1.Height = HScrollBar1Y - VScroll1.Top
             KeyNulOffset1.Top = HScrollBar1Y
         End If
@@ -197,7 +196,7 @@ Partial Public Class mainwin
         KeyNulOffset1.Left = LeftHorPos
         If ManySepPanels Then
             ' The four labels share, in equal quarters, the space to the right of the display.
-            i = DispShiftX + DispWidth + boarderW * 2
+            i = DispShiftX + DispWidth + borderW * 2
             RISmodeTransparant.Left = i
             ModeTransparant.Left = i + (ScreenWidth - i) \ 4
             Ch1Transparant.Left = i + (ScreenWidth - i) \ 2
@@ -218,10 +217,10 @@ Partial Public Class mainwin
             Ch1Transparant.Width = DispWidth \ 6
             Ch1InterpTransparant.Width = DispWidth \ 6
         End If
-        RISmodeTransparant.Top = boarderW + 1
-        ModeTransparant.Top = boarderW + 1
-        Ch1Transparant.Top = boarderW + 1
-        Ch1InterpTransparant.Top = boarderW + 1
+        RISmodeTransparant.Top = borderW + 1
+        ModeTransparant.Top = borderW + 1
+        Ch1Transparant.Top = borderW + 1
+        Ch1InterpTransparant.Top = borderW + 1
         HorLeft.Top = DispShiftY - HorLeft.Height + 1
         HorRight.Top = HorLeft.Top
         TrigIndHor.Top = HorLeft.Top
@@ -236,11 +235,11 @@ Partial Public Class mainwin
             PanelHor.Location = New Point(3, ClientSizeHeight - PanelHor.Height - 1)
             PanelCH1.Location = New Point(6 + PanelHor.Width, ClientSizeHeight - PanelCH1.Height - 1)
         ElseIf ManySepPanels Then
-            PanelHor.Location = New Point(xPosDescrar2 + LeftHorPos + boarderW, 3 + 2 * boarderW)
-            PanelCH1.Location = New Point(xPosDescrar2 + LeftHorPos + boarderW, 6 + 2 * boarderW + PanelHor.Height)
+            PanelHor.Location = New Point(SpareWidthX + LeftHorPos + borderW, 3 + 2 * borderW)
+            PanelCH1.Location = New Point(SpareWidthX + LeftHorPos + borderW, 6 + 2 * borderW + PanelHor.Height)
         Else
-            PanelHor.Location = New Point(xPosDescrar2 + LeftHorPos + boarderW, 3)
-            PanelCH1.Location = New Point(xPosDescrar2 + LeftHorPos + boarderW, 6 + PanelHor.Height)
+            PanelHor.Location = New Point(SpareWidthX + LeftHorPos + borderW, 3)
+            PanelCH1.Location = New Point(SpareWidthX + LeftHorPos + borderW, 6 + PanelHor.Height)
         End If
 
         BackForDevTab.Location = WorkPointY
@@ -354,7 +353,7 @@ Partial Public Class mainwin
         If xWork1 < ScrollTimeDiv.Minimum Then xWork1 = ScrollTimeDiv.Minimum
         ' Clamping runs as minimum, then the RIS rule, then maximum. Values below 8 are kept only
         ' when RIS is enabled.
-        If xWork1 < 8 And EnableRIS.CheckState = CheckState.Unchecked Then xWork1 = 8
+        If xWork1 < MinOneShotTimeDivIndex And EnableRIS.CheckState = CheckState.Unchecked Then xWork1 = MinOneShotTimeDivIndex
         If xWork1 > ScrollTimeDiv.Maximum Then xWork1 = ScrollTimeDiv.Maximum
         ScrollTimeDiv.Value = xWork1
         SetupTimeDiv()
@@ -423,12 +422,12 @@ Partial Public Class mainwin
 
     Private Sub ChangeTimeDiv()
         If ClickPossible Then
-            If EnableRIS.CheckState = CheckState.Checked Or ScrollTimeDiv.Value >= 8 Then
+            If EnableRIS.CheckState = CheckState.Checked Or ScrollTimeDiv.Value >= MinOneShotTimeDivIndex Then
                 SetupTimeDiv()
             Else
                 ' Without RIS, settings below 8 are shown by horizontal zoom instead of a faster
                 ' time base. 7 gives 2x, 6 gives 4x, 5 gives 5x, and 4 or less gives 10x.
-                Select Case 8 - ScrollTimeDiv.Value
+                Select Case MinOneShotTimeDivIndex - ScrollTimeDiv.Value
                     Case 1
                         HorZoomButton.Text = "2x"
                         HzoomSetup(2)
@@ -453,7 +452,7 @@ Partial Public Class mainwin
 
         ' LastTimeDivIndex holds the previous scroll value. When moving from below 8 back to 8 or
         ' more, the zoom is stepped down according to the distance moved.
-        If ScrollTimeDiv.Value >= 8 And LastTimeDivIndex < 8 And EnableRIS.CheckState = CheckState.Unchecked Then
+        If ScrollTimeDiv.Value >= MinOneShotTimeDivIndex And LastTimeDivIndex < MinOneShotTimeDivIndex And EnableRIS.CheckState = CheckState.Unchecked Then
 
             Select Case HorZoomButton.Text
                 Case "2x"

@@ -146,11 +146,11 @@ Partial Public Class mainwin
                 DevPrReg.Property_TCh = ArrayToUSHORT(PRSM)
                 ' The cache slot is chosen by the current TS mode and channel, so TS must already
                 ' hold this session's value when TCh arrives. EraseCaches resets TS to 0.
-                DevPrReg.Cashe_TCh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) = DevPrReg.Property_TCh
+                DevPrReg.Cache_TCh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) = DevPrReg.Property_TCh
                 Call UpdateWithNew_TCh()
             Case "QSh"      'Equivalent reg QS
                 DevPrReg.Property_QSh = ArrayToUSHORT(PRSM)
-                DevPrReg.Cashe_QSh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) = DevPrReg.Property_QSh
+                DevPrReg.Cache_QSh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) = DevPrReg.Property_QSh
                 Call UpdateWithNew_QSh()
             Case "P1h"      'Shift_Y_1 upper level
                 DevPrReg.Property_P1h = ArrayToSHORT(PRSM)
@@ -352,8 +352,8 @@ Partial Public Class mainwin
         ' TS selects the cache slot.
         Array.Clear(DevPrReg.CacheHit_P1h, 0, DevPrReg.CacheHit_P1h.Length)
         Array.Clear(DevPrReg.CacheHit_P1l, 0, DevPrReg.CacheHit_P1l.Length)
-        Array.Clear(DevPrReg.Cashe_TCh, 0, DevPrReg.Cashe_TCh.Length)
-        Array.Clear(DevPrReg.Cashe_QSh, 0, DevPrReg.Cashe_QSh.Length)
+        Array.Clear(DevPrReg.Cache_TCh, 0, DevPrReg.Cache_TCh.Length)
+        Array.Clear(DevPrReg.Cache_QSh, 0, DevPrReg.Cache_QSh.Length)
         DevPrReg.Register_QS = 0
         DevPrReg.Register_TS = 0
 
@@ -419,7 +419,7 @@ Partial Public Class mainwin
 
     Private Sub MaxMCUclockValue_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MaxMCUclockValue.KeyDown
         ' Only the Enter key (code 13) validates and saves the value.
-        If e.KeyCode <> 13 Then Exit Sub
+        If e.KeyCode <> Keys.Enter Then Exit Sub
         ' Both limits must have arrived. Without this guard the divisions below would be by zero.
         If DevPrReg.Property_MCl <= 0 Or DevPrReg.Property_MCh <= 0 Then Exit Sub
         ' The text is capped at Int(100000 / MCl) and then raised to at least Int(100000 / MCh).
@@ -431,7 +431,7 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub MinMCUclockValue_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MinMCUclockValue.KeyDown
-        If e.KeyCode <> 13 Then Exit Sub
+        If e.KeyCode <> Keys.Enter Then Exit Sub
         If DevPrReg.Property_MCl <= 0 Or DevPrReg.Property_MCh <= 0 Then Exit Sub
         If Val(MinMCUclockValue.Text) > (100000.0F / DevPrReg.Property_MCl) Then MinMCUclockValue.Text = CStr(Int(100000.0F / DevPrReg.Property_MCl))
         If Val(MinMCUclockValue.Text) < (100000.0F / DevPrReg.Property_MCh) Then MinMCUclockValue.Text = CStr(Int(100000.0F / DevPrReg.Property_MCh))

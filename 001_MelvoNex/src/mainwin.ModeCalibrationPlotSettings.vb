@@ -55,7 +55,7 @@ Partial Public Class mainwin
             ' throws InvalidCastException.
             Dim pauseMS As Integer = CalibrAtStartDelay.Text * 1000 : Delay(pauseMS) : WasCalibration = True
         ElseIf CalibrAtKeyStart.Checked Then
-            If EnableRIS.Checked And ScrollTimeDiv.Value < 8 And Not CalibrAtStartRIS.Checked Then Exit Sub
+            If EnableRIS.Checked And ScrollTimeDiv.Value < MinOneShotTimeDivIndex And Not CalibrAtStartRIS.Checked Then Exit Sub
             If Input1.Text = "~AC" And Not CalibrAtStartAC.Checked Then Exit Sub
             ObexLinkDLL1.CommandToScope("C", False, False, False)
             Dim pauseMS As Integer = CalibrAtStartDelay.Text * 1000 : Delay(pauseMS)
@@ -67,7 +67,7 @@ Partial Public Class mainwin
     Public Sub SetupPeriodicCalibration()
         ' RIS and AC runs are calibrated only with their own boxes, as ForceSingleCalibration does.
         Dim OnOf As Boolean = CalibrAtRunPeriodic.Checked
-        If EnableRIS.Checked And ScrollTimeDiv.Value < 8 And Not CalibrAtRunRIS.Checked Then OnOf = False
+        If EnableRIS.Checked And ScrollTimeDiv.Value < MinOneShotTimeDivIndex And Not CalibrAtRunRIS.Checked Then OnOf = False
         If Input1.Text = "~AC" And Not CalibrAtRunAC.Checked Then OnOf = False
         ObexLinkDLL1.PeriodicCommandToScope(OnOf, "C", CInt(Val(PeriodicCalibrInterval.Text)))
     End Sub
@@ -96,11 +96,11 @@ Partial Public Class mainwin
     End Sub
     Private Sub PutGetRegisterRT()
         ' The index is masked to 0 to 3 before it is sent.
-        If Online() Then ObexLinkDLL1.PutGetOnebyteRegister("RT", FreeAutoNorm.SelectedIndex And &H3S)
+        If Online() Then ObexLinkDLL1.PutGetOnebyteRegister("RT", FreeAutoNorm.SelectedIndex And DevPrReg.Register_RT_mask)
     End Sub
     Private Sub UpdateWithNew_RT()
         ' Only the low two bits are used, so the index stays within 0 to 3.
-        FreeAutoNorm.SelectedIndex = &H3 And DevPrReg.Register_RT
+        FreeAutoNorm.SelectedIndex = DevPrReg.Register_RT_mask And DevPrReg.Register_RT
         CalcEstimatedSamplingTime() : UpdAutoNorm()
     End Sub
     Public Sub PutGetRegisterTD()

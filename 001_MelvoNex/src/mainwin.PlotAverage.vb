@@ -81,7 +81,7 @@ Partial Public Class mainwin
             ' Sample offset added to each column's first sample. It starts from the buffer centre
             ' and is shifted by the scroll value scaled by 1/120. setpt is Short, so the result is
             ' rounded.
-            setpt = ((countarray / 2) - (LevelPerDivY * (countarray \ LevelPerDivY) - PointsPerWinX / zoomstep) * (HScrollView.Value / 120) / 2) * zoomstep - (PointsPerWinX \ 2)
+            setpt = ((countarray / 2) - (LevelPerDivY * (countarray \ LevelPerDivY) - PointsPerWinX / zoomstep) * (HScrollView.Value / HScrollViewMax) / 2) * zoomstep - (PointsPerWinX \ 2)
             ' Samples per column. Conversion to Short rounds, so zoomstep 0.25 gives 4 and 0.3
             ' gives 3.
             pointstepp = 1 / zoomstep
@@ -192,7 +192,7 @@ Partial Public Class mainwin
             DescriptionWriter = "Ovrs"
         Else
             If zoomstep = 1 Then
-                setpt = (countarray / 2) - (16 * (countarray \ 16) - PointsPerWinX / zoomstep) * (HScrollView.Value / 120) / 2 - (PointsPerWinX \ 2) / (zoomstep)
+                setpt = (countarray / 2) - (16 * (countarray \ 16) - PointsPerWinX / zoomstep) * (HScrollView.Value / HScrollViewMax) / 2 - (PointsPerWinX \ 2) / (zoomstep)
                 If countarray >= PointsPerWinX Then
                     WindowStart = 0
                     WindowEnd = PointsPerWinX - 1
@@ -207,7 +207,7 @@ Partial Public Class mainwin
                 End If
                 DescriptionWriter = "1:1"
             Else ' interpolation part.
-                setpt = (countarray / 2) - (LevelPerDivY * (countarray \ LevelPerDivY) - PointsPerWinX / zoomstep) * (HScrollView.Value / 120) / 2 - (PointsPerWinX \ 2) / (zoomstep)
+                setpt = (countarray / 2) - (LevelPerDivY * (countarray \ LevelPerDivY) - PointsPerWinX / zoomstep) * (HScrollView.Value / HScrollViewMax) / 2 - (PointsPerWinX \ 2) / (zoomstep)
                 ' Tap count is 2 to the stored power. The default "5" gives 32.
                 OverSample = 2 ^ CInt(registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "InterpolationPoints", "5"))
                 If OverSample > countarray Then OverSample = countarray

@@ -92,7 +92,7 @@ Partial Public Class mainwin
 			' A scroll value of 0 centres the window on the capture, and each 120 units shift it
 			' by half of (maxbill - PointsPerWinX). With 1000 pairs and a 240 point window, value
 			' 0 gives start 380 and value 120 gives start 0.
-			lastlowsampdate = PeakSample1 / 2 - (maxbill - PointsPerWinX) * (HScrollView.Value / 120) / 2 - PointsPerWinX \ 2
+			lastlowsampdate = PeakSample1 / 2 - (maxbill - PointsPerWinX) * (HScrollView.Value / HScrollViewMax) / 2 - PointsPerWinX \ 2
 			If PeakSample1 > PointsPerWinX Then
 				Lowsample = 0 'No horiziontal empty position
 				Highsample = PointsPerWinX - 1
@@ -103,7 +103,7 @@ Partial Public Class mainwin
 				System.Buffer.BlockCopy(hs, 0, interpbuffer, Lowsample * 2, PeakSample1 * 2)
 			End If
 		Else
-			lastlowsampdate = PeakSample1 / 2 - (maxbill - PointsPerWinX / horzoom) * (HScrollView.Value / 120) / 2 - (PointsPerWinX \ 2) / horzoom
+			lastlowsampdate = PeakSample1 / 2 - (maxbill - PointsPerWinX / horzoom) * (HScrollView.Value / HScrollViewMax) / 2 - (PointsPerWinX \ 2) / horzoom
 			byte21 = Math.Pow(2, CInt(registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "InterpolationPoints", "5"))) 'Determina il numero di punti a cui fare la media
 			If (byte21 > PeakSample1) Then byte21 = PeakSample1
 			If horzoom * PeakSample1 > PointsPerWinX Then

@@ -187,10 +187,10 @@ try_again:
         Dim FractionOfTS As Double
         Dim ProgrammaCLlimit As Integer 'предельная возможная программой скорость сэмплирования на деление
         Dim MCleng As Integer
-        Dim NeedSamplesPerDiv_RIS As Integer
+        Dim NeedSamplesPerWin As Integer
         Dim NewRegister_TS As Long
 
-        NeedSamplesPerDiv_RIS = HPointsPerDiv * DivPerWinX
+        NeedSamplesPerWin = HPointsPerDiv * DivPerWinX
 
         'если запрошена максимальная скорость и точки больше чем умещается в хорошей (малой) TS
         If MaximizeClock.CheckState = CheckState.Checked Then
@@ -226,12 +226,12 @@ try_again:
             If NewRegister_TS < MinRegister_TS Then NewRegister_TS = MinRegister_TS
         End If
 
-        ProgrammaCLlimit = DevPrReg.Cashe_QSh(CacheMd_index(NewRegister_TS), CacheCh_index())
+        ProgrammaCLlimit = DevPrReg.Cache_QSh(CacheMd_index(NewRegister_TS), CacheCh_index())
         ' A cached limit of 0, or anything under 250, is treated as 250.
         If ProgrammaCLlimit < 250 Then ProgrammaCLlimit = 250 'контроль программы за разумным пределом по длинам
 
         'если на полный кадр точек на деление не хватит, а на каждую точку или процент точек хана то обнуляемся
-        If NeedSamplesPerDiv_RIS > ProgrammaCLlimit Then
+        If NeedSamplesPerWin > ProgrammaCLlimit Then
             ' On failure no register is written, and the caller halves HPointsPerDiv.
             Exit Function
         End If
@@ -243,7 +243,7 @@ try_again:
         PutGetRegisterMC(MCleng) ' установка MC
         ' Asks for 12 samples beyond one screen, capped at the limit: 320 needed samples give QS
         ' 332 when the limit is above 332.
-        PutGetRegisterQS(IIf(NeedSamplesPerDiv_RIS + 12 < ProgrammaCLlimit, NeedSamplesPerDiv_RIS + 12, ProgrammaCLlimit))
+        PutGetRegisterQS(IIf(NeedSamplesPerWin + ExtraSamples < ProgrammaCLlimit, NeedSamplesPerWin + ExtraSamples, ProgrammaCLlimit))
         ForceRunCalibration()
         ' Only the RIS setup sets this; the slow and fast setups clear it.
         RISrequested = True
@@ -253,10 +253,10 @@ try_again:
     Private Function SetupMCTSslow(ByRef UserNeedSecPerSample As Double, ByRef MinRegister_TS As Long, ByRef MaxRegister_TS As Long, ByRef MinimumClockPeriod As Double, ByRef MaximumClockPeriod As Double) As Boolean
         Dim ProgrammaCLlimit As Integer 'предельная возможная программой скорость сэмплирования на деление
         Dim MCleng As Integer
-        Dim NeedSamplesPerDiv_RIS As Integer
+        Dim NeedSamplesPerWin As Integer
         Dim NewRegister_TS As Long
 
-        NeedSamplesPerDiv_RIS = HPointsPerDiv * DivPerWinX
+        NeedSamplesPerWin = HPointsPerDiv * DivPerWinX
         ' With maximum clock, TS is the largest multiple of LevelPerWinY not above CInt(sample
         ' period * 256 / B1). Otherwise TS is the next multiple of 256 above the rounded sample
         ' period * 256 / A1 (700 gives 768), which keeps MC below A1; raising TS to MinRegister_TS
@@ -271,15 +271,15 @@ try_again:
             If NewRegister_TS < MinRegister_TS Then NewRegister_TS = MinRegister_TS
         End If
 
-        ProgrammaCLlimit = DevPrReg.Cashe_QSh(CacheMd_index(NewRegister_TS), CacheCh_index())
+        ProgrammaCLlimit = DevPrReg.Cache_QSh(CacheMd_index(NewRegister_TS), CacheCh_index())
 
         If ProgrammaCLlimit < 250 Then ProgrammaCLlimit = 250 'контроль программы за разумным пределом по длинам
 
         'если на полный кадр точек на деление не хватит, а на каждую точку или процент точек хана то обнуляемся
-        If NeedSamplesPerDiv_RIS > ProgrammaCLlimit Then
+        If NeedSamplesPerWin > ProgrammaCLlimit Then
             ' Slow mode accepts storing fewer samples than a screen needs, but only when the need
             ' is under twice the limit and the last memory depth item is selected.
-            If NeedSamplesPerDiv_RIS / ProgrammaCLlimit >= 2 Or CDbl(registryuni.GetSetting(registryuni.RegistryFolder, "Sampling", "MemoDepth", "1")) < SampleMemoDepth.Items.Count - 1 Then
+            If NeedSamplesPerWin / ProgrammaCLlimit >= 2 Or CDbl(registryuni.GetSetting(registryuni.RegistryFolder, "Sampling", "MemoDepth", "1")) < SampleMemoDepth.Items.Count - 1 Then
                 Exit Function
             End If
         End If
@@ -287,7 +287,7 @@ try_again:
         PutGetRegisterTS(NewRegister_TS)
         MCleng = 100000000000.0# * UserNeedSecPerSample * 256 / NewRegister_TS 'длительность активного такта в фс
         PutGetRegisterMC(MCleng) ' установка MC
-        PutGetRegisterQS(IIf(NeedSamplesPerDiv_RIS + 12 < ProgrammaCLlimit, NeedSamplesPerDiv_RIS + 12, ProgrammaCLlimit))
+        PutGetRegisterQS(IIf(NeedSamplesPerWin + ExtraSamples < ProgrammaCLlimit, NeedSamplesPerWin + ExtraSamples, ProgrammaCLlimit))
         ForceRunCalibration()
         RISrequested = False
         SetupMCTSslow = True
@@ -297,10 +297,10 @@ try_again:
         Dim r As Integer
         Dim ProgrammaCLlimit As Integer 'предельная возможная программой скорость сэмплирования на деление
         Dim MCleng As Integer
-        Dim NeedSamplesPerDiv_RIS As Integer
+        Dim NeedSamplesPerWin As Integer
         Dim NewRegister_TS As Long
 
-        NeedSamplesPerDiv_RIS = HPointsPerDiv * DivPerWinX
+        NeedSamplesPerWin = HPointsPerDiv * DivPerWinX
 
         'если запрошена максимальная скорость и точек больше чем умещается в хорошей (малой) TS
         If MaximizeClock.CheckState = CheckState.Checked Then
@@ -353,18 +353,18 @@ try_again:
             End While
         End If
 
-        ProgrammaCLlimit = DevPrReg.Cashe_QSh(CacheMd_index(NewRegister_TS), CacheCh_index())
+        ProgrammaCLlimit = DevPrReg.Cache_QSh(CacheMd_index(NewRegister_TS), CacheCh_index())
         If ProgrammaCLlimit < 250 Then ProgrammaCLlimit = 250 'контроль программы за разумным пределом по длинам
 
         'если на полный кадр точек на деление не хватит, а на каждую точку или процент точек хана то обнуляемся
-        If NeedSamplesPerDiv_RIS > ProgrammaCLlimit Then
+        If NeedSamplesPerWin > ProgrammaCLlimit Then
             Exit Function
         End If
 
         PutGetRegisterTS(NewRegister_TS)
         MCleng = 100000000000.0# * UserNeedSecPerSample * 256 / NewRegister_TS 'длительность активного такта в фс
         PutGetRegisterMC(MCleng)
-        PutGetRegisterQS(IIf(NeedSamplesPerDiv_RIS + 12 < ProgrammaCLlimit, NeedSamplesPerDiv_RIS + 12, ProgrammaCLlimit))
+        PutGetRegisterQS(IIf(NeedSamplesPerWin + ExtraSamples < ProgrammaCLlimit, NeedSamplesPerWin + ExtraSamples, ProgrammaCLlimit))
         ForceRunCalibration()
         RISrequested = False
         SetupMCTSfast = True
@@ -572,8 +572,8 @@ try_again:
     Private Sub SetupNewQSh()
         If DevPrReg.Register_TS = 0 Then Exit Sub
         ' A cached 0 counts as unknown, and the value is requested from the device instead.
-        If DevPrReg.Cashe_QSh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) > 0 Then
-            DevPrReg.Property_QSh = DevPrReg.Cashe_QSh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index())
+        If DevPrReg.Cache_QSh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) > 0 Then
+            DevPrReg.Property_QSh = DevPrReg.Cache_QSh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index())
             UpdateWithNew_QSh()
         Else
             'попытка забрать старое значение не сработала
@@ -583,8 +583,8 @@ try_again:
 
     Private Sub SetupNewTCh()
         If DevPrReg.Register_TS = 0 Then Exit Sub
-        If DevPrReg.Cashe_TCh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) > 0 Then
-            DevPrReg.Property_TCh = DevPrReg.Cashe_TCh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index())
+        If DevPrReg.Cache_TCh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) > 0 Then
+            DevPrReg.Property_TCh = DevPrReg.Cache_TCh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index())
             UpdateWithNew_TCh()
         Else
             'попытка забрать старое значение не сработала
@@ -638,7 +638,7 @@ try_again:
         If _horizontalZoom > 1 Then
             ' Zoom 2, 1 µs/div after zoom, DivPerWinX 10 and HScrollView 60 shift the centre by
             ' 1e-6 * 1 * 10 * 0.5 / 2 = 2.5 µs.
-            TimeOfCenterDiv = TimeOfCenterSample + SecTriggerCompensation - CSng(SecPerDiv * (_horizontalZoom - 1) * DivPerWinX * (HScrollView.Value / 120) / 2)
+            TimeOfCenterDiv = TimeOfCenterSample + SecTriggerCompensation - CSng(SecPerDiv * (_horizontalZoom - 1) * DivPerWinX * (HScrollView.Value / HScrollViewMax) / 2)
         Else
             TimeOfCenterDiv = TimeOfCenterSample + SecTriggerCompensation
         End If

@@ -349,7 +349,7 @@ Partial Public Class mainwin
 
         ' NoTrigger transparant
         NoTriggerTransparant.Visible = (Not TriggerOn And NoTriggerMsg.Checked) And
-            (Register_RT And 3) <> 2 'noexternaltrigger
+            (Register_RT And Register_RT_mask) <> 2 'noexternaltrigger
 
         ' RIS Mode transparant
         RISmodeTransparant.Visible = RISrequested Or CBool(RegSMP \ LevelPerWinY And 1)
