@@ -13,7 +13,7 @@ Partial Public Class mainwin
     Private Sub MakePlotAvg(ByRef rezult As Byte(), ByRef Nchan As Byte, ByRef NoSimpleMode As Boolean, ByRef HiResMode As Boolean)
         Dim currentcolorB, currentcolorG, K1, currentcolorR As Integer
         Dim currentcolorBr As Short
-        Dim DescriptionWriter As String
+        Dim ModeLabel As String
 
         ' Holds at most 2049 values. Linear and "None" modes also write index countarray, so
         ' countarray must not exceed 2048.
@@ -27,24 +27,24 @@ Partial Public Class mainwin
         Dim setpt As Short
         Dim BasePoint As Short
         Dim pointstepp As Short
-        Dim FloatIndex As Byte
+        Dim LevelIndex As Byte
         Dim CalibLeft, CalibRight, CalibMed As Integer
 
         Dim curpemp As Single
-        Dim inc_AverageCalcMode As Integer
+        Dim DotGreen As Integer
         Dim CurrentStep As Integer
-        Dim CurPeakPoint As Integer
-        Dim PeakStart As Integer
-        Dim dispcolor As Integer
+        Dim DotSize As Integer
+        Dim SampleColumnStep As Integer
+        Dim DotRed As Integer
         Dim OverSample As Integer
-        Dim NewDispDisp As Boolean
+        Dim KeepColumnSamples As Boolean
         Dim NewPlotCycle As Boolean
-        Dim smallest As Integer
+        Dim UpperLimit As Integer
         Dim ArraySize As Integer
         Dim countarray As Integer
         Dim zoomstep As Single
         Dim cc As Single
-        Dim curdeviat As Single
+        Dim BasisWeight As Single
         ' Column buffer indexed up to PointsPerWinX, or +1 in peak pairs, so PointsPerWinX must
         ' stay below 800.
         Dim BigTempArray(800) As Integer
@@ -55,7 +55,7 @@ Partial Public Class mainwin
         ReDim MakeDecimatedArray(1, 1)
         ReDim miniArray(1, 1)
         ReDim AvgArray(800)
-        Dim inc_AvgVMode As Integer
+        Dim DotBlue As Integer
         ' Fewer than 8 bytes: nothing is drawn.
         If UBound(rezult) < 7 Then Exit Sub
         ArraySize = GetHorStep()
@@ -76,7 +76,7 @@ Partial Public Class mainwin
         End If 'hires mode
         ' Screen columns per sample. Below 1, several samples share one column.
         zoomstep = PointsPerDivX / HPointsPerDiv * _horizontalZoom
-        NewDispDisp = zoomstep < 1 And ((PeakDecimation1.Checked) And NoSimpleMode = False)
+        KeepColumnSamples = zoomstep < 1 And ((PeakDecimation1.Checked) And NoSimpleMode = False)
         If zoomstep < 1 Then
             ' Sample offset added to each column's first sample. It starts from the buffer centre
             ' and is shifted by the scroll value scaled by 1/120. setpt is Short, so the result is
@@ -170,7 +170,7 @@ Partial Public Class mainwin
                     Next
                 End If
             End If
-            If NewDispDisp Then
+            If KeepColumnSamples Then
                 ' Keeps every raw sample of a column, one per row K1, so dots and persistence show
                 ' all values falling in that column, not only min and max.
                 ReDim MakeDecimatedArray(pointstepp, PointsPerWinX)
@@ -189,7 +189,7 @@ Partial Public Class mainwin
                     Next
                 End If
             End If
-            DescriptionWriter = "Ovrs"
+            ModeLabel = "Ovrs"
         Else
             If zoomstep = 1 Then
                 setpt = (countarray / 2) - (16 * (countarray \ 16) - PointsPerWinX / zoomstep) * (HScrollView.Value / HScrollViewMax) / 2 - (PointsPerWinX \ 2) / (zoomstep)
@@ -205,7 +205,7 @@ Partial Public Class mainwin
                     WindowEnd = (PointsPerWinX + countarray) \ 2 - 1
                     System.Buffer.BlockCopy(ShortArray, 0, BigTempArray, WindowStart * 4, countarray * 4)
                 End If
-                DescriptionWriter = "1:1"
+                ModeLabel = "1:1"
             Else ' interpolation part.
                 setpt = (countarray / 2) - (LevelPerDivY * (countarray \ LevelPerDivY) - PointsPerWinX / zoomstep) * (HScrollView.Value / HScrollViewMax) / 2 - (PointsPerWinX \ 2) / (zoomstep)
                 ' Tap count is 2 to the stored power. The default "5" gives 32.
@@ -255,7 +255,7 @@ Partial Public Class mainwin
                             BigTempArray(CurrentPoint) = InterpValue + 32896
                         End If
                     Next
-                    DescriptionWriter = "SinX"
+                    ModeLabel = "SinX"
                 ElseIf Interpol1.SelectedIndex = 3 Then 'Lanczos
                     For CurrentPoint = WindowStart To WindowEnd Step ArraySize
                         curpemp = CurrentPoint / zoomstep + setpt
@@ -282,7 +282,7 @@ Partial Public Class mainwin
                             BigTempArray(CurrentPoint) = InterpValue + 32896
                         End If
                     Next
-                    DescriptionWriter = "Lncz"
+                    ModeLabel = "Lncz"
                 ElseIf Interpol1.SelectedIndex = 4 Then 'Lagrangian
                     For CurrentPoint = WindowStart To WindowEnd Step ArraySize
                         curpemp = CurrentPoint / zoomstep + setpt
@@ -299,24 +299,24 @@ Partial Public Class mainwin
                                 InterpStart = InterpEnd - OverSample + 1
                             End If
                             For CurrentSample = InterpStart To InterpEnd
-                                curdeviat = 1
+                                BasisWeight = 1
                                 For CurrentStep = InterpStart To InterpEnd
                                     If CurrentStep <> CurrentSample Then
                                         ' Lagrange basis product over all taps. This costs
                                         ' OverSample squared per column, so 32 taps take 1024
                                         ' products.
-                                        curdeviat = curdeviat * (curpemp - CurrentStep) / (CurrentSample - CurrentStep)
+                                        BasisWeight = BasisWeight * (curpemp - CurrentStep) / (CurrentSample - CurrentStep)
                                     End If
                                 Next
                                 ' Centred on LevelPerWinY*128, which is 32768.
-                                InterpValue = InterpValue + (ShortArray(CurrentSample) - LevelPerWinY * 128) * curdeviat
+                                InterpValue = InterpValue + (ShortArray(CurrentSample) - LevelPerWinY * 128) * BasisWeight
                             Next
                             If (InterpValue < -32768) Then InterpValue = -32768
                             If (InterpValue > 32767) Then InterpValue = 32767
                             BigTempArray(CurrentPoint) = InterpValue + 32768
                         End If
                     Next
-                    DescriptionWriter = "Lgrn"
+                    ModeLabel = "Lgrn"
                 ElseIf Interpol1.SelectedIndex = 1 Or zoomstep <> Int(zoomstep) Then 'Linear Interpolation
                     ' Duplicates the last sample so BasePoint+1 stays valid at the final position.
                     ShortArray(countarray) = ShortArray(countarray - 1)
@@ -328,7 +328,7 @@ Partial Public Class mainwin
                         ' sample 11.
                         BigTempArray(CurrentPoint) = ShortArray(BasePoint) * (1 - InterpValue) + ShortArray(BasePoint + 1) * InterpValue
                     Next
-                    DescriptionWriter = "Line"
+                    ModeLabel = "Line"
                 Else 'Overs>4 samplerate>=4
                     ' Steps by at least zoomstep so only columns on sample positions are visited.
                     If ArraySize < zoomstep Then ArraySize = zoomstep
@@ -343,34 +343,34 @@ Partial Public Class mainwin
                     ' BasePoint still holds the last visited sample. This adds the next sample's
                     ' column so the final line segment has an end point.
                     BigTempArray(zoomstep * (BasePoint + 1 - setpt)) = ShortArray(BasePoint + 1)
-                    DescriptionWriter = "None"
+                    ModeLabel = "None"
                 End If
             End If
         End If
-        If (Ch1InterpTransparant.Text <> DescriptionWriter) Then Ch1InterpTransparant.Text = DescriptionWriter
+        If (Ch1InterpTransparant.Text <> ModeLabel) Then Ch1InterpTransparant.Text = ModeLabel
 
         Dim BigWinShift As Integer
         Dim PrePerdivValue As Integer
-        Dim Dispnewled As Boolean 'Флаг что изображение будет сохранено
-        Dispnewled = ((MemoKey1.SelectedIndex >= 2))
+        Dim PersistenceOn As Boolean 'Флаг что изображение будет сохранено
+        PersistenceOn = ((MemoKey1.SelectedIndex >= 2))
         ' True on the first of every AcquisitionPerPlot acquisitions, during the first
         ' AcquisitionPerPlot, or always when not accumulating. With AcquisitionPerPlot 4, counters
         ' 1, 5 and 9 start a cycle. AcquisitionPerPlot must not be 0, because integer Mod by zero
         ' throws.
-        NewPlotCycle = ((AcquisitionCounter - 1) Mod (AcquisitionPerPlot) = 0 Or AcquisitionCounter < AcquisitionPerPlot Or (Dispnewled = False))
+        NewPlotCycle = ((AcquisitionCounter - 1) Mod (AcquisitionPerPlot) = 0 Or AcquisitionCounter < AcquisitionPerPlot Or (PersistenceOn = False))
         ' Vertical offset that keeps the window centred under zoom. At _verticalZoom 1 it is 0. At
         ' zoom 2 with scroll 0 it is -32768, so value 32768 maps to 32768 and mid-screen stays
         ' mid-screen. The scroll term moves the window by up to 65536*(zoom-1).
         BigWinShift = ((-32768) * _verticalZoom + 32768) - CInt(65536 * (_verticalZoom - 1) * ScrollVzoom1.Value / (ScrollVzoom1Max - ScrollVzoom1.Minimum))
         ' Top limit for the scaled value. At zoom 2 it is 65023.
-        smallest = 65535 - LevelPerWinY * _verticalZoom 'Подгонка графиков после ухода за пределы 0..256
+        UpperLimit = 65535 - LevelPerWinY * _verticalZoom 'Подгонка графиков после ухода за пределы 0..256
         If _verticalZoom > 1 Then
 
             For CurrentPoint = WindowStart To WindowEnd Step ArraySize
                 PrePerdivValue = BigTempArray(CurrentPoint) * _verticalZoom + BigWinShift
                 ' Out-of-range values are pinned to 255 or 0. All drawing below treats levels 0
                 ' and 255 as off-screen and skips them.
-                If (PrePerdivValue > smallest) Then
+                If (PrePerdivValue > UpperLimit) Then
                     AvgArray(CurrentPoint) = 255
                 ElseIf (PrePerdivValue < 0) Then
                     AvgArray(CurrentPoint) = 0
@@ -385,12 +385,12 @@ Partial Public Class mainwin
             Next
         End If
 
-        If NewDispDisp Then
+        If KeepColumnSamples Then
             If _verticalZoom > 1 Then
                 For CurrentPoint = WindowStart To WindowEnd Step ArraySize
                     For K1 = 0 To (pointstepp - 1)
                         PrePerdivValue = MakeDecimatedArray(K1, CurrentPoint) * _verticalZoom + BigWinShift
-                        If (PrePerdivValue > smallest) Then
+                        If (PrePerdivValue > UpperLimit) Then
                             miniArray(K1, CurrentPoint) = 255
                         ElseIf (PrePerdivValue < 0) Then
                             miniArray(K1, CurrentPoint) = 0
@@ -422,55 +422,55 @@ Partial Public Class mainwin
         ' Only channel 1 clears, so later channels in the same cycle add to the same statistics.
         If Nchan = 1 And NewPlotCycle Then ClrStatBeforeNewPlot()
 
-        If Dispnewled Then
-            If NewDispDisp Then
+        If PersistenceOn Then
+            If KeepColumnSamples Then
                 If pointstepp = 2 Then 'Accelerated line
                     For CurrentPoint = WindowStart To WindowEnd Step ArraySize
-                        FloatIndex = miniArray(0, CurrentPoint) 'Adding first layer
+                        LevelIndex = miniArray(0, CurrentPoint) 'Adding first layer
                         ' Each column/level cell gains MemoDepthFactor. DispCount keeps the
                         ' largest cell in the column.
-                        persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                        If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
-                        FloatIndex = miniArray(1, CurrentPoint) 'Adding second layer
-                        persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                        If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
+                        persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                        If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
+                        LevelIndex = miniArray(1, CurrentPoint) 'Adding second layer
+                        persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                        If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
                     Next
                 ElseIf pointstepp = 4 Then 'Accelerated line
                     For CurrentPoint = WindowStart To WindowEnd Step ArraySize
-                        FloatIndex = miniArray(0, CurrentPoint) 'Adding first layer
-                        persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                        If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
-                        FloatIndex = miniArray(1, CurrentPoint) 'Adding second layer
-                        persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                        If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
-                        FloatIndex = miniArray(2, CurrentPoint) 'Adding third layer
-                        persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                        If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
-                        FloatIndex = miniArray(3, CurrentPoint) 'Adding fourth layer
-                        persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                        If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
+                        LevelIndex = miniArray(0, CurrentPoint) 'Adding first layer
+                        persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                        If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
+                        LevelIndex = miniArray(1, CurrentPoint) 'Adding second layer
+                        persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                        If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
+                        LevelIndex = miniArray(2, CurrentPoint) 'Adding third layer
+                        persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                        If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
+                        LevelIndex = miniArray(3, CurrentPoint) 'Adding fourth layer
+                        persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                        If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
                     Next
                 Else 'Accelerated line
                     For CurrentPoint = WindowStart To WindowEnd Step ArraySize
                         For CalibMed = 0 To (pointstepp - 1)
-                            FloatIndex = miniArray(CalibMed, CurrentPoint)
-                            persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                            If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
+                            LevelIndex = miniArray(CalibMed, CurrentPoint)
+                            persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                            If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
                         Next
                     Next
                 End If
             Else 'PsetGrading
                 For CurrentPoint = WindowStart To WindowEnd Step ArraySize
-                    FloatIndex = AvgArray(CurrentPoint)
-                    persistence.DispArray(CurrentPoint, FloatIndex) = persistence.DispArray(CurrentPoint, FloatIndex) + MemoDepthFactor
-                    If persistence.DispArray(CurrentPoint, FloatIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, FloatIndex)
+                    LevelIndex = AvgArray(CurrentPoint)
+                    persistence.DispArray(CurrentPoint, LevelIndex) = persistence.DispArray(CurrentPoint, LevelIndex) + MemoDepthFactor
+                    If persistence.DispArray(CurrentPoint, LevelIndex) > persistence.DispCount(CurrentPoint) Then persistence.DispCount(CurrentPoint) = persistence.DispArray(CurrentPoint, LevelIndex)
                 Next
             End If
         End If
 
         ' Columns that are multiples of this are real sample positions. The line and dot code uses
         ' it to tell them from interpolated columns.
-        PeakStart = IIf(ArraySize > zoomstep, ArraySize, zoomstep)
+        SampleColumnStep = IIf(ArraySize > zoomstep, ArraySize, zoomstep)
         ' MemoKey1 index 1 keeps earlier traces on screen unless the acquisition mode changed.
         If Nchan = 1 And NewPlotCycle And (MemoKey1.SelectedIndex <> 1 Or AcqModeChanged = True) Then
             ClrDisplay()
@@ -492,7 +492,7 @@ Partial Public Class mainwin
                     For CurrentSample = WindowStart To WindowEnd Step ArraySize
                         ' In no-interpolation and linear modes, lines connect only real sample
                         ' columns.
-                        If CurrentSample Mod PeakStart = 0 Then
+                        If CurrentSample Mod SampleColumnStep = 0 Then
                             ' Skips a segment only when both ends sit on the same rail: both 0
                             ' (sum 0) or both 255 (sum 510).
                             If (CShort(PrePerdivValue) + AvgArray(CurrentSample)) Mod 510 > 0 Then
@@ -524,7 +524,7 @@ Partial Public Class mainwin
                 LinePen.Color = Color.FromArgb(currentcolorR * 255, currentcolorG * 255, currentcolorB * 255)
                 If Interpol1.SelectedIndex = 0 Or Interpol1.SelectedIndex = 1 Then
                     For CurrentSample = WindowStart To WindowEnd Step ArraySize
-                        If CurrentSample Mod PeakStart = 0 Then
+                        If CurrentSample Mod SampleColumnStep = 0 Then
                             If (CShort(PrePerdivValue) + AvgArray(CurrentSample)) Mod 510 > 0 Then
                                 _displayGraphics.DrawLine(LinePen, CurrentPoint, DispHeight - PrePerdivValue \ DispDiv, CurrentSample, DispHeight - AvgArray(CurrentSample) \ DispDiv)
                             End If
@@ -546,51 +546,51 @@ Partial Public Class mainwin
         End If
 
         'points stuff
-        CurPeakPoint = LineDimArray(ZoomType) 'CurrentPsetWidth
+        DotSize = LineDimArray(ZoomType)
 
         If PsetPlot1.Checked Or MemoKey1.SelectedIndex > 0 Then
-            dispcolor = Functions.Colornum2red(ColorPset1.SelectedIndex)
-            inc_AverageCalcMode = Functions.Colornum2green(ColorPset1.SelectedIndex)
-            inc_AvgVMode = Functions.Colornum2blue(ColorPset1.SelectedIndex)
+            DotRed = Functions.Colornum2red(ColorPset1.SelectedIndex)
+            DotGreen = Functions.Colornum2green(ColorPset1.SelectedIndex)
+            DotBlue = Functions.Colornum2blue(ColorPset1.SelectedIndex)
             ' Dots are one pixel larger when the line uses the same colour.
-            If LinePlot1.Checked And currentcolorR = dispcolor And currentcolorG = inc_AverageCalcMode And currentcolorB = inc_AvgVMode Then CurPeakPoint = CurPeakPoint + 1
+            If LinePlot1.Checked And currentcolorR = DotRed And currentcolorG = DotGreen And currentcolorB = DotBlue Then DotSize = DotSize + 1
             If MemoKey1.SelectedIndex <= 1 Then
-                PsetPen.Color = Color.FromArgb(dispcolor * 255, inc_AverageCalcMode * 255, inc_AvgVMode * 255)
-                If NewDispDisp Then
+                PsetPen.Color = Color.FromArgb(DotRed * 255, DotGreen * 255, DotBlue * 255)
+                If KeepColumnSamples Then
                     For CurrentPoint = WindowStart To WindowEnd Step ArraySize
                         For CalibMed = 0 To (pointstepp - 1)
-                            If miniArray(CalibMed, CurrentPoint) Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - miniArray(CalibMed, CurrentPoint) \ DispDiv, CurPeakPoint, CurPeakPoint)
+                            If miniArray(CalibMed, CurrentPoint) Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - miniArray(CalibMed, CurrentPoint) \ DispDiv, DotSize, DotSize)
                         Next
                     Next
                 Else
                     If zoomstep > 1 Then
                         If Interpol1.SelectedIndex = 0 Then
                             For CurrentPoint = WindowStart To WindowEnd Step ArraySize
-                                If AvgArray(CurrentPoint) Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, CurPeakPoint, CurPeakPoint)
+                                If AvgArray(CurrentPoint) Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, DotSize, DotSize)
                             Next
                         Else
                             ' Interpolated columns are drawn with a dimmer pen, 150 against 255.
                             ' Real sample columns keep PsetPen.
-                            LinePen.Color = Color.FromArgb(150 * dispcolor, 150 * inc_AverageCalcMode, 150 * inc_AvgVMode)
+                            LinePen.Color = Color.FromArgb(150 * DotRed, 150 * DotGreen, 150 * DotBlue)
                             For CurrentPoint = WindowStart To WindowEnd Step ArraySize
                                 If AvgArray(CurrentPoint) Mod 255 > 0 Then
-                                    If CurrentPoint Mod PeakStart = 0 Then
-                                        _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, CurPeakPoint, CurPeakPoint)
+                                    If CurrentPoint Mod SampleColumnStep = 0 Then
+                                        _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, DotSize, DotSize)
                                     Else
-                                        _displayGraphics.DrawRectangle(LinePen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, CurPeakPoint, CurPeakPoint)
+                                        _displayGraphics.DrawRectangle(LinePen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, DotSize, DotSize)
                                     End If
                                 End If
                             Next
                         End If
                     Else
                         For CurrentPoint = WindowStart To WindowEnd Step ArraySize
-                            If AvgArray(CurrentPoint) Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, CurPeakPoint, CurPeakPoint)
+                            If AvgArray(CurrentPoint) Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, CurrentPoint, DispHeight - AvgArray(CurrentPoint) \ DispDiv, DotSize, DotSize)
                         Next
                     End If 'Overview
                 End If
             ElseIf MemoKey1.SelectedIndex = 2 And NewPlotCycle Then
                 ' Raster is redrawn only when a plot cycle starts.
-                ShowRastrByPsetGrading(WindowStart, WindowEnd, ArraySize, dispcolor, inc_AverageCalcMode, inc_AvgVMode)
+                ShowRastrByPsetGrading(WindowStart, WindowEnd, ArraySize, DotRed, DotGreen, DotBlue)
             ElseIf MemoKey1.SelectedIndex = 3 And NewPlotCycle Then
                 ShowRastrByPsetColor(WindowStart, WindowEnd, ArraySize)
             End If
@@ -598,7 +598,7 @@ Partial Public Class mainwin
 
         If GridFore.Checked Then DrawDisplayGrid()
 
-        If Dispnewled And MemoDepthFactor > 1 Then
+        If PersistenceOn And MemoDepthFactor > 1 Then
             ' Decay factor per call. MemoDepthFactor 4 gives 0.75.
             curpemp = (MemoDepthFactor - 1) / MemoDepthFactor
             If LeaveSingle1.Checked Then

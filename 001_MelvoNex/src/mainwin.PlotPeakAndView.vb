@@ -8,28 +8,28 @@ Partial Public Class mainwin
 	''' is fitted to the window, zoomed, counted for persistence and drawn into BitmapBuffer.
 	''' </summary>
 	Private Sub MakePlotPeak(ByVal hs() As Byte, ByRef Nchan As Byte, ByRef interlaced As Boolean)
-		Dim color2 As Integer 'green
-		Dim color3 As Integer 'blue
+		Dim PeakGreen As Integer
+		Dim PeakBlue As Integer
 		Dim brightness As Byte
-		Dim Hmsg As String
-		Dim Color1 As Integer
+		Dim ModeLabel As String
+		Dim PeakRed As Integer
 		Dim horstep As Integer
-		Dim PeakSample1 As Integer
-		Dim maxbill As Integer
-		Dim tempo As Single
+		Dim PairCount As Integer
+		Dim AlignedPairs As Integer
+		Dim LevelShift As Single
 		Dim byte21 As Integer
-		Dim bool21 As Boolean
+		Dim PersistenceOn As Boolean
 		Dim Lowsample As Integer
 		Dim Highsample As Integer
 		Dim hpos As Single
 		Dim horzoom As Single
 		Dim verzoom As Integer
 		Dim i As Integer
-		Dim topdata As Short
-		Dim lowdata As Short
-		Dim lastsampdata As Short
-		Dim lastlowsampdate As Short
-		Dim lastsampdata2 As Short
+		Dim MinLevel As Short
+		Dim MaxLevel As Short
+		Dim PrevMax As Short
+		Dim FirstPair As Short
+		Dim PrevMin As Short
 		' This holds 720 pairs, so PointsPerWinX must not exceed 720.
 		Dim interpbuffer(1440) As Byte
 		Dim xx As Short
@@ -37,8 +37,8 @@ Partial Public Class mainwin
 		Dim yStep As Short
 		Dim PeakWidth As Integer
 		Dim j As Integer
-		Dim bool2 As Boolean
-		Dim temp2 As Integer
+		Dim NewPlotCycle As Boolean
+		Dim PairOffset As Integer
 		Dim i2 As Integer
 		Dim persistfactor As Single
 
@@ -46,8 +46,8 @@ Partial Public Class mainwin
 		If UBound(hs) < 16 Then Exit Sub
 		horstep = GetHorStep()
 
-		PeakSample1 = UBound(hs) + 1
-		PeakSample1 = PeakSample1 \ 2 'Peak/2 samples for screen on Dual mode
+		PairCount = UBound(hs) + 1
+		PairCount = PairCount \ 2 'Peak/2 samples for screen on Dual mode
 		If interlaced Then
 			' Interlaced data has half the points per division, which doubles the zoom. With
 			' PointsPerDivX 30, HPointsPerDiv 60 and zoom 1, this gives 0.5 normally and 1.0
@@ -65,7 +65,7 @@ Partial Public Class mainwin
 				' and the odd byte the higher maximum, so the column envelope is kept. Writes land
 				' at or before the reads, so working in place is safe. Because hs is an array, the
 				' caller's data is overwritten.
-				For i = 0 To PeakSample1 - 1 Step 2
+				For i = 0 To PairCount - 1 Step 2
 					If (hs(2 * i) < hs(2 * i + 2)) Then
 						hs(i) = hs(2 * i)
 					Else
@@ -79,126 +79,126 @@ Partial Public Class mainwin
 					End If
 				Next
 				horzoom = horzoom * 2
-				PeakSample1 = PeakSample1 \ 2
+				PairCount = PairCount \ 2
 			Loop
-			Hmsg = "Ovrs"
+			ModeLabel = "Ovrs"
 		Else
-			Hmsg = "1:1"
+			ModeLabel = "1:1"
 		End If
 
 		'Adjust position
-		maxbill = 16 * (PeakSample1 \ 16)
+		AlignedPairs = 16 * (PairCount \ 16)
 		If horzoom = 1 Then
 			' A scroll value of 0 centres the window on the capture, and each 120 units shift it
-			' by half of (maxbill - PointsPerWinX). With 1000 pairs and a 240 point window, value
+			' by half of (AlignedPairs - PointsPerWinX). With 1000 pairs and a 240 point window, value
 			' 0 gives start 380 and value 120 gives start 0.
-			lastlowsampdate = PeakSample1 / 2 - (maxbill - PointsPerWinX) * (HScrollView.Value / HScrollViewMax) / 2 - PointsPerWinX \ 2
-			If PeakSample1 > PointsPerWinX Then
+			FirstPair = PairCount / 2 - (AlignedPairs - PointsPerWinX) * (HScrollView.Value / HScrollViewMax) / 2 - PointsPerWinX \ 2
+			If PairCount > PointsPerWinX Then
 				Lowsample = 0 'No horiziontal empty position
 				Highsample = PointsPerWinX - 1
-				System.Buffer.BlockCopy(hs, 2 * lastlowsampdate, interpbuffer, Lowsample * 2, PointsPerWinX * 2)
+				System.Buffer.BlockCopy(hs, 2 * FirstPair, interpbuffer, Lowsample * 2, PointsPerWinX * 2)
 			Else
-				Lowsample = (PointsPerWinX - PeakSample1) \ 2 'Horiziontal empty position
-				Highsample = (PointsPerWinX + PeakSample1) \ 2 - 1
-				System.Buffer.BlockCopy(hs, 0, interpbuffer, Lowsample * 2, PeakSample1 * 2)
+				Lowsample = (PointsPerWinX - PairCount) \ 2 'Horiziontal empty position
+				Highsample = (PointsPerWinX + PairCount) \ 2 - 1
+				System.Buffer.BlockCopy(hs, 0, interpbuffer, Lowsample * 2, PairCount * 2)
 			End If
 		Else
-			lastlowsampdate = PeakSample1 / 2 - (maxbill - PointsPerWinX / horzoom) * (HScrollView.Value / HScrollViewMax) / 2 - (PointsPerWinX \ 2) / horzoom
+			FirstPair = PairCount / 2 - (AlignedPairs - PointsPerWinX / horzoom) * (HScrollView.Value / HScrollViewMax) / 2 - (PointsPerWinX \ 2) / horzoom
 			byte21 = Math.Pow(2, CInt(registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "InterpolationPoints", "5"))) 'Determina il numero di punti a cui fare la media
-			If (byte21 > PeakSample1) Then byte21 = PeakSample1
-			If horzoom * PeakSample1 > PointsPerWinX Then
+			If (byte21 > PairCount) Then byte21 = PairCount
+			If horzoom * PairCount > PointsPerWinX Then
 				'All samples
 				Lowsample = 0
 				Highsample = PointsPerWinX - 1
 			Else
 				'Interpolation
-				Lowsample = CInt(PointsPerWinX - horzoom * PeakSample1) \ 2
-				Highsample = CInt(PointsPerWinX + horzoom * PeakSample1) \ 2 - 1
+				Lowsample = CInt(PointsPerWinX - horzoom * PairCount) \ 2
+				Highsample = CInt(PointsPerWinX + horzoom * PairCount) \ 2 - 1
 			End If
 
 			If Pinterpol1.SelectedIndex = 0 Then 'Interpolation = sampled ?
 				For i2 = Lowsample To Highsample Step horstep
-					hpos = i2 / horzoom + lastlowsampdate
-					temp2 = Int(hpos) + Int(hpos)
-					If hpos = temp2 / 2 Then
+					hpos = i2 / horzoom + FirstPair
+					PairOffset = Int(hpos) + Int(hpos)
+					If hpos = PairOffset / 2 Then
 						'Valore reale
-						interpbuffer(i2 + i2) = hs(temp2)
-						interpbuffer(i2 + i2 + 1) = hs(temp2 + 1)
-					ElseIf temp2 < hs.Length - 2 Then
+						interpbuffer(i2 + i2) = hs(PairOffset)
+						interpbuffer(i2 + i2 + 1) = hs(PairOffset + 1)
+					ElseIf PairOffset < hs.Length - 2 Then
 						' Between two pairs, the pair with the smaller spread is used. On a tie,
 						' the second one wins.
-						If Math.Abs(CShort(hs(temp2 + 1)) - hs(temp2)) < Math.Abs(CShort(hs(temp2 + 3)) - hs(temp2 + 2)) Then
-							interpbuffer(i2 + i2) = hs(temp2)
-							interpbuffer(i2 + i2 + 1) = hs(temp2 + 1)
+						If Math.Abs(CShort(hs(PairOffset + 1)) - hs(PairOffset)) < Math.Abs(CShort(hs(PairOffset + 3)) - hs(PairOffset + 2)) Then
+							interpbuffer(i2 + i2) = hs(PairOffset)
+							interpbuffer(i2 + i2 + 1) = hs(PairOffset + 1)
 						Else
-							interpbuffer(i2 + i2) = hs(temp2 + 2)
-							interpbuffer(i2 + i2 + 1) = hs(temp2 + 3)
+							interpbuffer(i2 + i2) = hs(PairOffset + 2)
+							interpbuffer(i2 + i2 + 1) = hs(PairOffset + 3)
 						End If
 					Else
 						'Ultimo valore
-						interpbuffer(i2 + i2) = hs(temp2)
-						interpbuffer(i2 + i2 + 1) = hs(temp2 + 1)
+						interpbuffer(i2 + i2) = hs(PairOffset)
+						interpbuffer(i2 + i2 + 1) = hs(PairOffset + 1)
 					End If
 				Next
-				Hmsg = "CpMn"
+				ModeLabel = "CpMn"
 			Else 'peak (column) mode
 				For i2 = Lowsample To Highsample Step horstep
-					hpos = i2 / horzoom + lastlowsampdate
-					temp2 = CShort(2 * Int(hpos))
+					hpos = i2 / horzoom + FirstPair
+					PairOffset = CShort(2 * Int(hpos))
 					' The last pair has no next one, so it is used as it is, as in the sampled case.
-					If hpos = temp2 / 2 OrElse temp2 >= hs.Length - 2 Then
-						interpbuffer(i2 + i2) = hs(temp2)
-						interpbuffer(i2 + i2 + 1) = hs(temp2 + 1)
+					If hpos = PairOffset / 2 OrElse PairOffset >= hs.Length - 2 Then
+						interpbuffer(i2 + i2) = hs(PairOffset)
+						interpbuffer(i2 + i2 + 1) = hs(PairOffset + 1)
 					Else
 						' Between two pairs, the envelope of both is used, as in the merge above.
-						If hs(temp2) < hs(temp2 + 2) Then
-							interpbuffer(i2 + i2) = hs(temp2)
+						If hs(PairOffset) < hs(PairOffset + 2) Then
+							interpbuffer(i2 + i2) = hs(PairOffset)
 						Else
-							interpbuffer(i2 + i2) = hs(temp2 + 2)
+							interpbuffer(i2 + i2) = hs(PairOffset + 2)
 						End If
 
-						If (hs(temp2 + 1) > hs(temp2 + 3)) Then
-							interpbuffer(i2 + i2 + 1) = hs(temp2 + 1)
+						If (hs(PairOffset + 1) > hs(PairOffset + 3)) Then
+							interpbuffer(i2 + i2 + 1) = hs(PairOffset + 1)
 						Else
-							interpbuffer(i2 + i2 + 1) = hs(temp2 + 3)
+							interpbuffer(i2 + i2 + 1) = hs(PairOffset + 3)
 						End If
 					End If
 				Next
-				Hmsg = "LnMx"
+				ModeLabel = "LnMx"
 			End If
 		End If
-		If (Ch1InterpTransparant.Text <> Hmsg) Then Ch1InterpTransparant.Text = Hmsg
+		If (Ch1InterpTransparant.Text <> ModeLabel) Then Ch1InterpTransparant.Text = ModeLabel
 
-		bool21 = (MemoKey1.SelectedIndex >= 2)
+		PersistenceOn = (MemoKey1.SelectedIndex >= 2)
 
 		'First plot
-		bool2 = (((AcquisitionCounter - 1) Mod AcquisitionPerPlot) = 0) Or (AcquisitionCounter < AcquisitionPerPlot) Or (Not bool21)
+		NewPlotCycle = (((AcquisitionCounter - 1) Mod AcquisitionPerPlot) = 0) Or (AcquisitionCounter < AcquisitionPerPlot) Or (Not PersistenceOn)
 
 		'Vertical zoom
 		verzoom = _verticalZoom
 		If verzoom > 1 Then
 			' A scroll value of 0 zooms about mid-scale 128. With zoom 2, Minimum 0 and value 80,
-			' tempo is -128: sample 160 maps to -64 and is clamped to 0, and sample 255 maps to
+			' LevelShift is -128: sample 160 maps to -64 and is clamped to 0, and sample 255 maps to
 			' 126.
-			tempo = 128.0! - 256.0! * (1.0! - 1.0! / verzoom) * verzoom * ScrollVzoom1.Value / (ScrollVzoom1Max - ScrollVzoom1.Minimum)
+			LevelShift = 128.0! - 256.0! * (1.0! - 1.0! / verzoom) * verzoom * ScrollVzoom1.Value / (ScrollVzoom1Max - ScrollVzoom1.Minimum)
 			For i2 = Lowsample To Highsample
-				temp2 = 2 * i2
-				xx = (interpbuffer(temp2) - 128) * verzoom + tempo
+				PairOffset = 2 * i2
+				xx = (interpbuffer(PairOffset) - 128) * verzoom + LevelShift
 				' Results are clamped to 0..255 because they are stored back into bytes.
 				If xx > 255 Then
-					interpbuffer(temp2) = 255
+					interpbuffer(PairOffset) = 255
 				ElseIf xx < 0 Then
-					interpbuffer(temp2) = 0
+					interpbuffer(PairOffset) = 0
 				Else
-					interpbuffer(temp2) = xx
+					interpbuffer(PairOffset) = xx
 				End If
-				xx = (interpbuffer(temp2 + 1) - 128) * verzoom + tempo
+				xx = (interpbuffer(PairOffset + 1) - 128) * verzoom + LevelShift
 				If xx > 255 Then
-					interpbuffer(temp2 + 1) = 255
+					interpbuffer(PairOffset + 1) = 255
 				ElseIf xx < 0 Then
-					interpbuffer(temp2 + 1) = 0
+					interpbuffer(PairOffset + 1) = 0
 				Else
-					interpbuffer(temp2 + 1) = xx
+					interpbuffer(PairOffset + 1) = xx
 				End If
 			Next
 		End If
@@ -206,22 +206,22 @@ Partial Public Class mainwin
 
 		' This must run before ClrDisplay, because ClrDisplay resets AcqModeChanged, which this
 		' call reads.
-		If (Nchan = 1) And bool2 Then Me.ClrStatBeforeNewPlot()
-		lastsampdata2 = interpbuffer(Lowsample * 2)
-		lastsampdata = interpbuffer(Lowsample * 2 + 1)
-		If bool21 Then
+		If (Nchan = 1) And NewPlotCycle Then Me.ClrStatBeforeNewPlot()
+		PrevMin = interpbuffer(Lowsample * 2)
+		PrevMax = interpbuffer(Lowsample * 2 + 1)
+		If PersistenceOn Then
 			For i2 = Lowsample To Highsample Step horstep
-				topdata = interpbuffer(i2 + i2)
-				lowdata = interpbuffer(i2 + i2 + 1)
+				MinLevel = interpbuffer(i2 + i2)
+				MaxLevel = interpbuffer(i2 + i2 + 1)
 				' Each column's range is stretched to touch the previous column, so steep edges
 				' are counted as a continuous trace. yStep lets the loop run in either direction.
-				If topdata > lastsampdata Then topdata = lastsampdata
-				If lowdata < lastsampdata2 Then lowdata = lastsampdata2
+				If MinLevel > PrevMax Then MinLevel = PrevMax
+				If MaxLevel < PrevMin Then MaxLevel = PrevMin
 
-				lastsampdata2 = interpbuffer(i2 + i2)
-				lastsampdata = interpbuffer(i2 + i2 + 1)
-				If topdata <= lowdata Then yStep = 1 Else yStep = -1
-				For yy = topdata To lowdata Step yStep
+				PrevMin = interpbuffer(i2 + i2)
+				PrevMax = interpbuffer(i2 + i2 + 1)
+				If MinLevel <= MaxLevel Then yStep = 1 Else yStep = -1
+				For yy = MinLevel To MaxLevel Step yStep
 					' Each hit adds MemoDepthFactor. DispCount keeps each column's peak, which
 					' ShowRastr* use to scale shading.
 					persistence.DispArray(i2, yy) += MemoDepthFactor
@@ -232,7 +232,7 @@ Partial Public Class mainwin
 		End If
 
 		' Index 1 keeps earlier traces on the bitmap until the acquisition mode changes.
-		If (Nchan = 1) And bool2 And ((MemoKey1.SelectedIndex <> 1) Or AcqModeChanged) Then
+		If (Nchan = 1) And NewPlotCycle And ((MemoKey1.SelectedIndex <> 1) Or AcqModeChanged) Then
 			ClrDisplay()
 			' A background grid is drawn before the trace, and a foreground grid after it.
 			If Not GridFore.Checked Then DrawDisplayGrid()
@@ -245,48 +245,48 @@ Partial Public Class mainwin
 		PeakWidth = CInt(registryuni.GetSetting(registryuni.RegistryFolder, "Plot1", "PeakWidth" & Str(ZoomType), CStr(IIf(ZoomType < 1, 1, ZoomType))))
 		If PeakWidth < horstep Then PeakWidth = horstep
 		' Color.FromArgb throws unless each product below stays within 0..255.
-		Color1 = Functions.Colornum2red(ColorPeak1.SelectedIndex)
-		color2 = Functions.Colornum2green(ColorPeak1.SelectedIndex)
-		color3 = Functions.Colornum2blue(ColorPeak1.SelectedIndex)
+		PeakRed = Functions.Colornum2red(ColorPeak1.SelectedIndex)
+		PeakGreen = Functions.Colornum2green(ColorPeak1.SelectedIndex)
+		PeakBlue = Functions.Colornum2blue(ColorPeak1.SelectedIndex)
 
-		If (MemoKey1.SelectedIndex = 2) And bool2 Then
-			ShowRastrByPsetGrading(Lowsample, Highsample, horstep, Color1, color2, color3)
-		ElseIf (MemoKey1.SelectedIndex = 3) And bool2 Then
+		If (MemoKey1.SelectedIndex = 2) And NewPlotCycle Then
+			ShowRastrByPsetGrading(Lowsample, Highsample, horstep, PeakRed, PeakGreen, PeakBlue)
+		ElseIf (MemoKey1.SelectedIndex = 3) And NewPlotCycle Then
 			ShowRastrByPsetColor(Lowsample, Highsample, horstep)
-		ElseIf bool2 Then
+		ElseIf NewPlotCycle Then
 			'Direct colors
-			PsetPen.Color = Color.FromArgb(Color1 * 255, color2 * 255, color3 * 255)
+			PsetPen.Color = Color.FromArgb(PeakRed * 255, PeakGreen * 255, PeakBlue * 255)
 
 			For i2 = Lowsample To Highsample Step horstep
-				topdata = interpbuffer(i2 + i2)
-				lowdata = interpbuffer(i2 + i2 + 1)
-				j = Math.Abs(topdata - lowdata)
+				MinLevel = interpbuffer(i2 + i2)
+				MaxLevel = interpbuffer(i2 + i2 + 1)
+				j = Math.Abs(MinLevel - MaxLevel)
 				' A peak narrower than one screen pixel is drawn as an outline square. Values 0
 				' and 255 are skipped, so clipped samples are not drawn.
 				If j \ DispDiv = 0 Then 'Full brightness
-					If topdata Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, i2, DispHeight - topdata \ DispDiv, PeakWidth, PeakWidth)
+					If MinLevel Mod 255 > 0 Then _displayGraphics.DrawRectangle(PsetPen, i2, DispHeight - MinLevel \ DispDiv, PeakWidth, PeakWidth)
 				Else
 					' BrightnessPeakTable is indexed by the spread 0..255, so it needs 256
 					' entries.
 					brightness = BrightnessPeakTable(j)
-					LineBrush.Color = Color.FromArgb(Color1 * brightness, color2 * brightness, color3 * brightness)
-					_displayGraphics.FillRectangle(LineBrush, i2, DispHeight - lowdata \ DispDiv, PeakWidth, j \ DispDiv)
+					LineBrush.Color = Color.FromArgb(PeakRed * brightness, PeakGreen * brightness, PeakBlue * brightness)
+					_displayGraphics.FillRectangle(LineBrush, i2, DispHeight - MaxLevel \ DispDiv, PeakWidth, j \ DispDiv)
 				End If
 
-				If topdata > lastsampdata Then
-					topdata = lastsampdata
+				If MinLevel > PrevMax Then
+					MinLevel = PrevMax
 					brightness = BrightnessPeakTable(j)
-					LinePen.Color = Color.FromArgb(Color1 * brightness, color2 * brightness, color3 * brightness)
-					_displayGraphics.DrawLine(LinePen, i2 - horstep, DispHeight - topdata \ DispDiv, i2, DispHeight - lowdata \ DispDiv)
-				ElseIf lowdata < lastsampdata2 Then
-					lowdata = lastsampdata2
+					LinePen.Color = Color.FromArgb(PeakRed * brightness, PeakGreen * brightness, PeakBlue * brightness)
+					_displayGraphics.DrawLine(LinePen, i2 - horstep, DispHeight - MinLevel \ DispDiv, i2, DispHeight - MaxLevel \ DispDiv)
+				ElseIf MaxLevel < PrevMin Then
+					MaxLevel = PrevMin
 					brightness = BrightnessPeakTable(j)
-					LinePen.Color = Color.FromArgb(Color1 * brightness, color2 * brightness, color3 * brightness)
-					_displayGraphics.DrawLine(LinePen, i2, DispHeight - topdata \ DispDiv, i2 - horstep, DispHeight - lowdata \ DispDiv)
+					LinePen.Color = Color.FromArgb(PeakRed * brightness, PeakGreen * brightness, PeakBlue * brightness)
+					_displayGraphics.DrawLine(LinePen, i2, DispHeight - MinLevel \ DispDiv, i2 - horstep, DispHeight - MaxLevel \ DispDiv)
 				End If
 
-				lastsampdata2 = interpbuffer(i2 + i2)
-				lastsampdata = interpbuffer(i2 + i2 + 1)
+				PrevMin = interpbuffer(i2 + i2)
+				PrevMax = interpbuffer(i2 + i2 + 1)
 			Next
 		End If
 		If GridFore.Checked Then DrawDisplayGrid()
@@ -295,7 +295,7 @@ Partial Public Class mainwin
 
 		' Decay follows drawing, so this frame shows undecayed counts. MemoDepthFactor 4 gives a
 		' factor of 0.75.
-		If bool21 And (MemoDepthFactor > 1) Then
+		If PersistenceOn And (MemoDepthFactor > 1) Then
 			persistfactor = CSng(MemoDepthFactor - 1) / CSng(MemoDepthFactor)
 			If LeaveSingle1.Checked Then
 				persistence.singlepersistence(Lowsample, Highsample, horstep, persistfactor)
