@@ -1,7 +1,5 @@
 Option Strict On
 
-#Const noCLIP = 1
-
 Imports OscilinkCE
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
@@ -9,7 +7,7 @@ Partial Public Class mainwin
 
 
     Private Sub ObexLinkDLL1_rollevent(ByRef InData() As Byte, ByRef EstimatedLen As Integer) Handles ObexLinkDLL1.RollEvent
-        Static nsmp, NewIndex As Integer
+        Static nsmp, DataLength As Integer
         Dim ch(-1) As Byte
         Static HorZoomCoef As Double
         Dim sample As Byte
@@ -17,8 +15,8 @@ Partial Public Class mainwin
         Static PreviousPeak As Byte
         Static ptoPeakcount As Byte
         Static ptoGrendcount As Byte
-        Static keepThread As Boolean
-        Dim OscilltraceAviable As Boolean
+        Static HeaderDone As Boolean
+        Dim TriggerOn As Boolean
 
         Static ch_meas(4) As Integer
         Static smp(4) As Short
@@ -29,7 +27,6 @@ Partial Public Class mainwin
         Static HeaderNum As Integer
         Static coef1 As Short
 
-        Dim pofsclone, ptocount As Integer
         Static RedLine, GrenLine, BluLine As Integer
         Static ColorPoint As Drawing.Color
         Static LineWid As Integer
@@ -39,7 +36,7 @@ Partial Public Class mainwin
         Static GraphHstep As Integer
 
         Static istart As Integer
-        Static multiframe As Byte
+        Static ChannelCount As Byte
         Static FirstSample As Boolean
         Static iOffsetAdjust As Integer
 
@@ -50,10 +47,10 @@ Partial Public Class mainwin
         ' A positive EstimatedLen starts a new transfer and gives its total byte count, header
         ' included. Buffered header bytes and the horizontal zoom are reset.
         If EstimatedLen > 0 Then
-            keepThread = False
+            HeaderDone = False
             ReDim binbuf(-1)
 
-            NewIndex = EstimatedLen
+            DataLength = EstimatedLen
 
             If HorZoomButton.Text <> "1x" Then
 
@@ -63,7 +60,7 @@ Partial Public Class mainwin
 
         End If
 
-        If keepThread = False Then
+        If Not HeaderDone Then
 
             If UBound(InData) >= 0 Then
                 Functions.AppendArray(binbuf, InData)
@@ -74,34 +71,34 @@ Partial Public Class mainwin
 
                     ' For a 16-bit header word, the top two bits give the channel count 1 to 4.
                     ' For example, &HC000 gives 3 + 1 = 4.
-                    multiframe = CByte(HeaderNum \ &H4000 + 1) 'frames each for one timer msec for one channel, 1 byte per channel per frame
+                    ChannelCount = CByte(HeaderNum \ &H4000 + 1) 'the top two bits of the header word hold the channel count minus one
 
-                    OscilltraceAviable = ((HeaderNum \ &H100) And &H30) <> 0
+                    TriggerOn = ((HeaderNum \ &H100) And &H30) <> 0
 
-                    If OscilltraceAviable = True Then
+                    If TriggerOn Then
                         ModeTransparant.ForeColor = Drawing.Color.White
                     Else
                         ModeTransparant.ForeColor = Drawing.Color.Red
                     End If
 
-                    NoTriggerTransparant.Visible = OscilltraceAviable = False And NoTriggerMsg.Checked 'csak OBEX el tudja dönteni (e.g.Preview)
+                    NoTriggerTransparant.Visible = Not TriggerOn And NoTriggerMsg.Checked 'csak OBEX el tudja dönteni (e.g.Preview)
 
 
                     ' The header is the 2-byte word plus one 2-byte word per channel, so 3
                     ' channels need 8 bytes. Until then, bytes keep accumulating in binbuf across
                     ' events.
-                    If UBound(binbuf) + 1 >= 2 + 2 * multiframe Then
+                    If UBound(binbuf) + 1 >= 2 + 2 * ChannelCount Then
 
                         totsmp = 0
                         nsmp = 0
-                        For arrch = 1 To multiframe
+                        For arrch = 1 To ChannelCount
                             ch_meas(arrch) = CInt(Functions.ArrayToNumber(binbuf, 2 * arrch, 2, False))
                             ' Bit &H100 of a channel word means that channel sends two bytes per
                             ' frame.
                             If (ch_meas(arrch) And &H100) = &H100 Then smp(arrch) = 2 Else smp(arrch) = 1
                             totsmp = CShort(totsmp + smp(arrch))
 
-                            ChTransparantSelect(ch_meas(arrch) And &H700, OscilltraceAviable And DevPrReg.Register_AP > 0, arrch)
+                            ChTransparantSelect(ch_meas(arrch) And &H700, TriggerOn And DevPrReg.Register_AP > 0, arrch)
 
                         Next
                         ' The counts become cumulative last-byte offsets within one frame, so the
@@ -110,17 +107,17 @@ Partial Public Class mainwin
                         ' offsets 0-1 to channel 1, 2 to channel 2 and 3-4 to channel 3. Channel 4
                         ' takes whatever lies above smp(3).
                         smp(1) = CShort(smp(1) - 1) 'mert 0-as értékű mindig a csatrda -1 (blank)
-                        If multiframe >= 2 Then smp(2) = CShort(smp(2) + smp(1))
-                        If multiframe >= 3 Then smp(3) = CShort(smp(3) + smp(2))
+                        If ChannelCount >= 2 Then smp(2) = CShort(smp(2) + smp(1))
+                        If ChannelCount >= 3 Then smp(3) = CShort(smp(3) + smp(2))
 
 
-                        ' NewIndex becomes the payload length. Example: EstimatedLen 2006 with two
+                        ' DataLength becomes the payload length. Example: EstimatedLen 2006 with two
                         ' one-byte channels leaves 2000 bytes, so 1000 samples per channel.
-                        NewIndex = NewIndex - (2 + 2 * multiframe)
+                        DataLength = DataLength - (2 + 2 * ChannelCount)
 
                         'total samples for each channel, per n sec
-                        If NewIndex \ totsmp <> ReceivedSamples Then
-                            ReceivedSamples = NewIndex \ totsmp
+                        If DataLength \ totsmp <> ReceivedSamples Then
+                            ReceivedSamples = DataLength \ totsmp
                             OknoCurSamples.Text = CStr(ReceivedSamples)
                             CalcZoomedSecPerDivSecOnCenterDiv()
                             HorLabelCalc()
@@ -192,7 +189,7 @@ Partial Public Class mainwin
 
                         ' From here on every event carries bare sample bytes with no header, until
                         ' a positive EstimatedLen starts a new transfer.
-                        keepThread = True 'both threads are needed for event message handle, the rolevent here on this thread, but also needed the GUI threat
+                        HeaderDone = True
                         istart = 0
 
                         ClrDisplay()
@@ -205,8 +202,8 @@ Partial Public Class mainwin
 
                     ' Unlike the completeness check above, this needs at least one byte past the
                     ' header.
-                    If UBound(binbuf) >= 2 + 2 * multiframe Then
-                        ch = Functions.MidArray(binbuf, 2 + 2 * multiframe, 0)  'cutting out the contents array itself from lead of the array until + number of channels
+                    If UBound(binbuf) >= 2 + 2 * ChannelCount Then
+                        ch = Functions.MidArray(binbuf, 2 + 2 * ChannelCount, 0)  'cutting out the contents array itself from lead of the array until + number of channels
 
                     End If
                 End If
@@ -258,12 +255,6 @@ Partial Public Class mainwin
                         Else
 
                             sample = ch(p2)
-
-                        End If
-
-                        If istart = LowFORs Then
-                            pofsclone = iOffsetAdjust
-                            ptocount = sample
 
                         End If
 
@@ -337,12 +328,6 @@ Partial Public Class mainwin
                                 sample = ptoGrendcount
                             End If
 
-
-                            If istart = LowFORs Then
-                                pofsclone = iOffsetAdjust
-                                ptocount = sample
-
-                            End If
 
 
                             'line normal!
@@ -484,7 +469,7 @@ Partial Public Class mainwin
             Display.Invalidate()
             ' Stppd shows once every payload byte announced by EstimatedLen has been processed,
             ' unless WorkMode is checked.
-            If nsmp >= NewIndex And WorkMode.CheckState = CheckState.Unchecked Then
+            If nsmp >= DataLength And WorkMode.CheckState = CheckState.Unchecked Then
                 ModeTransparant.Text = "Stppd"
                 ModeTransparant.ForeColor = Drawing.Color.White
             End If
@@ -527,8 +512,8 @@ Partial Public Class mainwin
 
 
     Private Sub PointPsetLine(ByRef x As Integer, ByRef y As Byte, ByRef BaseDrawWidth As Integer, ByRef Red As Integer, ByRef Green As Integer, ByRef Blue As Integer, ByRef ColorPoint As Drawing.Color, ByRef RealSample As Boolean)
-        Static UZOOMD As Short
-        Dim GrendBr As Short
+        Static LastY As Short
+        Dim Brightness As Short
         Dim color1 As Drawing.Color
         Dim UsedLineWid As Integer
 
@@ -536,21 +521,21 @@ Partial Public Class mainwin
 
             ' Brightness depends on the jump from the previous y, so steep edges shade differently
             ' from flat parts. The table needs 256 entries to cover a jump of 255.
-            GrendBr = BrightnessTable(Math.Abs(CShort(UZOOMD - y)))
+            Brightness = BrightnessTable(Math.Abs(CShort(LastY - y)))
             ' Color.FromArgb accepts only 0 to 255 per component, so each colour times the table
             ' value must stay within that range.
-            color1 = Drawing.Color.FromArgb(Red * GrendBr, Green * GrendBr, Blue * GrendBr)
-            Dim GrendOval1 As New Drawing.Pen(color1)
+            color1 = Drawing.Color.FromArgb(Red * Brightness, Green * Brightness, Blue * Brightness)
+            Dim SegmentPen As New Drawing.Pen(color1)
             ' A sum of 0 or 510 means both ends sit at the clamped bottom or top, and that segment
             ' is not drawn.
-            If (UZOOMD + y) Mod 510 > 0 Then
+            If (LastY + y) Mod 510 > 0 Then
                 ' Levels 0-255 divided by DispDiv give pixel rows, subtracted from DispHeight so
                 ' higher levels appear higher.
-                _displayGraphics.DrawLine(GrendOval1, x - 1, DispHeight - (UZOOMD \ DispDiv), x, DispHeight - (y \ DispDiv))
+                _displayGraphics.DrawLine(SegmentPen, x - 1, DispHeight - (LastY \ DispDiv), x, DispHeight - (y \ DispDiv))
             End If
-            GrendOval1.Dispose()
-            ' UZOOMD persists across calls and channels as the start of the next segment.
-            UZOOMD = y
+            SegmentPen.Dispose()
+            ' LastY persists across calls and channels as the start of the next segment.
+            LastY = y
         End If
 
         If PsetPlot1.Checked Then
@@ -573,49 +558,49 @@ Partial Public Class mainwin
 
 
     Private Sub PointPeakLine(ByRef x As Integer, ByRef yminh As Byte, ByRef ymaxh As Byte, ByRef Red As Integer, ByRef Green As Integer, ByRef Blue As Integer, ByRef RealSample As Boolean, ByRef FirstSample As Boolean)
-        Static UZOOMDMIN As Byte
-        Static UZOOMDMAX As Byte
-        Dim GrendBr As Short
+        Static LastMin As Byte
+        Static LastMax As Byte
+        Dim Brightness As Short
         Dim color1 As Drawing.Color
-        Dim grenline As Drawing.Pen
-        Dim HorZoomHalfDiv, HorZoomHalfDiv2 As Short
+        Dim BarPen As Drawing.Pen
+        Dim BarHigh, BarLow As Short
 
         ' After the first point, the bar is stretched to reach the previous bar's range, so a jump
         ' leaves no vertical gap. Example: previous 40-60 and new 100-120 draw 60 to 120.
         If FirstSample Then
-            HorZoomHalfDiv2 = yminh
-            HorZoomHalfDiv = ymaxh
+            BarLow = yminh
+            BarHigh = ymaxh
         Else
-            If yminh > UZOOMDMAX Then
-                HorZoomHalfDiv2 = UZOOMDMAX
+            If yminh > LastMax Then
+                BarLow = LastMax
             Else
-                HorZoomHalfDiv2 = yminh
+                BarLow = yminh
             End If
-            If ymaxh < UZOOMDMIN Then
-                HorZoomHalfDiv = UZOOMDMIN
+            If ymaxh < LastMin Then
+                BarHigh = LastMin
             Else
-                HorZoomHalfDiv = ymaxh
+                BarHigh = ymaxh
             End If
 
         End If
         ' The raw range is stored, not the stretched one.
-        UZOOMDMIN = yminh
-        UZOOMDMAX = ymaxh
+        LastMin = yminh
+        LastMax = ymaxh
         ' Shading follows bar length, and BrightnessPeakTable needs 256 entries.
-        GrendBr = BrightnessPeakTable(Math.Abs(CShort(HorZoomHalfDiv2 - HorZoomHalfDiv)))
-        color1 = Drawing.Color.FromArgb(Red * GrendBr, Green * GrendBr, Blue * GrendBr)
-        grenline = New Drawing.Pen(color1)
-        If HorZoomHalfDiv2 = HorZoomHalfDiv Then 'no line between points
+        Brightness = BrightnessPeakTable(Math.Abs(CShort(BarLow - BarHigh)))
+        color1 = Drawing.Color.FromArgb(Red * Brightness, Green * Brightness, Blue * Brightness)
+        BarPen = New Drawing.Pen(color1)
+        If BarLow = BarHigh Then 'no line between points
 
             ' A zero-length bar becomes a single dot, skipped at the clamped levels 0 and 255.
-            If HorZoomHalfDiv2 Mod 255 > 0 Then
-                _displayGraphics.DrawRectangle(grenline, x, DispHeight - (HorZoomHalfDiv2 \ DispDiv), 1, 1)
+            If BarLow Mod 255 > 0 Then
+                _displayGraphics.DrawRectangle(BarPen, x, DispHeight - (BarLow \ DispDiv), 1, 1)
             End If
         Else
 
-            _displayGraphics.DrawLine(grenline, x, DispHeight - (HorZoomHalfDiv2 \ DispDiv), x, DispHeight - (HorZoomHalfDiv \ DispDiv))
+            _displayGraphics.DrawLine(BarPen, x, DispHeight - (BarLow \ DispDiv), x, DispHeight - (BarHigh \ DispDiv))
         End If
-        grenline.Dispose()
+        BarPen.Dispose()
 
 
     End Sub
