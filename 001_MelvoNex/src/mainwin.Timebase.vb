@@ -76,30 +76,30 @@ Partial Public Class mainwin
     End Function
 
     Public Sub PutGetRegisterMCTSRS(ByRef UserNeedSecPerDiv As Double)
-        Dim A, A1, B, B1 As Double
+        Dim MaxClockMHz, MaxClockPeriod, MinClockMHz, MinClockPeriod As Double
 
         ' Stored values are turned into periods by 1e-6 / value, so a setting of 2 gives 0.5 µs.
-        ' A1 is the longest clock period and B1 the shortest; manual values are clamped to
-        ' MCl..MCh.
-        B = registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Minimum", "0")
+        ' MaxClockPeriod is the longest clock period and MinClockPeriod the shortest; manual values
+        ' are clamped to MCl..MCh.
+        MinClockMHz = registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Minimum", "0")
         ' A zero flag or a zero stored value keeps the device limit, which also keeps the division
         ' below away from zero.
-        If registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Manual min", "0") = 0 Or B = 0 Then
+        If registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Manual min", "0") = 0 Or MinClockMHz = 0 Then
             ' Register units are 1e-11 s, so an MCh of 100000 is 1 µs.
-            A1 = DevPrReg.Property_MCh / 100000000000.0#
+            MaxClockPeriod = DevPrReg.Property_MCh / 100000000000.0#
         Else
-            A1 = 0.000001 / B
-            If A1 > DevPrReg.Property_MCh / 100000000000.0# Then A1 = DevPrReg.Property_MCh / 100000000000.0#
-            If A1 < DevPrReg.Property_MCl / 100000000000.0# Then A1 = DevPrReg.Property_MCl / 100000000000.0#
+            MaxClockPeriod = 0.000001 / MinClockMHz
+            If MaxClockPeriod > DevPrReg.Property_MCh / 100000000000.0# Then MaxClockPeriod = DevPrReg.Property_MCh / 100000000000.0#
+            If MaxClockPeriod < DevPrReg.Property_MCl / 100000000000.0# Then MaxClockPeriod = DevPrReg.Property_MCl / 100000000000.0#
         End If
 
-        A = registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Maximum", "0")
-        If registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Manual max", "0") = 0 Or A = 0 Then
-            B1 = DevPrReg.Property_MCd / 100000000000.0#
+        MaxClockMHz = registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Maximum", "0")
+        If registryuni.GetSetting(registryuni.RegistryFolder, "MCUclock", "Manual max", "0") = 0 Or MaxClockMHz = 0 Then
+            MinClockPeriod = DevPrReg.Property_MCd / 100000000000.0#
         Else
-            B1 = 0.000001 / A
-            If B1 > DevPrReg.Property_MCh / 100000000000.0# Then B1 = DevPrReg.Property_MCh / 100000000000.0#
-            If B1 < DevPrReg.Property_MCl / 100000000000.0# Then B1 = DevPrReg.Property_MCl / 100000000000.0#
+            MinClockPeriod = 0.000001 / MaxClockMHz
+            If MinClockPeriod > DevPrReg.Property_MCh / 100000000000.0# Then MinClockPeriod = DevPrReg.Property_MCh / 100000000000.0#
+            If MinClockPeriod < DevPrReg.Property_MCl / 100000000000.0# Then MinClockPeriod = DevPrReg.Property_MCl / 100000000000.0#
         End If
 
         ' The first pass halves this, so the search starts at 16 * 2^MemoDepth points per division
@@ -111,33 +111,33 @@ Partial Public Class mainwin
             HPointsPerDiv = HPointsPerDiv \ 2 'пробуем сменить количество точек на экран
             ' Stops when the time per division exceeds HPointsPerDiv samples of 2^24 longest clock
             ' periods each. With HPointsPerDiv at 0 this holds for any non-negative request.
-            If UserNeedSecPerDiv >= HPointsPerDiv * A1 * 16777216 Then
+            If UserNeedSecPerDiv >= HPointsPerDiv * MaxClockPeriod * 16777216 Then
                 AnyBox.InfoBox("Time/div not supported.", AnyBox.DefaultCaption)
                 Exit While
             End If
 
             ' Modes are tried from the longest sample period down. A branch is taken when the
-            ' requested sample period is at least the register value / 256 * B1, matching
+            ' requested sample period is at least the register value / 256 * MinClockPeriod, matching
             ' SecPerSample = TS / 256 * MC.
-            If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TPl / 256.0#) * B1 Then
-                If SetupMCTSslow(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TPl, 2147483647, B1, A1) Then Exit While
+            If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TPl / 256.0#) * MinClockPeriod Then
+                If SetupMCTSslow(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TPl, 2147483647, MinClockPeriod, MaxClockPeriod) Then Exit While
                 GoTo try_again
             End If
 
-            If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TOl / 256.0#) * B1 Then
-                If SetupMCTSslow(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TOl, 2147483647, B1, A1) Then Exit While
+            If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TOl / 256.0#) * MinClockPeriod Then
+                If SetupMCTSslow(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TOl, 2147483647, MinClockPeriod, MaxClockPeriod) Then Exit While
                 GoTo try_again
             End If
 
-            If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TMh / 256.0#) * B1 Then
-                If UserNeedSecPerDiv >= HPointsPerDiv * (MinVariableCLperSMP() / 256.0#) * B1 Then
-                    If SetupMCTSfast(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TOv, B1, A1) Then Exit While
+            If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TMh / 256.0#) * MinClockPeriod Then
+                If UserNeedSecPerDiv >= HPointsPerDiv * (MinVariableCLperSMP() / 256.0#) * MinClockPeriod Then
+                    If SetupMCTSfast(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TOv, MinClockPeriod, MaxClockPeriod) Then Exit While
                     GoTo try_again
                 End If
 
-                ' RIS is tried only when enabled and reachable with the longest clock period A1.
-                If EnableRIS.CheckState = CheckState.Checked And UserNeedSecPerDiv <= HPointsPerDiv * (DevPrReg.Property_TMh / 256.0#) * A1 Then
-                    If SetupMCTSris(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TMl, DevPrReg.Property_TMh, B1, A1) Then Exit While
+                ' RIS is tried only when enabled and reachable with the longest clock period.
+                If EnableRIS.CheckState = CheckState.Checked And UserNeedSecPerDiv <= HPointsPerDiv * (DevPrReg.Property_TMh / 256.0#) * MaxClockPeriod Then
+                    If SetupMCTSris(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TMl, DevPrReg.Property_TMh, MinClockPeriod, MaxClockPeriod) Then Exit While
                     GoTo try_again
                 Else
                     ' These branches give up at 16 points per division. The TPl and TOl branches
@@ -152,8 +152,8 @@ Partial Public Class mainwin
             End If
 
             If Me.EnableRIS.CheckState = CheckState.Checked Then
-                If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TMl / 256.0#) * B1 Then
-                    If SetupMCTSris(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TMl, DevPrReg.Property_TMh, B1, A1) Then Exit While
+                If UserNeedSecPerDiv >= HPointsPerDiv * (DevPrReg.Property_TMl / 256.0#) * MinClockPeriod Then
+                    If SetupMCTSris(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TMl, DevPrReg.Property_TMh, MinClockPeriod, MaxClockPeriod) Then Exit While
                     GoTo try_again
                 Else
                     If HPointsPerDiv = 16 Then
@@ -164,8 +164,8 @@ Partial Public Class mainwin
                     End If
                 End If
             Else
-                If UserNeedSecPerDiv >= HPointsPerDiv * (MinVariableCLperSMP() / 256.0#) * B1 Then
-                    If SetupMCTSfast(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TOv, B1, A1) Then Exit While
+                If UserNeedSecPerDiv >= HPointsPerDiv * (MinVariableCLperSMP() / 256.0#) * MinClockPeriod Then
+                    If SetupMCTSfast(UserNeedSecPerDiv / HPointsPerDiv, DevPrReg.Property_TOv, MinClockPeriod, MaxClockPeriod) Then Exit While
                     GoTo try_again
                 Else
                     If HPointsPerDiv = 16 Then
@@ -258,9 +258,9 @@ try_again:
 
         NeedSamplesPerWin = HPointsPerDiv * DivPerWinX
         ' With maximum clock, TS is the largest multiple of LevelPerWinY not above CInt(sample
-        ' period * 256 / B1). Otherwise TS is the next multiple of 256 above the rounded sample
-        ' period * 256 / A1 (700 gives 768), which keeps MC below A1; raising TS to MinRegister_TS
-        ' only lowers MC further.
+        ' period * 256 / MinimumClockPeriod). Otherwise TS is the next multiple of 256 above the
+        ' rounded sample period * 256 / MaximumClockPeriod (700 gives 768), which keeps MC below
+        ' MaximumClockPeriod; raising TS to MinRegister_TS only lowers MC further.
         If MaximizeClock.CheckState = CheckState.Checked Then
             'если запрошена максимальная скорость и точек больше чем умещается в хорошей (малой) TS на экран то
             NewRegister_TS = LevelPerWinY * (CInt(UserNeedSecPerSample * 256 / MinimumClockPeriod) \ LevelPerWinY)
@@ -313,7 +313,7 @@ try_again:
             NewRegister_TS = r * LevelPerWinY
 
             ' Steps down to the next lower set bit of variants until MC (period * 256 / TS)
-            ' reaches B1. With no lower bit, r becomes -1 and the last TS is kept.
+            ' reaches MinimumClockPeriod. With no lower bit, r becomes -1 and the last TS is kept.
             While Not (UserNeedSecPerSample * 256 / NewRegister_TS >= MinimumClockPeriod) 'если запрошено на 1 +-100 разу точек больше чем влезает...
                 r = r - 1
                 For r = r To 0 Step -1
@@ -334,8 +334,8 @@ try_again:
             Next r
 
             ' Starts from the lowest set bit in 0..28, or 29 if none is set. The loop then climbs
-            ' to higher set bits until MC drops below A1, and ends once no set bit up to 30 is
-            ' left.
+            ' to higher set bits until MC drops below MaximumClockPeriod, and ends once no set bit
+            ' up to 30 is left.
             NewRegister_TS = r * LevelPerWinY
             If NewRegister_TS = 0 Then NewRegister_TS = 128
 
