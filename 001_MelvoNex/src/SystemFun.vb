@@ -40,7 +40,7 @@ L0:
     ''' </summary>
     Public Sub PreventPowerOFF()
         ' coredll.dll exists only on Windows CE, so no native call is made on the desktop.
-        If OsFramework.Desktop = False Then
+        If Not OsFramework.Desktop Then
             SafeNativeMethods.SystemIdleTimerReset()
 
         End If
@@ -61,7 +61,7 @@ L0:
     ''' policy.
     ''' </summary>
     Public Sub BackLightAutoOFF(ByVal fenable As Boolean)
-        If OsFramework.Desktop = False Then
+        If Not OsFramework.Desktop Then
             If fenable Then    'set BackLight to automatic variation (default return to normal conditions)
                 ' POWER_NAME marks the first argument as a device name rather than a handle.
                 SafeNativeMethods.SetDevicePower("BKL1:", POWER_NAME, DevicePowerState.Unspecified)

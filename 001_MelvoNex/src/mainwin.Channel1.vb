@@ -419,7 +419,7 @@ L0:
 
 		' Ch1modeChanged is set while UpdateWithNew_O1 applies a register value, so nothing is
 		' sent back during that time.
-		If Ch1modeChanged = False Then
+		If Not Ch1modeChanged Then
 			' DC sets no coupling bit. F+ sets both filter masks, and each other filter label sets
 			' at most one.
 			If Input1.Text = "GND" Then tempVal = ByteMask1(0)

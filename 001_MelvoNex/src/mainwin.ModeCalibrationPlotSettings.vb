@@ -24,7 +24,6 @@ Partial Public Class mainwin
         FreeAutoNorm_SelectedIndexChanged(FreeAutoNorm, New System.EventArgs())
     End Sub
     Private Sub ShowAutoNormTriggerRun()
-        Dim TempInt As Integer
         Select Case FreeAutoNorm.SelectedIndex
             Case 0 : ModeTransparant.Text = "Auto" : ModeTransparant.ForeColor = Color.White
             Case 1 : ModeTransparant.Text = "Norm" : ModeTransparant.ForeColor = Color.White
@@ -49,7 +48,7 @@ Partial Public Class mainwin
         ' The first call always calibrates. Later calls calibrate only when CalibrAtKeyStart is
         ' checked. Even then, RIS below ScrollTimeDiv 8 and AC input are skipped unless their own
         ' boxes are checked.
-        If WasCalibration = False Then
+        If Not WasCalibration Then
             ObexLinkDLL1.CommandToScope("C", False, False, False)
             ' The delay text is multiplied by 1000, so "1.5" gives 1500. Text that is not numeric
             ' throws InvalidCastException.
@@ -62,7 +61,7 @@ Partial Public Class mainwin
         End If
     End Sub
     Private Sub ForceRunCalibration()
-        If ObexLinkDLL1.AutoCommandEnable = True Then ObexLinkDLL1.CommandToScope("C", True, False, False)
+        If ObexLinkDLL1.AutoCommandEnable Then ObexLinkDLL1.CommandToScope("C", True, False, False)
     End Sub
     Public Sub SetupPeriodicCalibration()
         ' RIS and AC runs are calibrated only with their own boxes, as ForceSingleCalibration does.
@@ -83,7 +82,7 @@ Partial Public Class mainwin
         ' When online this only closes the session. Otherwise it opens one and offers the port
         ' setup if that fails.
         If Online() Then ObexLinkDLL1.EndSession() : Exit Sub
-        If ObexLinkDLL1.InitSession() = False Then If YesOlvNoBox("Port unaccessible! Setup?", "PortSetup") = vbYes Then ObexLinkDLL1.WinVisible = True
+        If Not ObexLinkDLL1.InitSession() Then If YesOlvNoBox("Port unaccessible! Setup?", "PortSetup") = vbYes Then ObexLinkDLL1.WinVisible = True
     End Sub
     Private Sub LinkSetup_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkSetup.Click
         ObexLinkDLL1.WinVisible = True
@@ -91,7 +90,7 @@ Partial Public Class mainwin
     Private Sub KeyStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles KeyStart.Click
         RestoreLiveAttrib() : ForceSingleCalibration() : ModeTransparant.Text = "Strtd"
         ModeTransparant.ForeColor = Color.White : NoTriggerTransparant.Visible = False
-        If CLRbyKeyStart.Checked = True Then ClrDisplay() : Display.Invalidate() : Delay(1)
+        If CLRbyKeyStart.Checked Then ClrDisplay() : Display.Invalidate() : Delay(1)
         ObexLinkDLL1.CommandToScope("D", False, True, True)
     End Sub
     Private Sub PutGetRegisterRT()
@@ -262,15 +261,13 @@ Partial Public Class mainwin
         LeaveSingle1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "Leave Single", Bool2str(True)))
     End Sub
     Private Sub TogglePsetVector()
-        Dim Temp1 As Boolean : Temp1 = True
-        ' Temp1 is always True, so each test reduces to PsetPlot1.Checked.
-        Select Case (Temp1 = PsetPlot1.Checked) And Not LinePlot1.Checked
+        Select Case PsetPlot1.Checked And Not LinePlot1.Checked
             Case True : LinePlot1.Checked = Not LinePlot1.Checked : linePlot1_Click(LinePlot1, New System.EventArgs())
             Case Else
-                Select Case (Temp1 = PsetPlot1.Checked) And LinePlot1.Checked
+                Select Case PsetPlot1.Checked And LinePlot1.Checked
                     Case True : PsetPlot1.Checked = Not PsetPlot1.Checked : PsetPlot1_Click(PsetPlot1, New System.EventArgs())
                     Case Else
-                        Select Case (Temp1 = Not PsetPlot1.Checked) And LinePlot1.Checked
+                        Select Case (Not PsetPlot1.Checked) And LinePlot1.Checked
                             Case True : LinePlot1.Checked = Not LinePlot1.Checked : linePlot1_Click(LinePlot1, New System.EventArgs())
                             Case Else : PsetPlot1.Checked = Not PsetPlot1.Checked : PsetPlot1_Click(PsetPlot1, New System.EventArgs())
                         End Select
@@ -280,14 +277,14 @@ Partial Public Class mainwin
     Private Sub linePlot1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LinePlot1.Click
         SaveSetting(RegistryFolder, "Plot1", "Line", Bool2str(LinePlot1.Checked))
         ' At least one of line or pixel stays checked.
-        If (PsetPlot1.Checked Or LinePlot1.Checked) = False Then PsetPlot1.Checked = True : SaveSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(True))
+        If Not (PsetPlot1.Checked Or LinePlot1.Checked) Then PsetPlot1.Checked = True : SaveSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(True))
     End Sub
     Private Sub Colorline1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ColorLine1.SelectedIndexChanged
-        If ClickPossible = False Then Exit Sub
+        If Not ClickPossible Then Exit Sub
         SaveSetting(RegistryFolder, "Plot1", "LineColor", CStr(ColorLine1.SelectedIndex))
     End Sub
     Private Sub LineWidth1_ValueChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LineWidth1.ValueChanged
-        If ClickPossible = False Then Exit Sub
+        If Not ClickPossible Then Exit Sub
         ' The width is kept per ZoomType, which must be 0 to 4 to match the startup load.
         SaveSetting(RegistryFolder, "Plot1", "LineWidth" & Str(ZoomType), Str(LineWidth1.Value)) : LineDimArray(ZoomType) = LineWidth1.Value
     End Sub
@@ -303,22 +300,22 @@ Partial Public Class mainwin
     Private Sub PsetPlot1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PsetPlot1.Click
         SaveSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(PsetPlot1.Checked))
         ' At least one of line or pixel stays checked.
-        If (PsetPlot1.Checked Or LinePlot1.Checked) = False Then LinePlot1.Checked = True : SaveSetting(RegistryFolder, "Plot1", "Line", Bool2str(True))
+        If Not (PsetPlot1.Checked Or LinePlot1.Checked) Then LinePlot1.Checked = True : SaveSetting(RegistryFolder, "Plot1", "Line", Bool2str(True))
     End Sub
     Private Sub ColorPset1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ColorPset1.SelectedIndexChanged
-        If ClickPossible = False Then Exit Sub
+        If Not ClickPossible Then Exit Sub
         SaveSetting(RegistryFolder, "Plot1", "PixelColor", Str(ColorPset1.SelectedIndex))
     End Sub
     Private Sub ColorPeak1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ColorPeak1.SelectedIndexChanged
-        If ClickPossible = False Then Exit Sub
+        If Not ClickPossible Then Exit Sub
         SaveSetting(RegistryFolder, "Plot1", "PeakColor", Str(ColorPeak1.SelectedIndex))
     End Sub
     Private Sub PeakWidth1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PeakWidth1.ValueChanged
-        If ClickPossible = False Then Exit Sub
+        If Not ClickPossible Then Exit Sub
         SaveSetting(RegistryFolder, "Plot1", "PeakWidth" & Str(ZoomType), Str(PeakWidth1.Value)) : PeakDimArray(ZoomType) = PeakWidth1.Value
     End Sub
     Private Sub PlotSpeed1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PlotSpeed1.SelectedIndexChanged
-        If ClickPossible = False Then Exit Sub
+        If Not ClickPossible Then Exit Sub
         SaveSetting(RegistryFolder, "Plot1", "Speed" & Str(ZoomType), Str(PlotSpeed1.SelectedIndex))
     End Sub
     Private Sub Interpol1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Interpol1.SelectedIndexChanged
@@ -343,7 +340,6 @@ Partial Public Class mainwin
         SaveSetting(RegistryFolder, "Plot1", "ExternalDivider", Str(DividerMenu1.SelectedIndex)) : GetExtDivider1()
         CalcExtVoltPerDivVoltOnCenterDiv1() : CalcZoomedVoltPerDivVoltOnCenterDiv1() : VertLabelCalc1()
     End Sub
-    '=================rr7 intens===========
     Private Sub MemoKey1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MemoKey1.SelectedIndexChanged
         SetMemoMode() : SaveSetting(RegistryFolder, "Plot1", "Persistence", Str(MemoKey1.SelectedIndex))
     End Sub

@@ -76,7 +76,7 @@ Partial Public Class mainwin
         End If 'hires mode
         ' Screen columns per sample. Below 1, several samples share one column.
         zoomstep = PointsPerDivX / HPointsPerDiv * _horizontalZoom
-        KeepColumnSamples = zoomstep < 1 And ((PeakDecimation1.Checked) And NoSimpleMode = False)
+        KeepColumnSamples = zoomstep < 1 And (PeakDecimation1.Checked And Not NoSimpleMode)
         If zoomstep < 1 Then
             ' Sample offset added to each column's first sample. It starts from the buffer centre
             ' and is shifted by the scroll value scaled by 1/120. setpt is Short, so the result is
@@ -357,7 +357,7 @@ Partial Public Class mainwin
         ' AcquisitionPerPlot, or always when not accumulating. With AcquisitionPerPlot 4, counters
         ' 1, 5 and 9 start a cycle. AcquisitionPerPlot must not be 0, because integer Mod by zero
         ' throws.
-        NewPlotCycle = ((AcquisitionCounter - 1) Mod (AcquisitionPerPlot) = 0 Or AcquisitionCounter < AcquisitionPerPlot Or (PersistenceOn = False))
+        NewPlotCycle = ((AcquisitionCounter - 1) Mod (AcquisitionPerPlot) = 0 Or AcquisitionCounter < AcquisitionPerPlot Or (Not PersistenceOn))
         ' Vertical offset that keeps the window centred under zoom. At _verticalZoom 1 it is 0. At
         ' zoom 2 with scroll 0 it is -32768, so value 32768 maps to 32768 and mid-screen stays
         ' mid-screen. The scroll term moves the window by up to 65536*(zoom-1).
@@ -472,10 +472,10 @@ Partial Public Class mainwin
         ' it to tell them from interpolated columns.
         SampleColumnStep = IIf(ArraySize > zoomstep, ArraySize, zoomstep)
         ' MemoKey1 index 1 keeps earlier traces on screen unless the acquisition mode changed.
-        If Nchan = 1 And NewPlotCycle And (MemoKey1.SelectedIndex <> 1 Or AcqModeChanged = True) Then
+        If Nchan = 1 And NewPlotCycle And (MemoKey1.SelectedIndex <> 1 Or AcqModeChanged) Then
             ClrDisplay()
             ' Grid goes under the trace here, or over it at the end when GridFore is checked.
-            If GridFore.Checked = False Then DrawDisplayGrid()
+            If Not GridFore.Checked Then DrawDisplayGrid()
         End If
         Display.Image = BitmapBuffer
         _displayGraphics?.Dispose() : _displayGraphics = Graphics.FromImage(Display.Image)

@@ -11,7 +11,7 @@ Partial Public Class mainwin
         RestorePacket = False
         Dim sattrib(-1) As Byte
         If Len(namefile) > 0 Then
-            If IO.File.Exists(namefile) = True Then
+            If IO.File.Exists(namefile) Then
                 Dim myDir As New IO.FileInfo(namefile)
                 Dim MyFileLength As Long = myDir.Length()
                 Dim FileData() As Byte
@@ -94,7 +94,7 @@ Partial Public Class mainwin
     Private Sub KeyPlay_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles KeyPlay.Click
         ' Playback is refused while recording is active.
-        If MultiBinFileRecording = True Then Exit Sub
+        If MultiBinFileRecording Then Exit Sub
         If FrameQTY > 0 Then
             WorkMode.CheckState = System.Windows.Forms.CheckState.Unchecked : SetupWorkMode()
             PlayingInProgress = True
@@ -112,18 +112,18 @@ Partial Public Class mainwin
     Private Sub KeyRec_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles KeyRec.Click
         ' Recording cannot start while playing or while already recording.
-        If MultiBinFileRecording = True Or PlayTimer.Enabled Then Exit Sub
+        If MultiBinFileRecording Or PlayTimer.Enabled Then Exit Sub
         RecordStartResume(False)
     End Sub
     Private Sub KeyRecFile_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles KeyRecFile.Click
-        If MultiBinFileRecording = True Or PlayTimer.Enabled Then Exit Sub
+        If MultiBinFileRecording Or PlayTimer.Enabled Then Exit Sub
         RecordStartResume(True)
     End Sub
     Private Sub RecordStartResume(ByRef RecToFile As Boolean)
         ' While the blink timer is running, a recording is only paused. Pressing Rec again resumes
         ' it without resetting counters or opening a new file.
-        If TimerRecBlink.Enabled = False Then
+        If Not TimerRecBlink.Enabled Then
             If RecToFile Then
                 Dim st As String
                 Dim sf As String
@@ -261,7 +261,7 @@ toshow:
                 RecorderStatus.Text = OnlyFileName(LastFileName) & "," & Str(FrameQTY) & " frames"
             End If
         End If
-        If PlayingInProgress = True Then
+        If PlayingInProgress Then
             PlayingInProgress = False
         End If
     End Sub
@@ -360,7 +360,7 @@ toshow:
         WasAutoCom = False
         sf = FileSaveDialog("Welvovia data files (*.osc)|*.osc")
         If Len(sf) > 0 Then
-            If isMulti = True Then
+            If isMulti Then
                 ' A multiframe save needs at least two frames.
                 If FrameQTY > 1 Then
                     Dim st() As Byte = String2ascArray("welvovia")

@@ -74,7 +74,7 @@ Partial Public Class mainwin
             AddHandler itCont.KeyDown, AddressOf mainwin_KeyDown
         Next
 
-        If Desktop = True Then ObexLinkDLL1.WinVisible = True
+        If Desktop Then ObexLinkDLL1.WinVisible = True
 
         ' Resize events raised while the form is loading are ignored until this point, so
         ' MakeScreen never runs before the settings above are loaded.
@@ -323,7 +323,7 @@ Partial Public Class mainwin
     Private Sub MakeScreenWithDivXpossibleChange()
 
         ' This stays False until Form_load finishes, so resizes during startup do nothing.
-        If ClickPossible <> True Then Exit Sub
+        If Not ClickPossible Then Exit Sub
 
         Dim oldDivPerWinX As Integer
         oldDivPerWinX = DivPerWinX
@@ -332,7 +332,7 @@ Partial Public Class mainwin
 
         ' Sampling is reprogrammed only when the number of horizontal divisions changed and the
         ' device is online.
-        If oldDivPerWinX <> DivPerWinX And Online() = True Then
+        If oldDivPerWinX <> DivPerWinX And Online() Then
             PutGetRegisterMCTSRS(CalcUserNeedSecPerDiv())
         End If
     End Sub
