@@ -57,18 +57,4 @@ Public Class IntroWin
         InfoLabel.Text = "Loading" & StrDup(numUpdates Mod 12, ".")
     End Sub
 
-    Private Sub IntroWin_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        If e.KeyCode = System.Windows.Forms.Keys.Up Then
-        End If
-        If e.KeyCode = System.Windows.Forms.Keys.Down Then
-        End If
-
-        If e.KeyCode = System.Windows.Forms.Keys.Left Then
-        End If
-        If e.KeyCode = System.Windows.Forms.Keys.Right Then
-        End If
-        If e.KeyCode = System.Windows.Forms.Keys.Enter Then
-        End If
-    End Sub
-
 End Class

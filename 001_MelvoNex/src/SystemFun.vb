@@ -25,9 +25,7 @@ Module systemfun
 #Region "Get CPU speed"
     Public Sub GetCPUspeedMGZ()
 
-        OsFramework.CPUspeedMGZ = CInt("200")
-        On Error GoTo L0
-L0:
+        OsFramework.CPUspeedMGZ = 200
     End Sub
 
 #End Region

@@ -100,7 +100,7 @@ Partial Public Class mainwin
 		Call SetComboSelectedIndex(TrigFilter1, registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "TrigSpeed", "0"))
 		Call SetupTriggerCompensation()
 
-		TrigLev1.Text = registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "TrigPoz", Str(CShort(127)))
+		TrigLev1.Text = registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "TrigPoz", Str(127))
 
 		TrigPolar1.Text = registryuni.GetSetting(registryuni.RegistryFolder, "Ch1", "TrigRiseFall", "/")
 		Call SetTrigIndPicture()
@@ -123,7 +123,6 @@ L0:
 	Private Sub PutGetRegisterV1()
 		Dim TempNum2 As Integer
 		Dim mySVolt As Single
-		Dim tempSingle As Single
 		Dim tempInt As Integer
 
 		TempNum2 = scrollCH1.Value
@@ -148,9 +147,8 @@ L0:
 			Call CalcZoomedVoltPerDivVoltOnCenterDiv1()
 
 			' Offline, the offset may range over one full screen either side of zero.
-			tempSingle = 1
-			MaxVoltOnCenterADC1 = tempSingle * intVoltPerADC1
-			MinVoltOnCenterADC1 = -tempSingle * intVoltPerADC1
+			MaxVoltOnCenterADC1 = intVoltPerADC1
+			MinVoltOnCenterADC1 = -intVoltPerADC1
 			Call VertLabelCalc1()
 			Call SetLineNul1()
 			Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "VoltPerDiv", CStr(TempNum2))
@@ -510,7 +508,6 @@ L0:
 	'--------
 	Private Sub PutGetRegisterM1() Handles NIpeak1.Click
 		Dim tempVal As Byte
-		Dim tempStr As String
 
 		Select Case ChMode1.Text
 			Case "Smpl"
@@ -526,8 +523,7 @@ L0:
 		End Select
 
 		If (Online()) Then
-			tempStr = "M1"
-			Call ObexLinkDLL1.PutGetOnebyteRegister(tempStr, tempVal)
+			Call ObexLinkDLL1.PutGetOnebyteRegister("M1", tempVal)
 		Else
 			DevPrReg.Register_M1 = tempVal
 		End If

@@ -11,16 +11,6 @@ Partial Public Class mainwin
 
 #Region " Windows Form Designer generated code "
 
-	'TabPage1
-	'End TabPage1
-
-	'TabPage_norm_avg
-
-
-	'TabPage_Peak
-	'TabPage_Device
-	'TabPage_Device - Ver -->
-	'TabPage_Device - Ver <--
 	'TabPage_Clock
 	''' <summary>
 	''' MaximizeClock and the two MCU clock value boxes below are Public, unlike most controls here,
@@ -49,8 +39,6 @@ Partial Public Class mainwin
     Public WithEvents Label46 As System.Windows.Forms.Label
     Public WithEvents Label1_6 As System.Windows.Forms.Label
     Public WithEvents Label48 As System.Windows.Forms.Label
-	'TabPage_Memory
-
 
 #End Region
 

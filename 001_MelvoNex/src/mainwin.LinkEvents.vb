@@ -7,8 +7,6 @@ Partial Public Class mainwin
     Private Sub ObexLinkDLL1_HeaderEvent(ByRef NamePRC As String, ByVal PRSM() As Byte, ByRef WasShowedAsRoll As Boolean) Handles ObexLinkDLL1.HeaderEvent
         If PRSM.Rank = 0 Then ReDim PRSM(-1)
         If Not AutoPowerOFF.Checked Then Call PreventPowerOFF()
-        Dim str1 As String
-        Dim str2 As String
         Select Case NamePRC
             Case "D"
                 ' An empty "D" packet means no trigger occurred and goes to the else branch.
@@ -33,12 +31,10 @@ Partial Public Class mainwin
                         Call ClrDisplayAndStat()
                         Display.Invalidate()
                     Else
-                        Dim msg As Integer
                         ' The label stays hidden for the delay and is shown again below only if
                         ' NoTriggerMsg is checked.
                         NoTriggerTransparant.Visible = False
-                        msg = 10
-                        Call Delay(msg)
+                        Call Delay(10)
                     End If
                     With NoTriggerTransparant
                         .Visible = NoTriggerMsg.Checked
@@ -259,9 +255,7 @@ Partial Public Class mainwin
                 Call UpdateWithNew_S1()
             ' An unknown header only raises a message box and changes no state.
             Case Else
-                str1 = "Unknown header identifier=" & NamePRC
-                str2 = "OBEX reseiving error"
-                InfoBox(str1, str2)
+                InfoBox("Unknown header identifier=" & NamePRC, "OBEX reseiving error")
         End Select
     End Sub
 
@@ -269,9 +263,7 @@ Partial Public Class mainwin
         LinkControl.Text = "Disconnect"
         KeyConnect.Text = "Connected"
 
-        Dim str1 As String
-        str1 = "Device message: " & vbCrLf & message
-        InfoBox(str1, DefaultCaption)
+        InfoBox("Device message: " & vbCrLf & message, DefaultCaption)
     End Sub
 
     Private Sub ObexLinkDLL1_StartSessionEvent() Handles ObexLinkDLL1.StartSessionEvent
@@ -322,14 +314,13 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub ObexLinkDLL1_NoWelvoviaFoundEvent() Handles ObexLinkDLL1.NoWelvoviaFoundEvent
-        Dim msg, tstr As String
+        Dim msg As String
 
         ' Port setup is offered only when the port window is not already open.
         If Not ObexLinkDLL1.WinVisible Then
             msg = "No answer. Check device power and cable." & Chr(&HD) & Chr(&HA) & _
                 "Setup another port number?"
-            tstr = "PortSetup"
-            If (YesOlvNoBox(msg, tstr)) = MsgBoxResult.Yes Then ObexLinkDLL1.WinVisible = True
+            If YesOlvNoBox(msg, "PortSetup") = MsgBoxResult.Yes Then ObexLinkDLL1.WinVisible = True
         End If
     End Sub
 
@@ -339,11 +330,9 @@ Partial Public Class mainwin
         Call EraseCaches()
         KeyStart.Enabled = False
         WorkMode.Enabled = False
-        Dim obtime As Integer
 
         ' The connect key reappears only after a 300 delay.
-        obtime = 300
-        Call Delay(obtime)
+        Call Delay(300)
         KeyConnect.Visible = True
     End Sub
 

@@ -354,10 +354,8 @@ toshow:
     End Sub
     Public Sub SaveFile(ByRef isMulti As Boolean)
         Dim FramePtr As Integer
-        Dim WasAutoCom As Boolean
         Dim sf As String
         Dim RR() As Byte
-        WasAutoCom = False
         sf = FileSaveDialog("Welvovia data files (*.osc)|*.osc")
         If Len(sf) > 0 Then
             If isMulti Then
@@ -412,8 +410,7 @@ toshow:
             Else
                  If UBound(lastsampledata) >= 0 Then
                     Dim myfile2 As New IO.FileStream(sf, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.ReadWrite)
-                    Dim UUU() As Byte = MakeHeader()
-                    Dim ZZ() As Byte = ArraySumma(UUU, lastsampledata)
+                    Dim ZZ() As Byte = ArraySumma(MakeHeader(), lastsampledata)
                     myfile2.Write(ZZ, 0, UBound(ZZ) + 1)
                     myfile2.Close()
                     InfoBox("Last packet saved in" & Chr(13) & Chr(10) & sf, "BinFileWrited")
@@ -423,16 +420,12 @@ toshow:
 
             End If
         End If
-
-        If WasAutoCom Then
-            ObexLinkDLL1.AutoCommandEnable = True
-        End If
     End Sub
     Private Function MakeHeader() As Byte()
-        Dim AttribForPocket() As Byte = CreateAttribForPacket()
+        Dim AttribForPacket() As Byte = CreateAttribForPacket()
         Dim TT() As Byte = String2ascArray("welvovia")
-        AddByteToArray(TT, UBound(AttribForPocket) + 1)
-        AppendArray(TT, AttribForPocket)
+        AddByteToArray(TT, UBound(AttribForPacket) + 1)
+        AppendArray(TT, AttribForPacket)
         Return TT
 
     End Function

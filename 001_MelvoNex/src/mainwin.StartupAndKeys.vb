@@ -16,10 +16,7 @@ Imports Microsoft.VisualBasic.Constants
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
     Public WithEvents ObexLinkDLL1 As OscilinkCE.ClassOBEX
-#End Region
 
     Public Shared Sub StartSplash()
         splash = New MelvoNex.IntroWin(300)
@@ -350,20 +347,19 @@ Partial Public Class mainwin
     ''' and 260 gives 240. Anything below 240 gives 200.
     ''' </summary>
     Private Function SnapToStandardWidth(ByVal size As Integer) As Integer
-        Dim i As Integer = size
-        If i >= 800 Then
+        If size >= 800 Then
             Return 800
-        ElseIf i >= 640 Then
+        ElseIf size >= 640 Then
             Return 640
-        ElseIf i >= 480 Then
+        ElseIf size >= 480 Then
             Return 480
-        ElseIf i >= 400 Then
+        ElseIf size >= 400 Then
             Return 400
-        ElseIf i >= 320 Then
+        ElseIf size >= 320 Then
             Return 320
-        ElseIf i >= 272 Then
+        ElseIf size >= 272 Then
             Return 272
-        ElseIf i >= 240 Then
+        ElseIf size >= 240 Then
             Return 240
         Else
             Return 200

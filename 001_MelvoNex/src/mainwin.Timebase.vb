@@ -5,44 +5,36 @@ Partial Public Class mainwin
 
     Public Sub SetupTimeDiv()
         Dim RegIsRead As Boolean
-        Dim s As String
 
         If Online() Then
             RegIsRead = False
 
             If Not Fl_MCl Then
-                s = "MCl"
-                ObexLinkDLL1.GetPropertyFromScope(s)
+                ObexLinkDLL1.GetPropertyFromScope("MCl")
                 RegIsRead = True
             End If
             If Not Fl_MCh Then
-                s = "MCh"
-                ObexLinkDLL1.GetPropertyFromScope(s)
+                ObexLinkDLL1.GetPropertyFromScope("MCh")
                 RegIsRead = True
             End If
             If Not Fl_TOv Then
-                s = "TOv"
-                ObexLinkDLL1.GetPropertyFromScope(s)
+                ObexLinkDLL1.GetPropertyFromScope("TOv")
                 RegIsRead = True
             End If
             If Not Fl_TOl Then
-                s = "TOl"
-                ObexLinkDLL1.GetPropertyFromScope(s)
+                ObexLinkDLL1.GetPropertyFromScope("TOl")
                 RegIsRead = True
             End If
             If Not Fl_TMl Then
-                s = "TMl"
-                ObexLinkDLL1.GetPropertyFromScope(s)
+                ObexLinkDLL1.GetPropertyFromScope("TMl")
                 RegIsRead = True
             End If
             If Not Fl_TMh Then
-                s = "TMh"
-                ObexLinkDLL1.GetPropertyFromScope(s)
+                ObexLinkDLL1.GetPropertyFromScope("TMh")
                 RegIsRead = True
             End If
             If Not Fl_TPl Then
-                s = "TPl"
-                ObexLinkDLL1.GetPropertyFromScope(s)
+                ObexLinkDLL1.GetPropertyFromScope("TPl")
                 RegIsRead = True
             End If
 

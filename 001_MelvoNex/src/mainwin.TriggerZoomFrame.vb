@@ -3,16 +3,6 @@ Imports OscilinkCE
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
 
-#Region "Controls"
-#End Region
-
-#Region "Functions External"
-#End Region
-
-#Region "Private Vars"
-
-#End Region
-
     ' Function that sets the register and changes the trigger line so the displayed value is correct
     Public Sub PutGetRegisterT1()
         ' T1 holds HysteresisF1 at ByteMask1(0), HysteresisR1 at ByteMask1(2), polarity at
@@ -154,7 +144,7 @@ Partial Public Class mainwin
         registryuni.SaveSetting(registryuni.RegistryFolder, "Sampling", "RollEn", Bool2str(ParallPlotEn.Checked))
         RePlotShowTime.Enabled = ParallPlotEn.Checked
         ' Roll is enabled only when both real-time drawing and parallel plot are checked.
-        ObexLinkDLL1.RollEnabled = CBool(RealtmDraw.CheckState = CheckState.Checked And ParallPlotEn.Checked)
+        ObexLinkDLL1.RollEnabled = RealtmDraw.CheckState = CheckState.Checked And ParallPlotEn.Checked
     End Sub
 
     Public Sub RePlotShowTime_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles RePlotShowTime.SelectedIndexChanged
@@ -232,7 +222,7 @@ Partial Public Class mainwin
         ' before then neither redraw nor overwrite saved positions.
         If ClickPossible Then
             Call HzoomChanged()
-            registryuni.SaveSetting(registryuni.RegistryFolder, "Hor", "HorZoom" & Format(Val(_horizontalZoom)) & "Poz", Str(HScrollView.Value))
+            registryuni.SaveSetting(registryuni.RegistryFolder, "Hor", "HorZoom" & Format(_horizontalZoom) & "Poz", Str(HScrollView.Value))
         End If
     End Sub
 
@@ -389,7 +379,6 @@ Partial Public Class mainwin
         If ActiveChannels = 1 Then
             ' With one channel the samples start right after the 4-byte header.
             plot(1) = MidArray(sampledata, 2 + 2 * ActiveChannels, 0)
-        Else
         End If
 
         ' one run on each active channel
