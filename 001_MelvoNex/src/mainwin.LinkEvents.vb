@@ -4,25 +4,25 @@ Imports OscilinkCE
 Partial Public Class mainwin
     Inherits System.Windows.Forms.Form
 
-    Private Sub ObexLinkDLL1_HeaderEvent(ByRef NamePRC As String, ByVal PRSM() As Byte, ByRef WasShowedAsRoll As Boolean) Handles ObexLinkDLL1.HeaderEvent
-        If PRSM.Rank = 0 Then ReDim PRSM(-1)
+    Private Sub ObexLinkDLL1_HeaderEvent(ByRef NameOfPropRegCmd As String, ByVal BodyOfPropRegCmd() As Byte, ByRef WasShowedAsRoll As Boolean) Handles ObexLinkDLL1.HeaderEvent
+        If BodyOfPropRegCmd.Rank = 0 Then ReDim BodyOfPropRegCmd(-1)
         If Not AutoPowerOFF.Checked Then Call PreventPowerOFF()
-        Select Case NamePRC
+        Select Case NameOfPropRegCmd
             Case "D"
                 ' An empty "D" packet means no trigger occurred and goes to the else branch.
-                If UBound(PRSM) >= 0 Then
+                If UBound(BodyOfPropRegCmd) >= 0 Then
                     ' A packet already drawn in roll mode is redrawn only when RollReDrawShowTime
                     ' is positive. Invalidate forces the repaint before Delay holds it on screen.
                     If Not WasShowedAsRoll Then
-                        Call DisplaySampleData(PRSM)
+                        Call DisplaySampleData(BodyOfPropRegCmd)
                     ElseIf RollReDrawShowTime > 0 Then
-                        Call DisplaySampleData(PRSM)
+                        Call DisplaySampleData(BodyOfPropRegCmd)
                         Display.Invalidate()
                         Call Delay(RollReDrawShowTime)
                     End If
                     ' The packet is kept even when roll mode skipped drawing it.
-                    lastsampledata = PRSM
-                    If MultiBinFileRecording Then RecordFrame(PRSM, CreateAttribForPacket())
+                    lastsampledata = BodyOfPropRegCmd
+                    If MultiBinFileRecording Then RecordFrame(BodyOfPropRegCmd, CreateAttribForPacket())
                 Else
                     With ModeTransparant
                         .ForeColor = Color.Red
@@ -48,27 +48,27 @@ Partial Public Class mainwin
                     End With
                 End If
             Case "VHW"
-                DevPrReg.Property_VHW = ASCarray2string(PRSM)
+                DevPrReg.Property_VHW = ASCarray2string(BodyOfPropRegCmd)
                 With DevProperty_VHW
                     .Text = (DevPrReg.Property_VHW)
                 End With
             Case "VSW"
-                DevPrReg.Property_VSW = ASCarray2string(PRSM)
+                DevPrReg.Property_VSW = ASCarray2string(BodyOfPropRegCmd)
                 With DevProperty_VSW
                     .Text = (DevPrReg.Property_VSW)
                 End With
             Case "VSN"
-                DevPrReg.Property_VSN = ASCarray2string(PRSM)
+                DevPrReg.Property_VSN = ASCarray2string(BodyOfPropRegCmd)
                 With DevProperty_VSN
                     .Text = (DevPrReg.Property_VSN)
                 End With
             Case "VNM"
-                DevPrReg.Property_VNM = ASCarray2string(PRSM)
+                DevPrReg.Property_VNM = ASCarray2string(BodyOfPropRegCmd)
                 With DevProperty_VNM
                     .Text = (DevPrReg.Property_VNM)
                 End With
             Case "MCd"      'Default Clock MCU
-                DevPrReg.Property_MCd = ArrayToUSHORT(PRSM)
+                DevPrReg.Property_MCd = ArrayToUSHORT(BodyOfPropRegCmd)
                 ' Values of 100 or less leave the labels unchanged, which also keeps the division
                 ' away from zero. For MCd = 2000 the frequency box shows 50 and the period box
                 ' shows 20.
@@ -81,7 +81,7 @@ Partial Public Class mainwin
                     End With
                 End If
             Case "MCl"      'Slower Clock MCU
-                DevPrReg.Property_MCl = ArrayToUSHORT(PRSM)
+                DevPrReg.Property_MCl = ArrayToUSHORT(BodyOfPropRegCmd)
                 If DevPrReg.Property_MCl > 100 Then
                     With ClockMCUmaxF
                         .Text = Int(100000 / DevPrReg.Property_MCl)
@@ -96,7 +96,7 @@ Partial Public Class mainwin
                 Fl_MCl = True
                 Call FirstTimeSetupMCTSRS()
             Case "MCh"      'Faster Clock MCU
-                DevPrReg.Property_MCh = ArrayToUSHORT(PRSM)
+                DevPrReg.Property_MCh = ArrayToUSHORT(BodyOfPropRegCmd)
                 If DevPrReg.Property_MCh > 100 Then
                     With ClockMCUminF
                         .Text = Int(100000 / DevPrReg.Property_MCh)
@@ -108,12 +108,12 @@ Partial Public Class mainwin
                 Fl_MCh = True
                 Call FirstTimeSetupMCTSRS()
             Case "TOv"      'TOv is variation of TOl
-                DevPrReg.Property_TOv = ArrayToUINT(PRSM)
+                DevPrReg.Property_TOv = ArrayToUINT(BodyOfPropRegCmd)
                 Fl_TOv = True
                 Call FirstTimeSetupMCTSRS()
                 Call DisplayProperty_TOv(DevPrReg.Property_TOv)
             Case "TOl"      'Time of Operation
-                DevPrReg.Property_TOl = ArrayToUINT(PRSM)
+                DevPrReg.Property_TOl = ArrayToUINT(BodyOfPropRegCmd)
                 Fl_TOl = True
                 Call FirstTimeSetupMCTSRS()
                 With DevProperty_TOl
@@ -121,49 +121,49 @@ Partial Public Class mainwin
                     .Text = Format(DevPrReg.Property_TOl / 256, "0.00")
                 End With
             Case "TMl"      'Slowest Clock
-                DevPrReg.Property_TMl = ArrayToUINT(PRSM)
+                DevPrReg.Property_TMl = ArrayToUINT(BodyOfPropRegCmd)
                 Fl_TMl = True
                 Call FirstTimeSetupMCTSRS()
                 With DevProperty_TMl
                     .Text = Format(DevPrReg.Property_TMl / 256, "0.00")
                 End With
             Case "TMh"      'Fastest Clock
-                DevPrReg.Property_TMh = ArrayToUINT(PRSM)
+                DevPrReg.Property_TMh = ArrayToUINT(BodyOfPropRegCmd)
                 Fl_TMh = True
                 Call FirstTimeSetupMCTSRS()
                 With DevProperty_TMh
                     .Text = Format(DevPrReg.Property_TMh / 256, "0.00")
                 End With
             Case "TPl"      'Longest periodical PRN cycle
-                DevPrReg.Property_TPl = ArrayToUINT(PRSM)
+                DevPrReg.Property_TPl = ArrayToUINT(BodyOfPropRegCmd)
                 Fl_TPl = True
                 Call FirstTimeSetupMCTSRS()
             Case "TCh"      'Terminal counter
-                DevPrReg.Property_TCh = ArrayToUSHORT(PRSM)
+                DevPrReg.Property_TCh = ArrayToUSHORT(BodyOfPropRegCmd)
                 ' The cache slot is chosen by the current TS mode and channel, so TS must already
                 ' hold this session's value when TCh arrives. EraseCaches resets TS to 0.
                 DevPrReg.Cache_TCh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) = DevPrReg.Property_TCh
                 Call UpdateWithNew_TCh()
             Case "QSh"      'Equivalent reg QS
-                DevPrReg.Property_QSh = ArrayToUSHORT(PRSM)
+                DevPrReg.Property_QSh = ArrayToUSHORT(BodyOfPropRegCmd)
                 DevPrReg.Cache_QSh(CacheMd_index(DevPrReg.Register_TS), CacheCh_index()) = DevPrReg.Property_QSh
                 Call UpdateWithNew_QSh()
             Case "P1h"      'Shift_Y_1 upper level
-                DevPrReg.Property_P1h = ArrayToSHORT(PRSM)
+                DevPrReg.Property_P1h = ArrayToSHORT(BodyOfPropRegCmd)
                 Call UpdateWithNew_P1h()
                 ' The cache is keyed by the current V1 division knob. The hit flag lets a later
                 ' lookup tell a stored 0 from an empty slot.
                 DevPrReg.Cache_P1h(FindKnopByV1div()) = DevPrReg.Property_P1h
                 DevPrReg.CacheHit_P1h(FindKnopByV1div()) = True
             Case "P1l"      'Shift_Y_1 lower level
-                DevPrReg.Property_P1l = ArrayToSHORT(PRSM)
+                DevPrReg.Property_P1l = ArrayToSHORT(BodyOfPropRegCmd)
                 Call UpdateWithNew_P1l()
                 DevPrReg.Cache_P1l(FindKnopByV1div()) = DevPrReg.Property_P1l
                 DevPrReg.CacheHit_P1l(FindKnopByV1div()) = True
             Case "D1m"      'Only one color conversion table per sample
-                DevPrReg.Property_D1m = ArrayToUSHORT(PRSM)
+                DevPrReg.Property_D1m = ArrayToUSHORT(BodyOfPropRegCmd)
             Case "MC"       'Base Clock Period Register
-                DevPrReg.Register_MC = ArrayToUSHORT(PRSM)
+                DevPrReg.Register_MC = ArrayToUSHORT(BodyOfPropRegCmd)
                 ' AcqModeChanged is raised only by registers that alter acquisition. AP, AR, RT,
                 ' TA, TW and D1m leave it alone.
                 AcqModeChanged = True
@@ -179,7 +179,7 @@ Partial Public Class mainwin
                 End If
                 Call UpdateWithNew_MC()
             Case "TS"       'Sampling Period Register
-                DevPrReg.Register_TS = ArrayToUINT(PRSM)
+                DevPrReg.Register_TS = ArrayToUINT(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 With ClockPerSampleCur
                     ' TS is shown in units of 256. From 255 up only the whole part (TS \ 256) is
@@ -188,74 +188,74 @@ Partial Public Class mainwin
                     .Text = Str(IIf(DevPrReg.Register_TS >= 255, DevPrReg.Register_TS \ 256, Microsoft.VisualBasic.Left(CStr(DevPrReg.Register_TS / 256), 5)))
                 End With
                 Call UpdateWithNew_TS()
-            Case "RS"       'Trigger start register
-                DevPrReg.Register_RS = ArrayToBYTE(PRSM)
+            Case "RS"       'Run mode bits: RIS, paralysed wait, roll
+                DevPrReg.Register_RS = ArrayToBYTE(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_RS()
-            Case "AP"       'Flag register of caps crossing Pinia (up rising)
-                DevPrReg.Register_AP = ArrayToBYTE(PRSM)
+            Case "AP"       'Averages per acquisition minus one
+                DevPrReg.Register_AP = ArrayToBYTE(BodyOfPropRegCmd)
                 Call UpdateWithNew_AP()
-            Case "AR"       'Flag register of caps crossing Rooma (down rising)
-                DevPrReg.Register_AR = ArrayToBYTE(PRSM)
+            Case "AR"       'RIS averages minus one
+                DevPrReg.Register_AR = ArrayToBYTE(BodyOfPropRegCmd)
                 Call UpdateWithNew_AR()
-            Case "RT"       'Register of caps crossing Rima (trigg level)
-                DevPrReg.Register_RT = ArrayToBYTE(PRSM)
+            Case "RT"       'Trigger mode: Auto, Norm, Free or Wait
+                DevPrReg.Register_RT = ArrayToBYTE(BodyOfPropRegCmd)
                 Call UpdateWithNew_RT()
-            Case "QS"       'Size of traffic during operation period
-                DevPrReg.Register_QS = ArrayToUSHORT(PRSM)
+            Case "QS"       'Samples per acquisition
+                DevPrReg.Register_QS = ArrayToUSHORT(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_QS()
-            Case "TD"       'Downcounting
-                DevPrReg.Register_TD = ArrayToUINT(PRSM)
+            Case "TD"       'Trigger delay
+                DevPrReg.Register_TD = ArrayToUINT(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_TD()
-            Case "TC"       'Size of tx block
-                DevPrReg.Register_TC = ArrayToUSHORT(PRSM)
+            Case "TC"       'Pre-trigger samples
+                DevPrReg.Register_TC = ArrayToUSHORT(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_TC()
-            Case "TA"       'Precise timer
-                DevPrReg.Register_TA = ArrayToUINT(PRSM)
+            Case "TA"       'Auto trigger timeout
+                DevPrReg.Register_TA = ArrayToUINT(BodyOfPropRegCmd)
                 Call UpdateWithNew_TA()
-            Case "TW"       '16-bit timer
-                DevPrReg.Register_TW = ArrayToUINT(PRSM)
+            Case "TW"       'Wait trigger timeout
+                DevPrReg.Register_TW = ArrayToUINT(BodyOfPropRegCmd)
                 Call UpdateWithNew_TW()
-            Case "O1"       'Color line and vect. of cols
-                DevPrReg.Register_O1 = ArrayToBYTE(PRSM)
+            Case "O1"       'Input coupling and filters
+                DevPrReg.Register_O1 = ArrayToBYTE(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_O1()
-            Case "V1"       'Vert. scale of the 1-st colour and presampling levels of converters
-                DevPrReg.Register_V1 = ArrayToUSHORT(PRSM)
+            Case "V1"       'Volts per division of channel 1
+                DevPrReg.Register_V1 = ArrayToUSHORT(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_V1()
                 With Vdiv1cur
                     .Text = CStr(DevPrReg.Register_V1)
                 End With
-            Case "P1"       'Vert. offset of the 1-nd colour and bound of samples
-                DevPrReg.Register_P1 = ArrayToSHORT(PRSM)
+            Case "P1"       'Vertical offset of channel 1
+                DevPrReg.Register_P1 = ArrayToSHORT(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_P1()
                 With Offs1cur
                     .Text = CStr(DevPrReg.Register_P1)
                 End With
-            Case "M1"       'Num of bits for samples 0-1, op registers and coupling
-                DevPrReg.Register_M1 = ArrayToBYTE(PRSM)
+            Case "M1"       'Acquisition mode of channel 1
+                DevPrReg.Register_M1 = ArrayToBYTE(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_M1()
                 With OknoBytesPerSample
                     ' Bit 0 of M1 selects 2 bytes per sample; when clear, 1 byte.
                     .Text = Str(IIf(DevPrReg.Register_M1 And &H1, 2, 1))
                 End With
-            Case "T1"       'Sync of turnings on
-                DevPrReg.Register_T1 = ArrayToBYTE(PRSM)
+            Case "T1"       'Trigger edge, hysteresis and filter
+                DevPrReg.Register_T1 = ArrayToBYTE(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_T1()
-            Case "S1"       'Bitmap of turning on chs
-                DevPrReg.Register_S1 = ArrayToBYTE(PRSM)
+            Case "S1"       'Trigger level
+                DevPrReg.Register_S1 = ArrayToBYTE(BodyOfPropRegCmd)
                 AcqModeChanged = True
                 Call UpdateWithNew_S1()
             ' An unknown header only raises a message box and changes no state.
             Case Else
-                InfoBox("Unknown header identifier=" & NamePRC, "OBEX reseiving error")
+                InfoBox("Unknown header identifier=" & NameOfPropRegCmd, "OBEX reseiving error")
         End Select
     End Sub
 

@@ -113,10 +113,10 @@ Partial Public Class mainwin
     Public Sub PutGetRegisterTW()
         If Online() Then ObexLinkDLL1.PutGetFourbyteRegister("TW", CalculateTATWTD("TimeoutWait")) Else DevPrReg.Register_TW = CalculateTATWTD("TimeoutWait")
     End Sub
-    Private Function CalculateTATWTD(ByRef vetka As String) As Long
+    Private Function CalculateTATWTD(ByRef settingKey As String) As Long
         ' If the registry has no value, TimeoutWait defaults to 100000 and the other keys default
         ' to 0. Str adds a leading space, which CDbl accepts.
-        Dim result As Double = CDbl(GetSetting(RegistryFolder, "Mode", vetka, Str(IIf(vetka = "TimeoutWait", 100000, 0))))
+        Dim result As Double = CDbl(GetSetting(RegistryFolder, "Mode", settingKey, Str(IIf(settingKey = "TimeoutWait", 100000, 0))))
         If DevPrReg.Register_MC > 0 Then
             ' The scale comes from Register_MC when it is positive, otherwise from Property_MCd,
             ' otherwise from a fixed factor.
