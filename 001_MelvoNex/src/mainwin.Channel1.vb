@@ -121,19 +121,19 @@ L0:
 		If ClickPossible Then Call PutGetRegisterV1()
 	End Sub
 	Private Sub PutGetRegisterV1()
-		Dim TempNum2 As Integer
+		Dim KnobPos As Integer
 		Dim mySVolt As Single
 		Dim tempInt As Integer
 
-		TempNum2 = scrollCH1.Value
+		KnobPos = scrollCH1.Value
 
 		' Positions 0..8 use table entries 1..9 divided by 1000, and positions 9..12 reuse entries
 		' 1..4 as whole volts. mySVolt is the voltage over all eight divisions.
-		Select Case TempNum2
+		Select Case KnobPos
 			Case 0 To 8
-				mySVolt = (CSng(WelvoviaStepDiv(TempNum2 + 1)) / 1000 * 8)
+				mySVolt = (CSng(WelvoviaStepDiv(KnobPos + 1)) / 1000 * 8)
 			Case 9 To 12
-				mySVolt = CSng(WelvoviaStepDiv(TempNum2 - 8)) * 8
+				mySVolt = CSng(WelvoviaStepDiv(KnobPos - 8)) * 8
 		End Select
 		If Online() Then
 			' Online, only the register is written, as millivolts per division, and the local
@@ -151,11 +151,11 @@ L0:
 			MinVoltOnCenterADC1 = -intVoltPerADC1
 			Call VertLabelCalc1()
 			Call SetLineNul1()
-			Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "VoltPerDiv", CStr(TempNum2))
+			Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "VoltPerDiv", CStr(KnobPos))
 		End If
 	End Sub
 	Private Sub UpdateWithNew_V1()
-		Dim tempAns As Integer
+		Dim KnobPos As Integer
 
 		' Register_V1 is millivolts per division. For example, 500 gives 0.5 * 8 = 4 V for the
 		' eight-division screen.
@@ -163,10 +163,10 @@ L0:
 		' P1 counts 1/256 of the full-screen voltage. For example, 64 on a 4 V screen is 1 V.
 		intVoltOnCenterADC1 = DevPrReg.Register_P1 * intVoltPerADC1 / 256
 
-		tempAns = FindKnopByV1div()
-		If tempAns <> 0 Then
+		KnobPos = FindKnopByV1div()
+		If KnobPos <> 0 Then
 			' save settings
-			Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "VoltPerDiv", CStr(tempAns))
+			Call registryuni.SaveSetting(registryuni.RegistryFolder, "Ch1", "VoltPerDiv", CStr(KnobPos))
 		End If
 
 		' recalculate the Volt/Div and CenterVoltage/Div
@@ -174,15 +174,15 @@ L0:
 		Call CalcZoomedVoltPerDivVoltOnCenterDiv1()
 
 		' get the minimum and maximum scrollup position 
-		If DevPrReg.CacheHit_P1h(tempAns) Then
-			DevPrReg.Property_P1h = DevPrReg.Cache_P1h(tempAns)
+		If DevPrReg.CacheHit_P1h(KnobPos) Then
+			DevPrReg.Property_P1h = DevPrReg.Cache_P1h(KnobPos)
 			Call UpdateWithNew_P1h()
 		Else
 			Call ObexLinkDLL1.GetPropertyFromScope("P1h")
 		End If
 
-		If DevPrReg.CacheHit_P1l(tempAns) Then
-			DevPrReg.Property_P1l = DevPrReg.Cache_P1l(tempAns)
+		If DevPrReg.CacheHit_P1l(KnobPos) Then
+			DevPrReg.Property_P1l = DevPrReg.Cache_P1l(KnobPos)
 			Call UpdateWithNew_P1l()
 		Else
 			Call ObexLinkDLL1.GetPropertyFromScope("P1l")
@@ -200,20 +200,20 @@ L0:
 #Region "Ch1 Vertical details"
 	'---------------------------------------
 	Private Function FindKnopByV1div() As Short
-		Dim tempdoub As Single
+		Dim VoltsPerDiv As Single
 		Dim ii As Short
 
 
 		' A knob position matches when its step lies within 20% of the current volts per division.
 		' The loop does not stop early, so the last match wins, and no match leaves the default 0.
-		tempdoub = intVoltPerADC1 / 8
+		VoltsPerDiv = intVoltPerADC1 / 8
 		For ii = 0 To 12
 			If ii < 9 Then
-				If Math.Abs(tempdoub - CDbl(WelvoviaStepDiv(ii + 1)) / 1000) / tempdoub < 0.2 Then
+				If Math.Abs(VoltsPerDiv - CDbl(WelvoviaStepDiv(ii + 1)) / 1000) / VoltsPerDiv < 0.2 Then
 					FindKnopByV1div = ii
 				End If
 			Else
-				If Math.Abs(tempdoub - CDbl(WelvoviaStepDiv(ii - 8))) / tempdoub < 0.2 Then
+				If Math.Abs(VoltsPerDiv - CDbl(WelvoviaStepDiv(ii - 8))) / VoltsPerDiv < 0.2 Then
 					FindKnopByV1div = ii
 				End If
 			End If

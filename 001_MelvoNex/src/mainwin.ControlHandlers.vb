@@ -11,10 +11,10 @@ Partial Public Class mainwin
     Private Sub mainwin_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' The last packet goes beside the program, where Form_load restores it from next time.
         If UBound(lastsampledata) >= 0 Then
-            Dim myfile2 As New FileStream(Path.Combine(strAppDir, "default.osc"), FileMode.Create, FileAccess.Write, FileShare.ReadWrite)
-            Dim ZZ() As Byte = ArraySumma(MakeHeader(), lastsampledata)
-            myfile2.Write(ZZ, 0, UBound(ZZ) + 1)
-            myfile2.Close()
+            Dim OutFile As New FileStream(Path.Combine(strAppDir, "default.osc"), FileMode.Create, FileAccess.Write, FileShare.ReadWrite)
+            Dim FileBytes() As Byte = ArraySumma(MakeHeader(), lastsampledata)
+            OutFile.Write(FileBytes, 0, UBound(FileBytes) + 1)
+            OutFile.Close()
         End If
         ObexLinkDLL1.AutoCommandToScope(False, "", False)
         ' Not Online(), which starts a session when Auto Connect is on: EndSession only ends one.

@@ -590,9 +590,9 @@ Partial Public Class mainwin
                 End If
             ElseIf MemoKey1.SelectedIndex = 2 And NewPlotCycle Then
                 ' Raster is redrawn only when a plot cycle starts.
-                ShowRastrByPsetGrading(WindowStart, WindowEnd, ArraySize, DotRed, DotGreen, DotBlue)
+                ShowRasterByPsetGrading(WindowStart, WindowEnd, ArraySize, DotRed, DotGreen, DotBlue)
             ElseIf MemoKey1.SelectedIndex = 3 And NewPlotCycle Then
-                ShowRastrByPsetColor(WindowStart, WindowEnd, ArraySize)
+                ShowRasterByPsetColor(WindowStart, WindowEnd, ArraySize)
             End If
         End If 'all types of sample
 

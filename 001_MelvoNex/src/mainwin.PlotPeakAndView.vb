@@ -223,7 +223,7 @@ Partial Public Class mainwin
 				If MinLevel <= MaxLevel Then yStep = 1 Else yStep = -1
 				For yy = MinLevel To MaxLevel Step yStep
 					' Each hit adds MemoDepthFactor. DispCount keeps each column's peak, which
-					' ShowRastr* use to scale shading.
+					' ShowRaster* use to scale shading.
 					persistence.DispArray(i2, yy) += MemoDepthFactor
 					If persistence.DispArray(i2, yy) > persistence.DispCount(i2) Then persistence.DispCount(i2) = persistence.DispArray(i2, yy)
 				Next
@@ -250,9 +250,9 @@ Partial Public Class mainwin
 		PeakBlue = Functions.Colornum2blue(ColorPeak1.SelectedIndex)
 
 		If (MemoKey1.SelectedIndex = 2) And NewPlotCycle Then
-			ShowRastrByPsetGrading(Lowsample, Highsample, horstep, PeakRed, PeakGreen, PeakBlue)
+			ShowRasterByPsetGrading(Lowsample, Highsample, horstep, PeakRed, PeakGreen, PeakBlue)
 		ElseIf (MemoKey1.SelectedIndex = 3) And NewPlotCycle Then
-			ShowRastrByPsetColor(Lowsample, Highsample, horstep)
+			ShowRasterByPsetColor(Lowsample, Highsample, horstep)
 		ElseIf NewPlotCycle Then
 			'Direct colors
 			PsetPen.Color = Color.FromArgb(PeakRed * 255, PeakGreen * 255, PeakBlue * 255)
@@ -304,7 +304,7 @@ Partial Public Class mainwin
 			End If
 		End If
 	End Sub
-	Private Sub ShowRastrByPsetGrading(ByRef startsoftsample As Integer, ByRef endsoftsample As Integer, ByRef horstep As Integer, ByRef RedP As Integer, ByRef GreenP As Integer, ByRef BlueP As Integer)
+	Private Sub ShowRasterByPsetGrading(ByRef startsoftsample As Integer, ByRef endsoftsample As Integer, ByRef horstep As Integer, ByRef RedP As Integer, ByRef GreenP As Integer, ByRef BlueP As Integer)
 		Dim Yindex As Byte
 		Dim bright As Integer
 		Dim Xplot As Integer
@@ -322,7 +322,7 @@ Partial Public Class mainwin
 		Next
 	End Sub
 
-	Private Sub ShowRastrByPsetColor(ByRef startsoftsample As Integer, ByRef endsoftsample As Integer, ByRef horstep As Integer)
+	Private Sub ShowRasterByPsetColor(ByRef startsoftsample As Integer, ByRef endsoftsample As Integer, ByRef horstep As Integer)
 		Dim Color21 As Color
 		Dim Color22 As Color
 		Dim Color23 As Color

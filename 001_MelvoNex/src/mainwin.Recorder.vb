@@ -6,21 +6,21 @@ Partial Public Class mainwin
 
     Private Function RestorePacket(ByRef namefile As String) As Boolean
         Dim FramePtr As Integer
-        Dim nn As Integer
-        Dim QQ As Integer
+        Dim FrameIndex As Integer
+        Dim PacketLength As Integer
         RestorePacket = False
         Dim sattrib(-1) As Byte
         If Len(namefile) > 0 Then
             If IO.File.Exists(namefile) Then
-                Dim myDir As New IO.FileInfo(namefile)
-                Dim MyFileLength As Long = myDir.Length()
+                Dim Info As New IO.FileInfo(namefile)
+                Dim MyFileLength As Long = Info.Length()
                 Dim FileData() As Byte
                 ReDim FileData(MyFileLength - 1)
                 ' ReadWrite sharing lets a file be read even while another stream has it open for
                 ' writing.
-                Dim mstream3 As New IO.FileStream(namefile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-                mstream3.Read(FileData, 0, MyFileLength)
-                mstream3.Close()
+                Dim InFile As New IO.FileStream(namefile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                InFile.Read(FileData, 0, MyFileLength)
+                InFile.Close()
                 ' A file must be longer than 50 bytes and start with "welvovia". Byte 8 holds the
                 ' attribute length, and a single byte limits the attribute block to 255 bytes.
                 If UBound(FileData) > 49 And ASCarray2string(FileData, 0, 8) = "welvovia" Then
@@ -39,30 +39,30 @@ Partial Public Class mainwin
                         ' two-byte field of the first record holds the frame count, and in later
                         ' records it holds the delay before that frame in ms.
                         Do While FramePtr <= UBound(FileData)
-                            ReDim Preserve PacketArray(nn)
-                            ReDim Preserve AttribArray(nn)
-                            ReDim Preserve TimeArray(nn)
-                            If nn = 0 Then
+                            ReDim Preserve PacketArray(FrameIndex)
+                            ReDim Preserve AttribArray(FrameIndex)
+                            ReDim Preserve TimeArray(FrameIndex)
+                            If FrameIndex = 0 Then
                                 FrameQTY = IntFromTwoByteOfArray(FileData, FramePtr)
                             Else
-                                TimeArray(nn) = IntFromTwoByteOfArray(FileData, FramePtr)
+                                TimeArray(FrameIndex) = IntFromTwoByteOfArray(FileData, FramePtr)
                             End If
                             lenattrib = CInt(FileData(FramePtr + 2))
                             If lenattrib > 0 Then
-                                AttribArray(nn) = MidArray(FileData, FramePtr + 2 + 1, lenattrib)
-                            ElseIf nn > 0 Then
-                                AttribArray(nn) = AttribArray(nn - 1)
+                                AttribArray(FrameIndex) = MidArray(FileData, FramePtr + 2 + 1, lenattrib)
+                            ElseIf FrameIndex > 0 Then
+                                AttribArray(FrameIndex) = AttribArray(FrameIndex - 1)
                             End If
-                            QQ = IntFromTwoByteOfArray(FileData, FramePtr + 2 + 1 + lenattrib)
-                            PacketArray(nn) = MidArray(FileData, FramePtr + 2 + 1 + lenattrib + 2, QQ)
-                            FramePtr = FramePtr + 2 + 1 + lenattrib + 2 + QQ
-                            nn = nn + 1
+                            PacketLength = IntFromTwoByteOfArray(FileData, FramePtr + 2 + 1 + lenattrib)
+                            PacketArray(FrameIndex) = MidArray(FileData, FramePtr + 2 + 1 + lenattrib + 2, PacketLength)
+                            FramePtr = FramePtr + 2 + 1 + lenattrib + 2 + PacketLength
+                            FrameIndex = FrameIndex + 1
                         Loop
                         ' The frame count in the file is only an upper limit. If the header says
                         ' 10 and the file holds 12 frames, FrameQTY is 10. If the header says 0,
                         ' as in files recorded straight to disk, FrameQTY is 12.
-                        If nn < FrameQTY Or FrameQTY = 0 Then
-                            FrameQTY = nn
+                        If FrameIndex < FrameQTY Or FrameQTY = 0 Then
+                            FrameQTY = FrameIndex
                         End If
                         Me.Show()
                         If PlayAfterLoading.Checked Then
@@ -168,16 +168,16 @@ Partial Public Class mainwin
     End Sub
     Private Sub KeySkipBK_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles KeySkipBK.Click
-        Dim lenn As Integer
+        Dim SkipStep As Integer
         ' The skip step is one eighth of the frames, but at least 5. For example, 100 frames give
         ' a step of 12 and 30 frames give a step of 5.
         If FrameQTY \ 8 > 5 Then
-            lenn = FrameQTY \ 8
+            SkipStep = FrameQTY \ 8
         Else
-            lenn = 5
+            SkipStep = 5
         End If
-        If FrameNumber > lenn Then
-            FrameNumber = FrameNumber - lenn
+        If FrameNumber > SkipStep Then
+            FrameNumber = FrameNumber - SkipStep
         Else
             FrameNumber = 0
         End If
@@ -187,14 +187,14 @@ Partial Public Class mainwin
     End Sub
     Private Sub KeySkipSW_Click(ByVal eventSender As System.Object, ByVal _
     eventArgs As System.EventArgs) Handles KeySkipSW.Click
-        Dim lenn As Integer
+        Dim SkipStep As Integer
         If FrameQTY \ 8 > 5 Then
-            lenn = FrameQTY \ 8
+            SkipStep = FrameQTY \ 8
         Else
-            lenn = 5
+            SkipStep = 5
         End If
-        If FrameNumber + lenn < FrameQTY Then
-            FrameNumber = FrameNumber + lenn
+        If FrameNumber + SkipStep < FrameQTY Then
+            FrameNumber = FrameNumber + SkipStep
         Else
             FrameNumber = FrameQTY - 1
         End If
@@ -355,7 +355,7 @@ toshow:
     Public Sub SaveFile(ByRef isMulti As Boolean)
         Dim FramePtr As Integer
         Dim sf As String
-        Dim RR() As Byte
+        Dim Record() As Byte
         sf = FileSaveDialog("Welvovia data files (*.osc)|*.osc")
         If Len(sf) > 0 Then
             If isMulti Then
@@ -370,26 +370,26 @@ toshow:
                     Dim sw3 As New IO.BinaryWriter(fs3)
                     sw3.Write(st)
                     For FramePtr = 0 To FrameQTY - 1
-                        ReDim RR(-1)
+                        ReDim Record(-1)
                         If FramePtr = 0 Then 'первый кадр пишется всегда полный и с аттрибутами (с нулевой задержкой)
                             ' The count is written only if it fits below 32768. Otherwise 0 is
                             ' written and the loader counts the frames itself.
-                            AddTwoBytesUIntToArray(RR, IIf(FrameQTY < 32768, FrameQTY, 0))
-                            AddByteToArray(RR, UBound(AttribArray(FramePtr)) + 1)
-                            AppendArray(RR, AttribArray(FramePtr))
+                            AddTwoBytesUIntToArray(Record, IIf(FrameQTY < 32768, FrameQTY, 0))
+                            AddByteToArray(Record, UBound(AttribArray(FramePtr)) + 1)
+                            AppendArray(Record, AttribArray(FramePtr))
                         Else
                             If AttribArray(FramePtr) Is AttribArray(FramePtr - 1) Then
-                                AddTwoBytesUIntToArray(RR, TimeArray(FramePtr))
-                                AddByteToArray(RR, 0)
+                                AddTwoBytesUIntToArray(Record, TimeArray(FramePtr))
+                                AddByteToArray(Record, 0)
                             Else 'добавка с новыми аттрибутами
-                                AddTwoBytesUIntToArray(RR, TimeArray(FramePtr))
-                                AddByteToArray(RR, UBound(AttribArray(FramePtr)) + 1)
-                                AppendArray(RR, AttribArray(FramePtr))
+                                AddTwoBytesUIntToArray(Record, TimeArray(FramePtr))
+                                AddByteToArray(Record, UBound(AttribArray(FramePtr)) + 1)
+                                AppendArray(Record, AttribArray(FramePtr))
                             End If
                         End If
-                        AddTwoBytesUIntToArray(RR, UBound(PacketArray(FramePtr)) + 1)
-                        AppendArray(RR, PacketArray(FramePtr))
-                        sw3.Write(RR)
+                        AddTwoBytesUIntToArray(Record, UBound(PacketArray(FramePtr)) + 1)
+                        AppendArray(Record, PacketArray(FramePtr))
+                        sw3.Write(Record)
                         ' Past frame 40, the status is refreshed every 10 frames so that the
                         ' window stays responsive during long saves.
                         If FramePtr > 40 And FramePtr Mod 10 = 0 Then
@@ -409,10 +409,10 @@ toshow:
                 End If
             Else
                  If UBound(lastsampledata) >= 0 Then
-                    Dim myfile2 As New IO.FileStream(sf, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.ReadWrite)
-                    Dim ZZ() As Byte = ArraySumma(MakeHeader(), lastsampledata)
-                    myfile2.Write(ZZ, 0, UBound(ZZ) + 1)
-                    myfile2.Close()
+                    Dim OutFile As New IO.FileStream(sf, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.ReadWrite)
+                    Dim FileBytes() As Byte = ArraySumma(MakeHeader(), lastsampledata)
+                    OutFile.Write(FileBytes, 0, UBound(FileBytes) + 1)
+                    OutFile.Close()
                     InfoBox("Last packet saved in" & Chr(13) & Chr(10) & sf, "BinFileWrited")
                 Else
                     InfoBox("Nothing to save", DefaultCaption)
@@ -423,10 +423,10 @@ toshow:
     End Sub
     Private Function MakeHeader() As Byte()
         Dim AttribForPacket() As Byte = CreateAttribForPacket()
-        Dim TT() As Byte = String2ascArray("welvovia")
-        AddByteToArray(TT, UBound(AttribForPacket) + 1)
-        AppendArray(TT, AttribForPacket)
-        Return TT
+        Dim Header() As Byte = String2ascArray("welvovia")
+        AddByteToArray(Header, UBound(AttribForPacket) + 1)
+        AppendArray(Header, AttribForPacket)
+        Return Header
 
     End Function
     Private Sub LoopedPlay_Click(ByVal eventSender As System.Object, ByVal _
