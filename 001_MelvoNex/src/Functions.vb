@@ -17,12 +17,12 @@ Module Functions
         ' A Nothing AddArray leaves destarray as it is. destarray itself must not be Nothing,
         ' because UBound would throw.
         If AddArray Is Nothing Then Exit Sub
-        Dim ostar As Integer
-        ostar = UBound(destarray)
+        Dim oldUpper As Integer
+        oldUpper = UBound(destarray)
         ' Three bytes (UBound 2) plus two (UBound 1) gives a new UBound of 4, and the copy starts
         ' at index 3.
-        ReDim Preserve destarray(ostar + UBound(AddArray) + 1)
-        AddArray.CopyTo(destarray, ostar + 1)
+        ReDim Preserve destarray(oldUpper + UBound(AddArray) + 1)
+        AddArray.CopyTo(destarray, oldUpper + 1)
     End Sub
     'соединяет два массива
     Public Function ArraySumma(ByRef firstarray() As Byte, ByRef secondarray() As Byte) As Byte()

@@ -312,14 +312,14 @@ Partial Public Class mainwin
         TimeDivTransparant.Text = CalcAddPrefix2(iSecPerDiv, iSecPerDiv, "s/div", False)
     End Sub
     Private Sub SetupIndLineTrigHor()
-        Dim xWork3 As Double
+        Dim TriggerX As Double
         If SecPerDiv > 0 Then
             ' This converts the centre time to pixels left of the middle. For example, 320 pixels,
             ' 32 per division, 1 ms/div and a 2 ms centre give 160 - 64 = 96. The guard avoids
             ' dividing by zero, and the line keeps its old place when SecPerDiv is not positive.
             ' Both marks are on the form, where the display starts at DispShiftX.
-            xWork3 = PointsPerWinX / 2 - (TimeOfCenterDiv * PointsPerDivX) / SecPerDiv
-            LineTrigHor.Left = DispShiftX + xWork3
+            TriggerX = PointsPerWinX / 2 - (TimeOfCenterDiv * PointsPerDivX) / SecPerDiv
+            LineTrigHor.Left = DispShiftX + TriggerX
             TrigIndHor.Left = LineTrigHor.Left - TrigIndHor.Width \ 2
         End If
     End Sub
@@ -329,11 +329,11 @@ Partial Public Class mainwin
         LineTrigHor.Visible = TrigIndHor.Visible And SyncroLine.Checked
     End Sub
     Private Sub StartupSetupHor()
-        Dim xWork1 As Integer
+        Dim StoredValue As Integer
         '--------Load Parameters from Registry
-        xWork1 = registryuni.GetSetting(RegistryFolder, "Hor", "HorZoom", "1")
+        StoredValue = registryuni.GetSetting(RegistryFolder, "Hor", "HorZoom", "1")
         ' Stored values other than 2, 4, 5, 8 and 10 are labelled "1x".
-        Select Case xWork1
+        Select Case StoredValue
             Case 2
                 HorZoomButton.Text = "2x"
             Case 4
@@ -347,15 +347,15 @@ Partial Public Class mainwin
             Case Else
                 HorZoomButton.Text = "1x"
         End Select
-        HzoomSetup(xWork1)
+        HzoomSetup(StoredValue)
         EnableRIS.CheckState = Str2checkState(registryuni.GetSetting(RegistryFolder, "Sampling", "RIS", "0"))
-        xWork1 = registryuni.GetSetting(RegistryFolder, "Sampling", "TimePerDiv", 15)
-        If xWork1 < ScrollTimeDiv.Minimum Then xWork1 = ScrollTimeDiv.Minimum
+        StoredValue = registryuni.GetSetting(RegistryFolder, "Sampling", "TimePerDiv", 15)
+        If StoredValue < ScrollTimeDiv.Minimum Then StoredValue = ScrollTimeDiv.Minimum
         ' Clamping runs as minimum, then the RIS rule, then maximum. Values below 8 are kept only
         ' when RIS is enabled.
-        If xWork1 < MinOneShotTimeDivIndex And EnableRIS.CheckState = CheckState.Unchecked Then xWork1 = MinOneShotTimeDivIndex
-        If xWork1 > ScrollTimeDiv.Maximum Then xWork1 = ScrollTimeDiv.Maximum
-        ScrollTimeDiv.Value = xWork1
+        If StoredValue < MinOneShotTimeDivIndex And EnableRIS.CheckState = CheckState.Unchecked Then StoredValue = MinOneShotTimeDivIndex
+        If StoredValue > ScrollTimeDiv.Maximum Then StoredValue = ScrollTimeDiv.Maximum
+        ScrollTimeDiv.Value = StoredValue
         SetupTimeDiv()
 
 

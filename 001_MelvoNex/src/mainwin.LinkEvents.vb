@@ -450,19 +450,19 @@ Partial Public Class mainwin
     End Sub
 
     Private Sub FineTimeDivSetKey_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FineTimeDivSetKey.Click
-        Dim FineVariant As Double
+        Dim RequestedSecPerDiv As Double
         ' Indexes 0 to 3 scale the entry by 1e-9, 1e-6, 1e-3 and 1, so "5" at index 1 gives 5e-6.
         ' Any other index passes 0.
         Select Case TimeDivExpCur.SelectedIndex
             Case 0
-                FineVariant = Val(TimeDivValCur.Text) * 0.000000001
+                RequestedSecPerDiv = Val(TimeDivValCur.Text) * 0.000000001
             Case 1
-                FineVariant = Val(TimeDivValCur.Text) * 0.000001
+                RequestedSecPerDiv = Val(TimeDivValCur.Text) * 0.000001
             Case 2
-                FineVariant = Val(TimeDivValCur.Text) * 0.001
+                RequestedSecPerDiv = Val(TimeDivValCur.Text) * 0.001
             Case 3
-                FineVariant = Val(TimeDivValCur.Text)
+                RequestedSecPerDiv = Val(TimeDivValCur.Text)
         End Select
-        Call PutGetRegisterMCTSRS(FineVariant)
+        Call PutGetRegisterMCTSRS(RequestedSecPerDiv)
     End Sub
 End Class
