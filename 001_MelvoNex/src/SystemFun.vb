@@ -23,9 +23,9 @@ Module systemfun
 #End Region
 
 #Region "Get CPU speed"
-    Public Sub GetCPUspeedMGZ()
+    Public Sub GetCPUspeedMHz()
 
-        OsFramework.CPUspeedMGZ = 200
+        OsFramework.CPUspeedMHz = 200
     End Sub
 
 #End Region

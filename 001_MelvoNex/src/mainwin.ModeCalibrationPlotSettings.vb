@@ -243,10 +243,10 @@ Partial Public Class mainwin
         VarBrightLine1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "VarBrght", Bool2str(True)))
         ' The defaults depend on CPU speed: pixel plotting is on at 1200 or more, and
         ' interpolation index 3 is used at 300 or more.
-        PsetPlot1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(OsFramework.CPUspeedMGZ >= 1200)))
+        PsetPlot1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "Pixel", Bool2str(OsFramework.CPUspeedMHz >= 1200)))
         ColorPset1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "PixelColor", "6"))
         ColorPeak1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "PeakColor", "4"))
-        Interpol1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "Interpolation", Str(IIf(OsFramework.CPUspeedMGZ >= 300, 3, 0))))
+        Interpol1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "Interpolation", Str(IIf(OsFramework.CPUspeedMHz >= 300, 3, 0))))
         InterPoint1.SelectedIndex = CShort(GetSetting(RegistryFolder, "Plot1", "InterpolationPoints", "5")) - 1
         PeakDecimation1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "PeakDecimation", Bool2str(True)))
         AvgDecimation1.Checked = Str2bool(GetSetting(RegistryFolder, "Plot1", "AvgDecimation", Bool2str(False)))

@@ -102,7 +102,7 @@ Partial Public Class mainwin
         FrameSkip.Text = GetSetting(RegistryFolder, "Recorder", "FrameSkip", "1")
         FrameInterval.Text = GetSetting(RegistryFolder, "Recorder", "FrameInterval", "0")
 
-        GetCPUspeedMGZ()
+        GetCPUspeedMHz()
         MinMaxMCUclockInd()
         TrigTimeoutsInd()
         CalibrationInitialise()

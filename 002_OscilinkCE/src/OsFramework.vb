@@ -2,7 +2,7 @@ Option Strict On
 
 Imports Microsoft.Win32
 Module OsFramework
-    Public CPUspeedMGZ As Integer
+    Public CPUspeedMHz As Integer
     Public OSinfo As OperatingSystem
     Public Desktop As Boolean
     Public ScreenWidth As Integer

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 
 Module systemfun
 
-    Public CPUspeedMGZ As Integer
+    Public CPUspeedMHz As Integer
     Public Platform As String
     Public Desktop As Boolean
     Public WinCEwithMenuTop As Boolean
