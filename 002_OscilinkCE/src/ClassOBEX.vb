@@ -17,7 +17,7 @@ Public Class ClassOBEX
     Private WithEvents linkwiF As New LinkWin
     Private RequestOnCloseLink, WaitAnswerDisconnect, AckReceived, NackReceived As Boolean
     Private HeadersOfPacket() As Header
-    Private FerstPacketOpcode, FerstPacket, LastChannelPacketIsOpcode, LastResponseBad As Boolean
+    Private IsFirstAttempt, FerstPacket, LastChannelPacketIsOpcode, LastResponseBad As Boolean
     Private PacketStack(100) As common.packet, PacketStackIndex As Integer
     Private AutoPacketing, PeriodicPacketing, PeriodicPacketTime As Boolean
     Private AutoPacket As common.packet, PeriodicPacket As common.packet, PeriodicPackInterval As Integer
@@ -37,7 +37,7 @@ Public Class ClassOBEX
         common.AutoPacketsInterval = SinglePacketInterval
         common.VarResponseTime = 500
         PacketStackIndex = 0
-        common.CurComUSBspeed = 9600
+        common.CurComUSBspeed = common.DefaultSpeed
         TimerReseive = linkwiF.TimerReseive
         TimerResponse = linkwiF.TimerResponse
         TimerActivity = linkwiF.TimerActivity
@@ -48,10 +48,10 @@ Public Class ClassOBEX
         common.EnRepeateFlag = registryuni.BoolFromReg(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "RepeateOBEX", "True"))
         common.EnReRequestFlag = registryuni.BoolFromReg(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "ReRequestOBEX", "True"))
         common.Start9600flag = registryuni.BoolFromReg(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "StartOn9600", "True"))
-        Dim PACNum As Int16 = CShort(Val(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "ComPort", CStr(1))))
-        If linkwiF.TestComUsbPort(PACNum) = True Then
-            common.WorkComPort = PACNum
-            common.MaxComUSBspeed = linkwiF.StandartSpeed(CInt(Val(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "Speed", CStr(115200)))))
+        Dim PortNum As Int16 = CShort(Val(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "ComPort", CStr(1))))
+        If linkwiF.TestComUsbPort(PortNum) Then
+            common.WorkComPort = PortNum
+            common.MaxComUSBspeed = linkwiF.StandardSpeed(CInt(Val(registryuni.GetSetting(registryuni.RegistryFolder, "Link", "Speed", CStr(115200)))))
             KnoConnect.Text = "Connect" : KnoConnect.Enabled = True
         Else
             KnoConnect.Text = "No port" : KnoConnect.Enabled = False
@@ -72,57 +72,57 @@ Public Class ClassOBEX
         WaitAnswerDisconnect = False
     End Function
     Private Sub StartSession()
-        Dim StartinaPack As common.packet = common.DumbPacket : common.LastActivityTime = CInt(Environment.TickCount + 5000)
+        Dim ConnectPack As common.packet = common.EmptyPacket : common.LastActivityTime = Environment.TickCount + 5000
         common.NoAnswerCounter = 0 : common.ErrAnswerCounter = 0
-        If common.SessionInProgress = False Then
+        If Not common.SessionInProgress Then
             common.StartedOn9600 = common.Start9600flag
-            If CommPort.IsCommUsbPortOpen() = False Then OpenLink()
-            If CommPort.IsCommUsbPortOpen() = True Then
+            If Not CommPort.IsCommUsbPortOpen() Then OpenLink()
+            If CommPort.IsCommUsbPortOpen() Then
 
                 registryuni.SaveSetting(registryuni.RegistryFolder, "Link", "ComPort", CStr(common.WorkComPort))
                 PacketStackIndex = 0
-                StartinaPack.PackType = 128
-                StartinaPack.PackBody = New Byte(1) {}
-                StartinaPack.PackBody.SetValue(CByte(16), 0)
-                StartinaPack.PackBody.SetValue(CByte(0), 1)
-                funobex.AppendArray(StartinaPack.PackBody, funobex.Num2ByteToArray(MaxPackSizeR))
+                ConnectPack.PackType = TypePack.Opcode_Connect
+                ConnectPack.PackBody = New Byte(1) {}
+                ConnectPack.PackBody.SetValue(CByte(16), 0)
+                ConnectPack.PackBody.SetValue(CByte(0), 1)
+                funobex.AppendArray(ConnectPack.PackBody, funobex.Num2ByteToArray(MaxPackSizeR))
                 common.EstimResponceLength = 32
-                SendNewPacket(StartinaPack)
+                SendNewPacket(ConnectPack)
             End If
         Else : EndSession() : funobex.Delay(1000)
         End If
     End Sub
     Public Sub EndSession()
-        If common.SessionInProgress = True And WaitAnswerDisconnect = False Then
+        If common.SessionInProgress And Not WaitAnswerDisconnect Then
             AutoPacketing = False : PacketStackIndex = 0
-            SendPacket(129, common.ClrArray, "KonecSessii", False)
+            SendPacket(TypePack.Opcode_Disconnect, common.EmptyArray, "KonecSessii", False)
             WaitAnswerDisconnect = True
         Else : CloseLink()
         End If
         RequestOnCloseLink = True
     End Sub
-    Dim instance As System.Version = GetType(ClassOBEX).Assembly.GetName().Version
+    Dim AssemblyVersion As System.Version = GetType(ClassOBEX).Assembly.GetName().Version
     Public ReadOnly Property DLLname() As String
         Get
-            DLLname = instance.ToString
+            DLLname = AssemblyVersion.ToString
         End Get
     End Property
     Dim myType As Type
     Public ReadOnly Property DLLversion() As String
         Get
-            DLLversion = instance.Major.ToString & "." & instance.Minor.ToString & "." & instance.Revision.ToString
+            DLLversion = AssemblyVersion.Major.ToString & "." & AssemblyVersion.Minor.ToString & "." & AssemblyVersion.Revision.ToString
         End Get
     End Property
     Public ReadOnly Property IsSessionInProgress() As Boolean
         Get
-            Static AutoCCcounter As Integer
-            If common.SessionInProgress = True Then
+            Static LastAutoConnectTime As Integer
+            If common.SessionInProgress Then
                 IsSessionInProgress = True
             Else
-                If common.AutoConnectFlag = True Then
-                    If Environment.TickCount - AutoCCcounter > 1000 Then
+                If common.AutoConnectFlag Then
+                    If Environment.TickCount - LastAutoConnectTime > 1000 Then
                         InitSession()
-                        AutoCCcounter = Environment.TickCount
+                        LastAutoConnectTime = Environment.TickCount
                     End If
                 End If
             End If
@@ -145,7 +145,7 @@ Public Class ClassOBEX
     End Property
     Public Property WinVisible() As Boolean
         Set(ByVal Value As Boolean)
-            If Value = True Then
+            If Value Then
                 linkwiF.Show()
             Else
                 linkwiF.Hide()
@@ -200,8 +200,8 @@ Public Class ClassOBEX
     End Property
     Public Property AutoCommandEnable() As Boolean
         Set(ByVal Value As Boolean)
-            If Value = True Then
-                If AutoPacketing = False Then
+            If Value Then
+                If Not AutoPacketing Then
                     AutoPacketing = True
                     SendNextOpcodeFromStack()
                 End If
@@ -215,53 +215,53 @@ Public Class ClassOBEX
     End Property
     Public Sub DataToScope(ByRef DataType As String, ByRef DataBody() As Byte, ByRef IsReturnData As Boolean, ByRef VariableTime As Boolean)
         Static DataCounter As Integer
-        SendPacket(GetOpcode(IsReturnData), funobex.ArraySumma(funobex.NameToHeader(DataType, CByte(114)), funobex.DataToHeader(DataBody)), DataType & Format(DataCounter), VariableTime)
+        SendPacket(GetOpcode(IsReturnData), funobex.ArraySumma(funobex.NameToHeader(DataType, TypePack.HeadID_Command), funobex.DataToHeader(DataBody)), DataType & Format(DataCounter), VariableTime)
         DataCounter += 1
     End Sub
     Public Sub CommandToScope(ByRef NameCmnd As String, ByRef SingleCMD As Boolean, ByRef IsReturnData As Boolean, ByRef VariableTime As Boolean)
         Static CommandCounter As Integer
-        SendPacket(GetOpcode(IsReturnData), funobex.NameToHeader(NameCmnd, CByte(114)), CStr(IIf(SingleCMD = True, NameCmnd, NameCmnd & Format(CommandCounter))), VariableTime)
+        SendPacket(GetOpcode(IsReturnData), funobex.NameToHeader(NameCmnd, TypePack.HeadID_Command), CStr(IIf(SingleCMD, NameCmnd, NameCmnd & Format(CommandCounter))), VariableTime)
         CommandCounter += 1
     End Sub
-    Public Sub AutoCommandToScope(ByRef OnOf As Boolean, Optional ByRef NameCmnd As String = "", Optional ByRef IsReturnData As Boolean = False)
-        AutoPacketing = OnOf
-        If OnOf = True Then
-            AutoPacket.PackType = 131
-            AutoPacket.PackBody = funobex.NameToHeader(NameCmnd, CByte(114))
+    Public Sub AutoCommandToScope(ByRef OnOff As Boolean, Optional ByRef NameCmnd As String = "", Optional ByRef IsReturnData As Boolean = False)
+        AutoPacketing = OnOff
+        If OnOff Then
+            AutoPacket.PackType = TypePack.Opcode_DataGetF
+            AutoPacket.PackBody = funobex.NameToHeader(NameCmnd, TypePack.HeadID_Command)
             AutoPacket.IsVariableTime = True
-            SendPacket(GetOpcode(IsReturnData), funobex.NameToHeader(NameCmnd, CByte(114)), NameCmnd, True)
+            SendPacket(GetOpcode(IsReturnData), funobex.NameToHeader(NameCmnd, TypePack.HeadID_Command), NameCmnd, True)
         End If
     End Sub
     Private Function GetOpcode(ByVal IsReturnData As Boolean) As Byte
-        If IsReturnData = True Then GetOpcode = 131 Else GetOpcode = 130
+        If IsReturnData Then GetOpcode = TypePack.Opcode_DataGetF Else GetOpcode = TypePack.Opcode_DataPutF
     End Function
-    Public Sub PeriodicCommandToScope(ByRef OnOf As Boolean, Optional ByRef NameCmnd As String = "", Optional ByRef Interval As Integer = 30)
-        PeriodicPacketing = OnOf
-        PeriodicPacket.PackType = 130
-        PeriodicPacket.PackBody = funobex.NameToHeader(NameCmnd, CByte(114))
+    Public Sub PeriodicCommandToScope(ByRef OnOff As Boolean, Optional ByRef NameCmnd As String = "", Optional ByRef Interval As Integer = 30)
+        PeriodicPacketing = OnOff
+        PeriodicPacket.PackType = TypePack.Opcode_DataPutF
+        PeriodicPacket.PackBody = funobex.NameToHeader(NameCmnd, TypePack.HeadID_Command)
         PeriodicPacket.IsVariableTime = False
         If Interval > 0 Then PeriodicPackInterval = Interval Else PeriodicPackInterval = 30
     End Sub
 
     Public Sub GetRegisterFromScope(ByRef NameReg As String)
-        SendPacket(131, funobex.NameToHeader(NameReg, CByte(113)), NameReg, False)
+        SendPacket(TypePack.Opcode_DataGetF, funobex.NameToHeader(NameReg, TypePack.HeadID_Register), NameReg, False)
     End Sub
     Public Sub GetPropertyFromScope(ByRef NameReg As String)
-        SendPacket(131, funobex.NameToHeader(NameReg, CByte(112)), NameReg, False)
+        SendPacket(TypePack.Opcode_DataGetF, funobex.NameToHeader(NameReg, TypePack.HeadID_Property), NameReg, False)
     End Sub
     Public Sub PutGetOnebyteRegister(ByRef NameReg As String, ByRef ValueReg As Byte)
-        SendPacket(131, funobex.ArraySumma(funobex.NameToHeader(NameReg, CByte(113)), funobex.ValueToHeader(funobex.Num1ByteToArray(ValueReg))), NameReg, False)
+        SendPacket(TypePack.Opcode_DataGetF, funobex.ArraySumma(funobex.NameToHeader(NameReg, TypePack.HeadID_Register), funobex.ValueToHeader(funobex.Num1ByteToArray(ValueReg))), NameReg, False)
     End Sub
     Public Sub PutGetTwobyteRegister(ByRef NameReg As String, ByRef ValueReg As Integer)
-        SendPacket(131, funobex.ArraySumma(funobex.NameToHeader(NameReg, CByte(113)), funobex.ValueToHeader(funobex.Num2ByteToArray(ValueReg))), NameReg, False)
+        SendPacket(TypePack.Opcode_DataGetF, funobex.ArraySumma(funobex.NameToHeader(NameReg, TypePack.HeadID_Register), funobex.ValueToHeader(funobex.Num2ByteToArray(ValueReg))), NameReg, False)
     End Sub
     Public Sub PutGetFourbyteRegister(ByRef NameReg As String, ByRef ValueReg As Long)
-        SendPacket(131, funobex.ArraySumma(funobex.NameToHeader(NameReg, CByte(113)), funobex.ValueToHeader(funobex.Num4ByteToArray(ValueReg))), NameReg, False)
+        SendPacket(TypePack.Opcode_DataGetF, funobex.ArraySumma(funobex.NameToHeader(NameReg, TypePack.HeadID_Register), funobex.ValueToHeader(funobex.Num4ByteToArray(ValueReg))), NameReg, False)
     End Sub
 
     Private Sub KnoConnect_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles KnoConnect.Click
         If KnoConnect.Text = "Connect" Then
-            If InitSession() = False Then
+            If Not InitSession() Then
                 If MsgBox("No answer from last used port. Select new?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question) = MsgBoxResult.Ok Then linkwiF.SelectPort()
             End If
         Else
@@ -270,90 +270,90 @@ Public Class ClassOBEX
     End Sub
 
     Private Sub ReceiveEvent(ByRef InputArr() As Byte)
-        funobex.AppendArray(InpPack, InputArr) : LastRStime = Environment.TickCount : ReseiveParse(InpPack)
+        funobex.AppendArray(InpPack, InputArr) : LastReceiveTime = Environment.TickCount : ReceiveParse(InpPack)
     End Sub
 
     Private Sub TimerReseive_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TimerReseive.Tick
-        ReseiveGet() : TimerReseive.Interval = ReseiveParse(InpPack)
+        ReceiveGet() : TimerReseive.Interval = ReceiveParse(InpPack)
     End Sub
-    Dim LastRStime As Int32 : Dim RollFlag As Boolean
-    Private Sub ReseiveGet()
-        Dim RsvdPack(-1) As Byte, bytesRead, nbrOfBytesRead, AVbytes As Int32
-        If common.WorkComPort <= 16 Then
-            bytesRead = CommPort.GetFromCOMportB(RsvdPack)
-        ElseIf common.WorkComPort >= 101 Then
-            If Cp210xUsbDriver.SI_CheckRXQueue(Cp210xUsbDriver.hUSBDevice, bytesRead, AVbytes) = 0 Then
-                If AVbytes = 2 Then
-                    ReDim RsvdPack(4096)
-                    If bytesRead > RsvdPack.Length Then bytesRead = RsvdPack.Length
-                    If Cp210xUsbDriver.SI_Read(Cp210xUsbDriver.hUSBDevice, RsvdPack(0), bytesRead, nbrOfBytesRead) <> 0 Then nbrOfBytesRead = 0
-                    bytesRead = nbrOfBytesRead : ReDim Preserve RsvdPack(bytesRead - 1)
+    Dim LastReceiveTime As Int32 : Dim RollFlag As Boolean
+    Private Sub ReceiveGet()
+        Dim ReceivedPack(-1) As Byte, bytesRead, nbrOfBytesRead, QueueStatus As Int32
+        If common.WorkComPort <= common.MaxComPortNumber Then
+            bytesRead = CommPort.GetFromCOMportB(ReceivedPack)
+        ElseIf common.WorkComPort >= common.FirstSilabsUSBport Then
+            If Cp210xUsbDriver.SI_CheckRXQueue(Cp210xUsbDriver.hUSBDevice, bytesRead, QueueStatus) = 0 Then
+                If QueueStatus = Cp210xUsbDriver.SI_QUEUE_READY Then
+                    ReDim ReceivedPack(Cp210xUsbDriver.CP2101bufferRXfromDevice)
+                    If bytesRead > ReceivedPack.Length Then bytesRead = ReceivedPack.Length
+                    If Cp210xUsbDriver.SI_Read(Cp210xUsbDriver.hUSBDevice, ReceivedPack(0), bytesRead, nbrOfBytesRead) <> 0 Then nbrOfBytesRead = 0
+                    bytesRead = nbrOfBytesRead : ReDim Preserve ReceivedPack(bytesRead - 1)
                 End If
             End If
         End If
         If bytesRead > 0 Then
-            funobex.AppendArray(InpPack, RsvdPack)
-            If RollFlag = True Then RollDataReady(RsvdPack) : LastRStime = Environment.TickCount + 50 Else LastRStime = Environment.TickCount
-            If common.MainWinVisible = True Then linkwiF.IndRXon()
+            funobex.AppendArray(InpPack, ReceivedPack)
+            If RollFlag Then RollDataReady(ReceivedPack) : LastReceiveTime = Environment.TickCount + 50 Else LastReceiveTime = Environment.TickCount
+            If common.MainWinVisible Then linkwiF.IndRXon()
         End If
     End Sub
     Dim InpPack(-1) As Byte
 
-    Private Function ReseiveParse(ByVal RsvdPack() As Byte) As Integer
+    Private Function ReceiveParse(ByVal ReceivedPack() As Byte) As Integer
         Dim WasRoll As Boolean
-        If UBound(RsvdPack) >= 2 Then
+        If UBound(ReceivedPack) >= 2 Then
             Static PackLen As Integer
             Static RollCheck As Boolean
             If PackLen = 0 Then
-                PackLen = 256 * RsvdPack(1) + RsvdPack(2)
+                PackLen = 256 * ReceivedPack(1) + ReceivedPack(2)
                 RollCheck = common.ROLLenabledFlag
             End If
-            If UBound(RsvdPack) + 1 = PackLen Then 'full packet
+            If UBound(ReceivedPack) + 1 = PackLen Then 'full packet
                 ReDim InpPack(-1) : PackLen = 0
                 WasRoll = RollFlag : RollFlag = False
-                IncomPacket(RsvdPack, WasRoll)
-                ReseiveParse = CInt(IIf(AutoPacketing = True, common.AutoPacketsInterval, SinglePacketInterval))
-            ElseIf Environment.TickCount > LastRStime + common.RXTimeOut Then 'part of packet
+                IncomPacket(ReceivedPack, WasRoll)
+                ReceiveParse = CInt(IIf(AutoPacketing, common.AutoPacketsInterval, SinglePacketInterval))
+            ElseIf Environment.TickCount > LastReceiveTime + common.RXTimeOut Then 'part of packet
                 ReDim InpPack(-1) : PackLen = 0
                 WasRoll = RollFlag : RollFlag = False
-                IncomPacket(RsvdPack, WasRoll)
-                ReseiveParse = CInt(IIf(AutoPacketing = True, common.AutoPacketsInterval, SinglePacketInterval))
+                IncomPacket(ReceivedPack, WasRoll)
+                ReceiveParse = CInt(IIf(AutoPacketing, common.AutoPacketsInterval, SinglePacketInterval))
             ElseIf UBound(InpPack) + 1 > PackLen Then
-                ReDim Preserve RsvdPack(PackLen - 1) : ReDim InpPack(-1) : PackLen = 0
+                ReDim Preserve ReceivedPack(PackLen - 1) : ReDim InpPack(-1) : PackLen = 0
                 WasRoll = RollFlag : RollFlag = False
-                IncomPacket(RsvdPack, WasRoll)
-                ReseiveParse = CInt(IIf(AutoPacketing = True, common.AutoPacketsInterval, SinglePacketInterval))
-            ElseIf RollCheck = True And UBound(RsvdPack) >= 10 Then
-                If RsvdPack(3) = 114 And RsvdPack(4) = 0 And _
-                    RsvdPack(5) = 4 And RsvdPack(6) = 68 And RsvdPack(7) = 73 And (InpPack(10) And 2) > 0 Then
-                    Dim DataLen As Integer = CInt(funobex.ArrayToNumber(RsvdPack, 8, 2))
-                    RollDataReady(funobex.MidArray(RsvdPack, 10, 0), DataLen - 3) : RollFlag = True
+                IncomPacket(ReceivedPack, WasRoll)
+                ReceiveParse = CInt(IIf(AutoPacketing, common.AutoPacketsInterval, SinglePacketInterval))
+            ElseIf RollCheck And UBound(ReceivedPack) >= 10 Then
+                If ReceivedPack(3) = TypePack.HeadID_Command And ReceivedPack(4) = 0 And _
+                    ReceivedPack(5) = 4 And ReceivedPack(6) = 68 And ReceivedPack(7) = TypePack.HeadID_EBody And (InpPack(10) And 2) > 0 Then
+                    Dim DataLen As Integer = CInt(funobex.ArrayToNumber(ReceivedPack, 8, 2))
+                    RollDataReady(funobex.MidArray(ReceivedPack, 10, 0), DataLen - 3) : RollFlag = True
                 End If
                 RollCheck = False
-                ReseiveParse = SinglePacketInterval
-            Else : ReseiveParse = 10
+                ReceiveParse = SinglePacketInterval
+            Else : ReceiveParse = 10
             End If
 
-        Else : ReseiveParse = 10
+        Else : ReceiveParse = 10
         End If
     End Function
 
     Private Sub ReRequestLastResp()
-        Dim ReReqPack As common.packet = common.DumbPacket
-        ReReqPack.PackType = 146 : ReReqPack.PackBody = common.ClrArray : ReReqPack.IsVariableTime = False
-        If LastResponseBad = True Then
+        Dim ReReqPack As common.packet = common.EmptyPacket
+        ReReqPack.PackType = TypePack.Opcode_ResendLastResp : ReReqPack.PackBody = common.EmptyArray : ReReqPack.IsVariableTime = False
+        If LastResponseBad Then
             LastResponseBad = False : SendSinglePacket(ReReqPack)
         Else : SendNextOpcodeFromStack()
         End If
     End Sub
     Public Sub ManualRequestLastResp()
-        Dim ReReqPack As common.packet = common.DumbPacket
-        ReReqPack.PackType = 146 : ReReqPack.PackBody = common.ClrArray : ReReqPack.IsVariableTime = False
+        Dim ReReqPack As common.packet = common.EmptyPacket
+        ReReqPack.PackType = TypePack.Opcode_ResendLastResp : ReReqPack.PackBody = common.EmptyArray : ReReqPack.IsVariableTime = False
         SendSinglePacket(ReReqPack)
     End Sub
     Private Sub SendSinglePacket(ByRef SendPack As common.packet)
         Dim FullOutPack(0) As Byte : FullOutPack.SetValue(SendPack.PackType, 0)
-        If common.EnCheckSymObexFlag = False Then
+        If Not common.EnCheckSymObexFlag Then
             funobex.AppendArray(FullOutPack, funobex.Num2ByteToArray(UBound(SendPack.PackBody) + 4)) : funobex.AppendArray(FullOutPack, SendPack.PackBody)
         Else
             funobex.AppendArray(FullOutPack, funobex.Num2ByteToArray(UBound(SendPack.PackBody) + 6)) : funobex.AppendArray(FullOutPack, SendPack.PackBody)
@@ -363,40 +363,40 @@ Public Class ClassOBEX
         SendByPort(FullOutPack)
     End Sub
     Private Sub TimerResponse_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TimerResponse.Tick
-        If common.SessionInProgress = True Then
-            If FerstPacketOpcode = True Then
+        If common.SessionInProgress Then
+            If IsFirstAttempt Then
                 linkwiF.IndNoResponse("No Resp on 1st attempt")
-                FerstPacketOpcode = False : SendSinglePacket(common.LastPacket)
+                IsFirstAttempt = False : SendSinglePacket(common.LastPacket)
             Else
                 linkwiF.IndNoResponse("No Resp on 2nd attempt")
                 TimerResponse.Enabled = False
-                If RequestOnCloseLink = True Then CloseLink() Else SendNextOpcodeFromStack() : common.NoAnswerCounter += 1
+                If RequestOnCloseLink Then CloseLink() Else SendNextOpcodeFromStack() : common.NoAnswerCounter += 1
             End If
         Else
-            If FerstPacketOpcode = True Then
-                linkwiF.IndNoResponse("No Resp 1st'Cnnct'. Repite on " & CStr(IIf(common.StartedOn9600 = True, "high speed", "9600")))
-                FerstPacketOpcode = False : PortClose() : common.StartedOn9600 = Not (common.StartedOn9600) : OpenLink()
-                If CommPort.IsCommUsbPortOpen() = True Then SendSinglePacket(common.LastPacket)
+            If IsFirstAttempt Then
+                linkwiF.IndNoResponse("No Resp 1st'Cnnct'. Repite on " & CStr(IIf(common.StartedOn9600, "high speed", "9600")))
+                IsFirstAttempt = False : PortClose() : common.StartedOn9600 = Not (common.StartedOn9600) : OpenLink()
+                If CommPort.IsCommUsbPortOpen() Then SendSinglePacket(common.LastPacket)
             Else
                 linkwiF.IndNoResponse("No Resp 2nd'Cnnct': no Welvovia.")
-                If WinVisible = True And common.Logging = False Then AnyBox.InfoBox("No answer. Check device power and cable." & vbCrLf & "Or setup another port number.", "NoAnswer")
+                If WinVisible And Not common.Logging Then AnyBox.InfoBox("No answer. Check device power and cable." & vbCrLf & "Or setup another port number.", "NoAnswer")
                 PortClose() : RaiseEvent NoWelvoviaFoundEvent()
             End If
         End If
     End Sub
-    Private Sub ReseivedError()
-        If common.SessionInProgress = True Then
-            If FerstPacketOpcode = True Then
+    Private Sub ReceivedError()
+        If common.SessionInProgress Then
+            If IsFirstAttempt Then
                 linkwiF.IndNoResponse("Response ERR on 1st attempt")
-                FerstPacketOpcode = False : SendSinglePacket(common.LastPacket) : common.ErrAnswerCounter += 1
+                IsFirstAttempt = False : SendSinglePacket(common.LastPacket) : common.ErrAnswerCounter += 1
             Else
                 linkwiF.IndNoResponse("Response ERR on 2nd attempt")
-                If RequestOnCloseLink = True Then CloseLink() Else SendNextOpcodeFromStack()
+                If RequestOnCloseLink Then CloseLink() Else SendNextOpcodeFromStack()
             End If
         Else
-            If FerstPacketOpcode = True Then
+            If IsFirstAttempt Then
                 linkwiF.IndNoResponse("Resp ERR on 1st 'Connect'")
-                FerstPacketOpcode = False : SendSinglePacket(common.LastPacket)
+                IsFirstAttempt = False : SendSinglePacket(common.LastPacket)
             Else
                 linkwiF.IndNoResponse("Resp ERR on 2nd 'Connect'")
                 PortClose()
@@ -405,21 +405,21 @@ Public Class ClassOBEX
     End Sub
 
     Private Sub TimerActivity_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TimerActivity.Tick
-        If common.SessionInProgress = True And common.AutoDisconnectInterval > 0 And Environment.TickCount - common.LastActivityTime > common.AutoDisconnectInterval Then
+        If common.SessionInProgress And common.AutoDisconnectInterval > 0 And Environment.TickCount - common.LastActivityTime > common.AutoDisconnectInterval Then
             linkwiF.IndTimeout()
             AnyBox.InfoBox("Session ended by timeout", "Session timeout")
             EndSession()
         End If
-        If common.AutoReConnectFlag = True And common.NoAnswerCounter >= 4 Then
+        If common.AutoReConnectFlag And common.NoAnswerCounter >= common.MaxNoAnswerForReconnect Then
             linkwiF.IndReconnect() : AnyBox.InfoBox("Link lost. Auto Reconnect", "Reconnect") : CloseLink() : funobex.Delay(1000) : StartSession()
         End If
-        Static PeriodicCommander As Integer
-        If PeriodicPacketing = True Then
-            If PeriodicPacketTime = False Then
-                PeriodicCommander += 1 : If PeriodicCommander Mod PeriodicPackInterval = 0 Then PeriodicPacketTime = True
+        Static PeriodicTickCount As Integer
+        If PeriodicPacketing Then
+            If Not PeriodicPacketTime Then
+                PeriodicTickCount += 1 : If PeriodicTickCount Mod PeriodicPackInterval = 0 Then PeriodicPacketTime = True
             End If
         End If
-        If TimerResponse.Enabled = True Then
+        If TimerResponse.Enabled Then
             If (Environment.TickCount - LastRequestTime) > 1000 Then
                 RaiseEvent LongRespAwaiting(EstimatedResponseInterval, Environment.TickCount - LastRequestTime)
                 common.AbortEnabled = True
@@ -429,7 +429,7 @@ Public Class ClassOBEX
     End Sub
 
     Private Sub SendPacket(ByRef PackType As Byte, ByRef PackBody() As Byte, ByRef PackName As String, ByVal IsVariableTime As Boolean)
-        If common.SessionInProgress = True And RequestOnCloseLink = False And PacketStackIndex < UBound(PacketStack) Then
+        If common.SessionInProgress And Not RequestOnCloseLink And PacketStackIndex < UBound(PacketStack) Then
             Dim NewPacket As common.packet, Cnt As Integer
             NewPacket.PackType = PackType : NewPacket.PackBody = PackBody : NewPacket.PackName = PackName : NewPacket.IsVariableTime = IsVariableTime
             If PacketStackIndex = 0 Then
@@ -448,7 +448,7 @@ Public Class ClassOBEX
         End If
     End Sub
     Private Sub SendNextOpcodeFromStack()
-        If TimerResponse.Enabled = False Then
+        If Not TimerResponse.Enabled Then
             If PacketStackIndex > 0 Then
                 PacketStackIndex -= 1
                 Dim SimpleCounter As Integer, CurrentPacket As common.packet
@@ -457,8 +457,8 @@ Public Class ClassOBEX
                     PacketStack(SimpleCounter) = PacketStack(SimpleCounter + 1)
                 Next
                 SendNewPacket(CurrentPacket) : common.LastActivityTime = Environment.TickCount
-            ElseIf AutoPacketing = True And common.NoAnswerCounter < 2 And common.ErrAnswerCounter < 4 Then
-                If PeriodicPacketTime = True Then
+            ElseIf AutoPacketing And common.NoAnswerCounter < common.MaxNoAnswerForStopAutoCmd And common.ErrAnswerCounter < common.MaxErrAnswerForStopAutoCmd Then
+                If PeriodicPacketTime Then
                     SendNewPacket(PeriodicPacket) : PeriodicPacketTime = False
                 Else : SendNewPacket(AutoPacket)
                 End If
@@ -467,7 +467,7 @@ Public Class ClassOBEX
         End If
     End Sub
     Private Sub SendNewPacket(ByRef NewPacket As common.packet)
-        FerstPacketOpcode = common.EnRepeateFlag : LastResponseBad = common.EnReRequestFlag
+        IsFirstAttempt = common.EnRepeateFlag : LastResponseBad = common.EnReRequestFlag
         common.LastPacket = NewPacket : SendSinglePacket(NewPacket)
     End Sub
     Friend Sub RollDataReady(ByRef InputArr() As Byte, Optional ByRef lendata As Integer = 0)
@@ -475,15 +475,15 @@ Public Class ClassOBEX
     End Sub
     Private Sub IncomPacket(ByRef packet() As Byte, ByVal WasShowedAsRoll As Boolean)
         Dim OperSuccess As Boolean, PackType As Byte
-        Dim PsChSumm As Int16, AllPackLen As Int32, ResName, ErrorMess As String
+        Dim ByteSum As Int16, AllPackLen As Int32, ResName As String
         Dim HeadCounter As Int32
         ResName = ""
         TimerResponse.Enabled = False : common.NoAnswerCounter = 0
-        If common.Logging = True Then linkwiF.AddToLog("<", packet)
+        If common.Logging Then linkwiF.AddToLog("<", packet)
         If UBound(packet) < 2 Then '< 3 bytes 
             ReRequestLastResp()
         Else
-            PackType = CByte(packet(0)) : AllPackLen = CInt(packet(1) * 256 + packet(2))
+            PackType = packet(0) : AllPackLen = packet(1) * 256 + packet(2)
             If UBound(packet) + 1 <> AllPackLen Then
                 ReRequestLastResp()
             Else 'Packet header is OK, continue reseiving
@@ -494,24 +494,24 @@ Public Class ClassOBEX
                     PackBodyStart = 0 'No Pack opcode
                 End If
                 For HeadCounter = 0 To UBound(packet)
-                    PsChSumm = CByte((PsChSumm + packet(HeadCounter)) And 255)
+                    ByteSum = CByte((ByteSum + packet(HeadCounter)) And 255)
                 Next
                 Select Case PackType
-                    Case 160    'good response
+                    Case TypePack.RespCode_Success    'good response
                         common.ErrAnswerCounter = 0
                         Select Case common.LastPacket.PackType
-                            Case 131    ' Oparations with commands is there
-                                If PackBody2headersCS(packet, PackBodyStart) = True And PsChSumm > 0 Then
+                            Case TypePack.Opcode_DataGetF    ' Oparations with commands is there
+                                If PackBody2headersCS(packet, PackBodyStart) And ByteSum > 0 Then
                                     ReRequestLastResp()
                                 Else
-                                    If WasShowedAsRoll = False Then SendNextOpcodeFromStack()
+                                    If Not WasShowedAsRoll Then SendNextOpcodeFromStack()
                                     For HeadCounter = 0 To UBound(HeadersOfPacket)
                                         Select Case HeadersOfPacket(HeadCounter).Id
-                                            Case 112, 113, 114
+                                            Case TypePack.HeadID_Property, TypePack.HeadID_Register, TypePack.HeadID_Command
                                                 ResName = funobex.ASCarray2string(HeadersOfPacket(HeadCounter).Body, 0, 0)
-                                            Case 1
+                                            Case TypePack.HeadID_Name
                                                 ResName = funobex.UnicodeArray2string(HeadersOfPacket(HeadCounter).Body, 0, 0)
-                                            Case 177, 240, 241, 73
+                                            Case TypePack.HeadID_OneByte, TypePack.HeadID_TwoByte, TypePack.HeadID_FourByte, TypePack.HeadID_EBody
                                                 If ResName <> "" Then
                                                     RaiseEvent HeaderEvent(ResName, HeadersOfPacket(HeadCounter).Body, WasShowedAsRoll)
                                                     ResName = ""
@@ -520,9 +520,9 @@ Public Class ClassOBEX
                                     Next
                                     OperSuccess = True
                                 End If
-                            Case 130   'Oparations with headers is there
-                                If PackBody2headersCS(packet, PackBodyStart) = True And PsChSumm > 0 Then ReRequestLastResp() Else OperSuccess = True
-                            Case 128    'Start session
+                            Case TypePack.Opcode_DataPutF   'Oparations with headers is there
+                                If PackBody2headersCS(packet, PackBodyStart) And ByteSum > 0 Then ReRequestLastResp() Else OperSuccess = True
+                            Case TypePack.Opcode_Connect    'Start session
                                 If PackBodyStart = 0 Then
                                     ReRequestLastResp() : Exit Sub ' Sended packet with no body
                                 End If
@@ -530,21 +530,21 @@ Public Class ClassOBEX
                                 If packet(PackBodyStart) = 16 And UBound(packet) >= PackBodyStart + 3 Then
                                     MaxPackSizeT = CInt(funobex.ArrayToNumber(packet, PackBodyStart + 2, 2)) '128 00 OSCI 10 00 04 00
                                 End If
-                                If UBound(packet) > 7 And packet(UBound(packet) - 1) = 176 And PsChSumm > 0 Then
+                                If UBound(packet) > 7 And packet(UBound(packet) - 1) = TypePack.HeadID_PackSym And ByteSum > 0 Then
                                     ReRequestLastResp() : Exit Sub
                                 End If
                                 ReDim Preserve packet(UBound(packet) - 2)
                                 StartSessionOperations(packet, PackBodyStart) : OperSuccess = True
-                            Case 129 'End session
+                            Case TypePack.Opcode_Disconnect 'End session
                                 CloseLink()
                         End Select
-                    Case 144, 255  'Stop transfer
-                    Case 209
-                        ErrorMess = "Your device don't support opcode " & Hex(common.LastPacket.PackType) : AnyBox.InfoBox(ErrorMess, "Error")
-                    Case 208
-                        ReseivedError()    'Error
+                    Case TypePack.RespCode_Continue, TypePack.RespCode_Abort  'Stop transfer
+                    Case TypePack.RespCode_NotImpl
+                        AnyBox.InfoBox("Your device don't support opcode " & Hex(common.LastPacket.PackType), "Error")
+                    Case TypePack.RespCode_Error
+                        ReceivedError()    'Error
                         Exit Sub
-                    Case 15         'GO at new speed
+                    Case TypePack.RespCode_AcceptSpeed         'GO at new speed
                         If UBound(packet) >= PackBodyStart AndAlso packet(PackBodyStart) > 0 Then
                             SetupNewSpeed(1843200 \ packet(PackBodyStart))
                         End If
@@ -552,31 +552,31 @@ Public Class ClassOBEX
                 End Select
             End If
         End If
-        If OperSuccess = True Then SendNextOpcodeFromStack()
+        If OperSuccess Then SendNextOpcodeFromStack()
     End Sub
 
     Private Sub SetupNewSpeed(ByVal NewSpeed As Integer)
         PortClose()
-        common.MaxComUSBspeed = linkwiF.StandartSpeed(NewSpeed)
+        common.MaxComUSBspeed = linkwiF.StandardSpeed(NewSpeed)
         common.CurComUSBspeed = common.MaxComUSBspeed : PortOpenForWork()
     End Sub
 
     Public Sub StartSessionOperations(ByRef Packet() As Byte, ByVal PackBodyIndex As Integer)
-        Dim PackLen As Integer, SecondMessage As String = ""
+        Dim PackLen As Integer, DeviceMessage As String = ""
         If UBound(Packet) >= PackBodyIndex + 6 Then
-            If Packet(PackBodyIndex + 4) = 5 Then
+            If Packet(PackBodyIndex + 4) = TypePack.HeadID_Description Then
                 PackLen = CInt(funobex.ArrayToNumber(Packet, PackBodyIndex + 5, 2))
                 If PackLen >= 3 Then
                     Dim MsgLen As Integer = Math.Min(PackLen - 3, UBound(Packet) - PackBodyIndex - 6)
-                    If MsgLen >= 0 Then SecondMessage = funobex.UnicodeArray2string(Packet, PackBodyIndex + 7, MsgLen)
+                    If MsgLen >= 0 Then DeviceMessage = funobex.UnicodeArray2string(Packet, PackBodyIndex + 7, MsgLen)
                 End If
             End If
         End If
         common.SessionInProgress = True : linkwiF.IndStartedSession()
-        If Len(SecondMessage) > 0 Then
-            RaiseEvent StartSessionMsgEvent(SecondMessage)
+        If Len(DeviceMessage) > 0 Then
+            RaiseEvent StartSessionMsgEvent(DeviceMessage)
         Else
-            If common.MaxComUSBspeed <> 9600 And common.StartedOn9600 = True And common.FixedDefaultSpeed = False Then SendPacket(145, funobex.Num1ByteToArray(CByte(1843200 \ common.MaxComUSBspeed)), "MenyaemSkorost", False)
+            If common.MaxComUSBspeed <> common.DefaultSpeed And common.StartedOn9600 And Not common.FixedDefaultSpeed Then SendPacket(TypePack.Opcode_ChangeSpeed, funobex.Num1ByteToArray(CByte(1843200 \ common.MaxComUSBspeed)), "MenyaemSkorost", False)
             RaiseEvent StartSessionEvent()
         End If
     End Sub
@@ -608,37 +608,37 @@ Public Class ClassOBEX
             End Select
         End While
         If UBound(HeadersOfPacket) >= 0 Then
-            If HeadersOfPacket(UBound(HeadersOfPacket)).Id = 176 Then
+            If HeadersOfPacket(UBound(HeadersOfPacket)).Id = TypePack.HeadID_PackSym Then
                 ReDim Preserve HeadersOfPacket(UBound(HeadersOfPacket) - 1)
                 PackBody2headersCS = True
             End If
         End If
     End Function
     Private Sub linkwiF_SpeedChangeOnFly(ByRef speed As Integer) Handles linkwiF.SpeedChangeOnFly
-        SendPacket(145, funobex.Num1ByteToArray(CByte(1843200 \ speed)), "MenyaemSkorost", False)
+        SendPacket(TypePack.Opcode_ChangeSpeed, funobex.Num1ByteToArray(CByte(1843200 \ speed)), "MenyaemSkorost", False)
     End Sub
 
     Private Function OpenLink() As Boolean
-        If common.StartedOn9600 = True Or common.FixedDefaultSpeed = True Then
-            common.CurComUSBspeed = 9600
+        If common.StartedOn9600 Or common.FixedDefaultSpeed Then
+            common.CurComUSBspeed = common.DefaultSpeed
         Else : common.CurComUSBspeed = common.MaxComUSBspeed
         End If : RequestOnCloseLink = False : OpenLink = PortOpenForWork()
     End Function
     Private Sub CloseLink()
         PortClose()
-        If common.SessionInProgress = True Then common.SessionInProgress = False : linkwiF.IndEndedSession() : RaiseEvent EndSessionEvent()
+        If common.SessionInProgress Then common.SessionInProgress = False : linkwiF.IndEndedSession() : RaiseEvent EndSessionEvent()
     End Sub
     Private Sub SendByPort(ByRef outdata() As Byte)
         On Error GoTo PortProblem
-        Dim APacketLen As Int32 = UBound(outdata) + 1
-        If common.WorkComPort <= 16 Then
+        Dim PacketLen As Int32 = UBound(outdata) + 1
+        If common.WorkComPort <= common.MaxComPortNumber Then
             CommPort.SendByCOMportB(outdata)
-        ElseIf common.WorkComPort >= 101 Then
-            Cp210xUsbDriver.SI_Write(Cp210xUsbDriver.hUSBDevice, outdata(0), APacketLen, APacketLen)
+        ElseIf common.WorkComPort >= common.FirstSilabsUSBport Then
+            Cp210xUsbDriver.SI_Write(Cp210xUsbDriver.hUSBDevice, outdata(0), PacketLen, PacketLen)
         End If
         On Error GoTo 0
-        If common.MainWinVisible = True Then linkwiF.IndTXon()
-        If common.Logging = True Then linkwiF.AddToLog(CStr(IIf(UBound(outdata) < 2, "C", ">")), outdata)
+        If common.MainWinVisible Then linkwiF.IndTXon()
+        If common.Logging Then linkwiF.AddToLog(CStr(IIf(UBound(outdata) < 2, "C", ">")), outdata)
         Exit Sub
 PortProblem:
         AnyBox.InfoBox("USB hang. You must reconnect device", "USBhang") : CloseLink()
@@ -646,33 +646,33 @@ PortProblem:
     Private Sub SetupResponseTimer(ByVal OutDataLen As Integer, ByVal IsVariableTime As Boolean)
         TimerResponse.Enabled = False
         EstimatedResponseInterval = 500 + CInt(((OutDataLen + common.EstimResponceLength) * 10500) / common.CurComUSBspeed _
-        + CInt(IIf(IsVariableTime = True, common.VarResponseTime, 500)) + common.AutoPacketsInterval)
+        + CInt(IIf(IsVariableTime, common.VarResponseTime, common.FastResponseTime)) + common.AutoPacketsInterval)
         TimerResponse.Interval = EstimatedResponseInterval
         TimerResponse.Enabled = True : LastRequestTime = Environment.TickCount
 
     End Sub
     Private Function PortOpenForWork() As Boolean
 
-        Dim NewNomerPorta As String = "" : common.RXTimeOut = CInt(5120000 / common.CurComUSBspeed)
+        Dim PortName As String = "" : common.RXTimeOut = CInt(5120000 / common.CurComUSBspeed)
         On Error GoTo OpenErr
         Select Case common.WorkComPort
             Case 0 : MsgBox("You must select Port!", MsgBoxStyle.Critical, AnyBox.DefaultCaption) : Exit Function
-            Case Is <= 16
-                NewNomerPorta = "COM" & Format(common.WorkComPort) : If CommPort.OpenCOMport(common.WorkComPort, False) = True Then linkwiF.Scorporta.Text = CStr(common.CurComUSBspeed) Else GoTo OpenErr
-            Case 101 To 101
-                NewNomerPorta = "USB" & Format(common.WorkComPort + 1 - 101)
+            Case Is <= common.MaxComPortNumber
+                PortName = "COM" & Format(common.WorkComPort) : If CommPort.OpenCOMport(common.WorkComPort, False) Then linkwiF.Scorporta.Text = CStr(common.CurComUSBspeed) Else GoTo OpenErr
+            Case common.FirstSilabsUSBport
+                PortName = "USB" & Format(common.WorkComPort + 1 - common.FirstSilabsUSBport)
                 If Cp210xUsbDriver.hUSBDevice > 0 Then Cp210xUsbDriver.SI_Close(Cp210xUsbDriver.hUSBDevice)
                 If Cp210xUsbDriver.SI_SetTimeouts(0, 0) <> 0 Then GoTo OpenErr
                 If Cp210xUsbDriver.SI_GetNumDevices(Cp210xUsbDriver.NumUsbSilabsDevices) <> 0 Then GoTo OpenErr
-                If common.WorkComPort + 1 - 101 > Cp210xUsbDriver.NumUsbSilabsDevices Then GoTo OpenErr
-                If Cp210xUsbDriver.SI_Open(CShort(common.WorkComPort - 101), Cp210xUsbDriver.hUSBDevice) <> 0 Then GoTo OpenErr
+                If common.WorkComPort + 1 - common.FirstSilabsUSBport > Cp210xUsbDriver.NumUsbSilabsDevices Then GoTo OpenErr
+                If Cp210xUsbDriver.SI_Open(common.WorkComPort - common.FirstSilabsUSBport, Cp210xUsbDriver.hUSBDevice) <> 0 Then GoTo OpenErr
                 If Cp210xUsbDriver.SI_SetBaudRate(Cp210xUsbDriver.hUSBDevice, common.CurComUSBspeed) <> 0 Then GoTo OpenErr
                 If Cp210xUsbDriver.SI_SetLineControl(Cp210xUsbDriver.hUSBDevice, 2048) <> 0 Then GoTo OpenErr
-                If Cp210xUsbDriver.SI_SetFlowControl(Cp210xUsbDriver.hUSBDevice, 0, 0, 1, 0, 0, 0) <> 0 Then linkwiF.Nomerporta.BackColor = Color.White
+                If Cp210xUsbDriver.SI_SetFlowControl(Cp210xUsbDriver.hUSBDevice, Cp210xUsbDriver.SI_STATUS_INPUT, Cp210xUsbDriver.SI_HELD_INACTIVE, Cp210xUsbDriver.SI_HELD_ACTIVE, Cp210xUsbDriver.SI_STATUS_INPUT, Cp210xUsbDriver.SI_STATUS_INPUT, 0) <> 0 Then linkwiF.Nomerporta.BackColor = Color.White
                 linkwiF.Scorporta.Text = CStr(common.CurComUSBspeed)
         End Select
-        KnoConnect.Text = "Disconnect" : linkwiF.Nomerporta.Text = NewNomerPorta : linkwiF.Refresh() : TimerReseive.Enabled = True
-        If common.Logging = True Then linkwiF.AddToLog("++++++ Port " & NewNomerPorta & " open at" & Str(common.CurComUSBspeed) & " +++++++", Nothing)
+        KnoConnect.Text = "Disconnect" : linkwiF.Nomerporta.Text = PortName : linkwiF.Refresh() : TimerReseive.Enabled = True
+        If common.Logging Then linkwiF.AddToLog("++++++ Port " & PortName & " open at" & Str(common.CurComUSBspeed) & " +++++++", Nothing)
         PortOpenForWork = True
         Exit Function
         '-----------------------------------------------------------------------------------
@@ -680,15 +680,15 @@ PortProblem:
         '------------------------------------------------------------------------------------
 OpenErr:
         If Cp210xUsbDriver.hUSBDevice > 0 Then Cp210xUsbDriver.CloseSilabs()
-        If common.Logging = True Then linkwiF.AddToLog("!! Port " + NewNomerPorta + " failed at" & Str(common.CurComUSBspeed) & "!!", Nothing)
+        If common.Logging Then linkwiF.AddToLog("!! Port " + PortName + " failed at" & Str(common.CurComUSBspeed) & "!!", Nothing)
     End Function
     Private Sub PortClose()
-        common.AvaitingResponse = False
+        common.AwaitingResponse = False
         TimerResponse.Enabled = False : TimerReseive.Enabled = False
         Dim PortWasClosed As Boolean
-        If CommPort.CloseCOMport() = True Then PortWasClosed = True
+        If CommPort.CloseCOMport() Then PortWasClosed = True
         If Cp210xUsbDriver.hUSBDevice > 0 Then Cp210xUsbDriver.CloseSilabs() : PortWasClosed = True
-        If PortWasClosed = True AndAlso common.Logging = True Then linkwiF.AddToLog("----------- Port " & linkwiF.Nomerporta.Text & " closed ----------", Nothing)
+        If PortWasClosed AndAlso common.Logging Then linkwiF.AddToLog("----------- Port " & linkwiF.Nomerporta.Text & " closed ----------", Nothing)
         KnoConnect.Text = "Connect" : linkwiF.Nomerporta.Text = "" : linkwiF.Scorporta.Text = ""
     End Sub
 

@@ -18,8 +18,6 @@ Public Class LinkWin
         InitializeComponent()
         ' Rescales the controls from the 96 DPI design size to the system DPI.
         DpiHelper.AdjustAllControls(Me, DpiHelper.SystemDPI, LastDPI)
-        If DpiHelper.SystemDPI > 96 Then
-        End If
     End Sub
 
     '#################
@@ -141,8 +139,8 @@ Public Class LinkWin
     End Sub
 
 
-    Public Sub SpeedListClick(ByVal SpeedInBodes As String)
-        MaxComUSBspeed = SpeedInBodes
+    Public Sub SpeedListClick(ByVal SpeedInBauds As String)
+        MaxComUSBspeed = SpeedInBauds
         MarkSpeedByItValue(MaxComUSBspeed)
         ' While a port is open, the choice is not written to the registry, and the event is raised
         ' only if a session is in progress.
@@ -151,7 +149,7 @@ Public Class LinkWin
                 RaiseEvent SpeedChangeOnFly(MaxComUSBspeed)
             End If
         Else
-            SaveSetting(RegistryFolder, "Link", "Speed", SpeedInBodes)
+            SaveSetting(RegistryFolder, "Link", "Speed", SpeedInBauds)
         End If
     End Sub
 
@@ -182,7 +180,7 @@ Public Class LinkWin
     ''' Rounds down to the nearest listed rate. Anything above 921600 is capped, and anything below
     ''' 19200, including zero or a negative value, gives 9600.
     ''' </summary>
-    Public Function StandartSpeed(ByVal ProposedSpeed As Integer) As Integer
+    Public Function StandardSpeed(ByVal ProposedSpeed As Integer) As Integer
 
         Select Case ProposedSpeed
             Case Is >= 921600 : Return 921600
@@ -215,7 +213,7 @@ Public Class LinkWin
     Public Sub Comport9_Click(ByVal Sender As System.Object, ByVal eventArgs As System.EventArgs) Handles Comport9.Click
         ComportClick(9) : End Sub
     Private Sub USBport1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles USBport1.Click
-        ComportClick(101) : End Sub
+        ComportClick(FirstSilabsUSBport) : End Sub
 
     Private Sub MarkPortByIndex(ByVal num As Int16)
         Comport1.Checked = False
@@ -240,7 +238,7 @@ Public Class LinkWin
             Case 7 : Comport7.Checked = True
             Case 8 : Comport8.Checked = True
             Case 9 : Comport9.Checked = True
-            Case 101 : USBport1.Checked = True
+            Case FirstSilabsUSBport : USBport1.Checked = True
         End Select
     End Sub
 
@@ -260,11 +258,11 @@ Public Class LinkWin
                 ' Reads the saved speed, defaulting to 115200, and snaps it down to a listed rate.
                 ' For example, 100000 becomes 57600, and a non-numeric value gives Val 0 and
                 ' therefore 9600.
-                MaxComUSBspeed = StandartSpeed(Val(GetSetting(RegistryFolder, "Link", "Speed", 115200)))
+                MaxComUSBspeed = StandardSpeed(Val(GetSetting(RegistryFolder, "Link", "Speed", 115200)))
                 MarkSpeedByItValue(MaxComUSBspeed)
                 Return True
             Else
-                If PortNum >= 101 Then
+                If PortNum >= FirstSilabsUSBport Then
                     MsgBox("USB unaccessible!", MsgBoxStyle.Critical, AnyBox.DefaultCaption)
                 Else
                     MsgBox("Port " & Str(PortNum) & " unaccessible!", MsgBoxStyle.Critical, AnyBox.DefaultCaption)
@@ -275,19 +273,19 @@ Public Class LinkWin
         End If
     End Function
 
-    Public Function TestComUsbPort(ByRef trebport As Short) As Boolean
+    Public Function TestComUsbPort(ByRef PortNum As Short) As Boolean
         ' Проверка на доступность ком порта
-        If trebport <= 16 Then
+        If PortNum <= MaxComPortNumber Then
             ' COM numbers up to 16 are tested by opening and then closing the port. Numbers from
             ' 17 to 100 match neither branch and return True without a test.
-            If OpenCOMport(trebport, True) Then CloseCOMport() Else GoTo FAIL
-        ElseIf trebport >= 101 Then
+            If OpenCOMport(PortNum, True) Then CloseCOMport() Else GoTo FAIL
+        ElseIf PortNum >= FirstSilabsUSBport Then
             ' A nonzero return from this call is treated as failure.
             If SI_GetNumDevices(NumUsbSilabsDevices) Then GoTo FAIL
             ' USB numbers start at 101 for device index 0. For example, 101 needs at least one
             ' device to be present.
-            If trebport + 1 - 101 > NumUsbSilabsDevices Then GoTo FAIL
-            If SI_Open(trebport - 101, hUSBDevice) Then GoTo FAIL
+            If PortNum + 1 - FirstSilabsUSBport > NumUsbSilabsDevices Then GoTo FAIL
+            If SI_Open(PortNum - FirstSilabsUSBport, hUSBDevice) Then GoTo FAIL
             ' The handle is closed only if it is positive.
             If hUSBDevice > 0 Then CloseSilabs()
         End If
@@ -374,10 +372,10 @@ FAIL:   CloseCOMport() : If hUSBDevice > 0 Then CloseSilabs()
     End Sub
 
     Sub AddToLog(ByVal serialevent As String, Optional ByRef packet() As Byte = Nothing)
-        ' Replaces Nothing with ClrArray so that UBound below does not throw on a missing packet.
-        If packet Is Nothing Then packet = ClrArray
+        ' Replaces Nothing with EmptyArray so that UBound below does not throw on a missing packet.
+        If packet Is Nothing Then packet = EmptyArray
         ' отфильтруем слишком частые пакеты обновления сенсоров
-        If ShowAcqPackets.Checked = False And UBound(packet) > 30 Then
+        If Not ShowAcqPackets.Checked And UBound(packet) > 30 Then
             ' Packets whose first header (bytes 3 to 6) is the command name "D" are dropped unless
             ' "Show acquisitions" is checked.
             If packet(3) = &H72 And packet(4) = 0 And packet(5) = 4 And packet(6) = &H44 Then Exit Sub
@@ -398,7 +396,6 @@ FAIL:   CloseCOMport() : If hUSBDevice > 0 Then CloseSilabs()
         OknoLog.SelectionStart = Len(OknoLog.Text)
         OknoLog.ScrollToCaret()
     End Sub
-#Disable Warning BC31506 ' Необработанное исключение
     Private Function FirstHeaderName(ByRef packet() As Byte) As String
         FirstHeaderName = ""
         ' Index 6 is the first byte read below, so at least 7 bytes are required.
@@ -406,49 +403,49 @@ FAIL:   CloseCOMport() : If hUSBDevice > 0 Then CloseSilabs()
             ' Byte minus Integer is computed as Integer, so packet(5) values below 3 give zero or
             ' a negative length rather than an overflow. Only lengths from 1 to 3 that fit inside
             ' the packet are accepted.
-            Dim lnamef As Integer = packet(5) - 3
-            If lnamef <= UBound(packet) - 5 And lnamef > 0 And lnamef <= 3 Then
+            Dim NameLen As Integer = packet(5) - 3
+            If NameLen <= UBound(packet) - 5 And NameLen > 0 And NameLen <= 3 Then
 
                 Select Case packet(0)
-                    Case &H82 : FirstHeaderName = "P "
-                    Case &H83 : FirstHeaderName = "G "
-                    Case &HA0 : FirstHeaderName = "S "
+                    Case Opcode_DataPutF : FirstHeaderName = "P "
+                    Case Opcode_DataGetF : FirstHeaderName = "G "
+                    Case RespCode_Success : FirstHeaderName = "S "
                 End Select
                 ' Choose pads the name to three characters (length 1 gets two spaces, length 2
                 ' gets one, length 3 gets none), which keeps the "|" column aligned.
                 FirstHeaderName = FirstHeaderName & _
-                 ASCarray2string(packet, 6, lnamef) & Choose(lnamef, "  ", " ", "") & "|"
-            ElseIf packet(0) = &H80 Then
+                 ASCarray2string(packet, 6, NameLen) & Choose(NameLen, "  ", " ", "") & "|"
+            ElseIf packet(0) = Opcode_Connect Then
                 FirstHeaderName = "Connect|"
-            ElseIf packet(0) = &HA0 Then
+            ElseIf packet(0) = RespCode_Success Then
                 FirstHeaderName = "Online |"
             End If
         ElseIf UBound(packet) = 2 Then
             Select Case packet(0)
-                Case &HA0 : FirstHeaderName = "Success|"
-                Case &H92 : FirstHeaderName = "Repite |"
-                Case &H81 : FirstHeaderName = "Dscnnct|"
-                Case &HD0 : FirstHeaderName = "Error  |"
+                Case RespCode_Success : FirstHeaderName = "Success|"
+                Case Opcode_ResendLastResp : FirstHeaderName = "Repite |"
+                Case Opcode_Disconnect : FirstHeaderName = "Dscnnct|"
+                Case RespCode_Error : FirstHeaderName = "Error  |"
             End Select
         ElseIf UBound(packet) = 3 Then
             ' если не обсчитан ранее, то возможен пакет команды скорости
 
             Select Case packet(0)
-                Case &H91 : FirstHeaderName = "Change port speed    |"
-                Case &HF : FirstHeaderName = "Port speed changed   |"
+                Case Opcode_ChangeSpeed : FirstHeaderName = "Change port speed    |"
+                Case RespCode_AcceptSpeed : FirstHeaderName = "Port speed changed   |"
             End Select
         End If
     End Function
 
     Private Function DataHexView(ByRef dataarr() As Byte) As String
         DataHexView = ""
-        Dim j As Int32, index2 As String
+        Dim j As Int32, HexByte As String
         For j = 0 To UBound(dataarr)
-            index2 = Hex(dataarr(j))
+            HexByte = Hex(dataarr(j))
             ' Hex does not add a leading zero, so &HF becomes "F" and is padded to "0F". A byte
             ' never needs more than two digits.
-            If Len(index2) Mod 2 = 1 Then index2 = "0" & index2
-            DataHexView = DataHexView & index2
+            If Len(HexByte) Mod 2 = 1 Then HexByte = "0" & HexByte
+            DataHexView = DataHexView & HexByte
             If j < UBound(dataarr) Then DataHexView = DataHexView & " "
         Next
     End Function

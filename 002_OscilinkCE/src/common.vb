@@ -48,13 +48,13 @@ Module common
     Public RXTimeOut As Integer
     Public Const MaxOutputBytes As Integer = 1024
     '※XでOBEX を使わず、Vが37Byte受信する場合サイズを増やす
-    Public AvaitingResponse As Boolean              ' 応答待ちフラグ
+    Public AwaitingResponse As Boolean              ' 応答待ちフラグ
     Public AutoPacketsInterval As Integer
     Public AbortEnabled As Boolean
     ''' <summary>
     ''' An empty array, not Nothing, so Length reads 0 without a null check.
     ''' </summary>
-    Public ClrArray() As Byte = New Byte() {}
+    Public EmptyArray() As Byte = New Byte() {}
     Public WorkComPort As Short
     Public AutoDisconnectInterval As Integer
     Public LastActivityTime As Integer
@@ -79,7 +79,7 @@ Module common
     ''' <summary>
     ''' Left at default values, so PackBody and PackName stay Nothing until assigned.
     ''' </summary>
-    Public DumbPacket As packet                     ' 空パケット
+    Public EmptyPacket As packet                     ' 空パケット
     Public LastPacket As packet                     ' 最後のパケット
 
 End Module
