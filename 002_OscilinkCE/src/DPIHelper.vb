@@ -31,7 +31,7 @@ Public Class DpiHelper
         If curDPI = PrevDPI Then Exit Sub
         ' For example 192/96 gives 2.0, so a control at (3,78) sized 64x20 becomes (6,156) sized
         ' 128x40.
-        Dim coef As Double = CDbl(curDPI) / PrevDPI
+        Dim coef As Double = curDPI / PrevDPI
         AdjustControls(parent, coef)
         PrevDPI = curDPI
 

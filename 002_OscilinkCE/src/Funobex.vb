@@ -3,7 +3,7 @@ Option Explicit On
 Module funobex
     '---------------------------------------------------------------
     Public Sub AppendArray(ByRef destarray() As Byte, ByRef AddArray() As Byte)
-        Dim SourceArrayLen As Integer
+        Dim DestLastIndex As Integer
 
         If AddArray Is Nothing Then
             Exit Sub
@@ -11,9 +11,9 @@ Module funobex
 
         ' destarray must not be Nothing. If it has 3 bytes and AddArray has 2, it grows to 5 and
         ' the new bytes start at index 3.
-        SourceArrayLen = UBound(destarray)
-        ReDim Preserve destarray(SourceArrayLen + UBound(AddArray) + 1)
-        AddArray.CopyTo(destarray, SourceArrayLen + 1)
+        DestLastIndex = UBound(destarray)
+        ReDim Preserve destarray(DestLastIndex + UBound(AddArray) + 1)
+        AddArray.CopyTo(destarray, DestLastIndex + 1)
 
     End Sub
     '-----------------------------------------------------------------------------------------
@@ -40,19 +40,19 @@ Module funobex
     '-------------------------------------------------------------------------------------------------
     Public Function ArrayToNumber(ByRef arr() As Byte, ByVal fstindex As Integer, ByVal bqty As Integer) As Long
         Dim i As Integer
-        Dim rslt As Long
+        Dim result As Long
 
 
         ' The bytes are read big-endian, so 01 02 gives 258. A bqty of 0 gives 0.
         For i = fstindex To fstindex + bqty - 1
-            rslt = 256 * rslt + arr(i)
+            result = 256 * result + arr(i)
         Next
 
-        ArrayToNumber = rslt
+        ArrayToNumber = result
     End Function
     '----------------------------------------------------------------------------------------------------------
     Public Function ASCarray2string(ByRef ascarr() As Byte, Optional ByVal Pos As Integer = 0, Optional ByVal Len As Integer = 0) As String
-        Dim srsstring As String
+        Dim result As String
         Dim i As Integer
 
         If ascarr Is Nothing Then
@@ -60,7 +60,7 @@ Module funobex
             Exit Function
         End If
 
-        srsstring = ""
+        result = ""
         ' Len 0 reads from Pos to the last byte. Any other Len becomes the last index included.
         If Len = 0 Then
             Len = UBound(ascarr)
@@ -69,10 +69,10 @@ Module funobex
         End If
 
         For i = Pos To Len
-            srsstring = srsstring & Chr(ascarr(i))
+            result = result & Chr(ascarr(i))
         Next i
 
-        ASCarray2string = srsstring
+        ASCarray2string = result
     End Function
     '---------------------------------------------------------------------------------------------
     Private Function String2ascArray(ByVal srcstr As String) As Byte()
@@ -88,7 +88,7 @@ Module funobex
     End Function
     '-------------------------------------------------------------------------------------------
     Public Function UnicodeArray2string(ByRef unicodearr() As Byte, Optional ByVal Pos As Integer = 0, Optional ByVal Len As Integer = 0) As String
-        Dim srsstring As String
+        Dim result As String
         Dim i As Integer
 
         If unicodearr Is Nothing Then
@@ -96,7 +96,7 @@ Module funobex
             Exit Function
         End If
 
-        srsstring = ""
+        result = ""
         If Len = 0 Then
             Len = UBound(unicodearr)
         Else
@@ -107,11 +107,11 @@ Module funobex
         ' 00 41 00 42 00 00 gives "AB".
         For i = Pos + 1 To Len Step 2
             If unicodearr(i) > 0 Then
-                srsstring = srsstring & Chr(unicodearr(i))
+                result = result & Chr(unicodearr(i))
             End If
         Next i
 
-        UnicodeArray2string = srsstring
+        UnicodeArray2string = result
     End Function
     '-------------------------------------------------------------------------------------------
     Private Function String2unicodeArray(ByVal srcstr As String) As Byte()
@@ -135,7 +135,7 @@ Module funobex
     Public Function Num1ByteToArray(ByVal number As Byte) As Byte()
         Dim resultArray(0) As Byte
 
-        resultArray.SetValue(CType(number, Byte), 0)
+        resultArray.SetValue(number, 0)
         Num1ByteToArray = resultArray
     End Function
     '--------------------------------------------------------------------------------------------------
@@ -173,7 +173,7 @@ Module funobex
     '----------------------------------------------------------------------------------------------
     Public Function NameToHeader(ByRef NameReg As String, ByRef HeadID As Byte) As Byte()
         Dim ResultName() As Byte
-        Dim DescrStr() As Byte
+        Dim AsciiHeader() As Byte
         Dim lenn As Integer
         Dim DescrLen As Integer
         Dim convert_buff() As Byte
@@ -185,7 +185,7 @@ Module funobex
             lenn = Len(NameReg) * 2 + 2 + 3
             ReDim ResultName(0)
             ' In this branch the ID byte is always 1 and HeadID is not used.
-            ResultName.SetValue(CType(1, Byte), 0)
+            ResultName.SetValue(HeadID_Name, 0)
             convert_buff = Num2ByteToArray(lenn)
             AppendArray(ResultName, convert_buff)
             convert_buff = String2unicodeArray(NameReg)
@@ -193,20 +193,19 @@ Module funobex
         Else                                     '' ASCI
             ' There is no terminator here. "AB" with HeadID h gives h 00 05 41 42.
             DescrLen = Len(NameReg) + 3
-            ReDim DescrStr(0)
-            DescrStr.SetValue(CType(HeadID, Byte), 0)
+            ReDim AsciiHeader(0)
+            AsciiHeader.SetValue(HeadID, 0)
             convert_buff = Num2ByteToArray(DescrLen)
-            AppendArray(DescrStr, convert_buff)
+            AppendArray(AsciiHeader, convert_buff)
             convert_buff = String2ascArray(NameReg)
-            AppendArray(DescrStr, convert_buff)
-            ResultName = DescrStr
+            AppendArray(AsciiHeader, convert_buff)
+            ResultName = AsciiHeader
         End If
 
         NameToHeader = ResultName
     End Function
     '----------------------------------------------------------------------------------------------
     Public Function DataToHeader(ByRef SndData() As Byte) As Byte()
-        Dim resultData() As Byte
         Dim DataLen As Integer
         Dim ArrBuf() As Byte
         Dim LenBuf() As Byte
@@ -215,14 +214,13 @@ Module funobex
         DataLen = UBound(SndData) + 1 + 3
         ReDim ArrBuf(0)
 
-        ArrBuf.SetValue(CType(HeadID_EBody, Byte), 0)
+        ArrBuf.SetValue(HeadID_EBody, 0)
 
         LenBuf = Num2ByteToArray(DataLen)
         AppendArray(ArrBuf, LenBuf)
         AppendArray(ArrBuf, SndData)
 
-        resultData = ArrBuf
-        DataToHeader = resultData
+        DataToHeader = ArrBuf
     End Function
     '----------------------------------------------------------------------------------------------
     Public Function ValueToHeader(ByRef ValueReg() As Byte) As Byte()
@@ -232,7 +230,7 @@ Module funobex
         If OBEXtypeFlag Then                    ''Unicode
             RegLen = UBound(ValueReg) + 1 + 3
             ReDim resultReg(RegLen - 1)
-            resultReg.SetValue(CType(HeadID_EBody, Byte), 0)
+            resultReg.SetValue(HeadID_EBody, 0)
             resultReg.SetValue(CType(0, Byte), 1)
             ' The length is held in one byte, so RegLen above 255 makes the conversion throw.
             resultReg.SetValue(CType(RegLen, Byte), 2)
@@ -242,22 +240,22 @@ Module funobex
             ' bytes give F1 v0..v3. Any other count, including an empty array, gives B1 00.
             Select Case UBound(ValueReg)
                 Case 0 : ReDim resultReg(1)
-                    resultReg.SetValue(CType(HeadID_OneByte, Byte), 0)
+                    resultReg.SetValue(HeadID_OneByte, 0)
                     resultReg.SetValue(ValueReg(0), 1)
                 Case 1 : ReDim resultReg(4)
-                    resultReg.SetValue(CType(HeadID_TwoByte, Byte), 0)
+                    resultReg.SetValue(HeadID_TwoByte, 0)
                     resultReg.SetValue(CType(0, Byte), 1)
                     resultReg.SetValue(CType(0, Byte), 2)
                     resultReg.SetValue(ValueReg(0), 3)
                     resultReg.SetValue(ValueReg(1), 4)
                 Case 3 : ReDim resultReg(4)
-                    resultReg.SetValue(CType(HeadID_FourByte, Byte), 0)
+                    resultReg.SetValue(HeadID_FourByte, 0)
                     resultReg.SetValue(ValueReg(0), 1)
                     resultReg.SetValue(ValueReg(1), 2)
                     resultReg.SetValue(ValueReg(2), 3)
                     resultReg.SetValue(ValueReg(3), 4)
                 Case Else : ReDim resultReg(1)
-                    resultReg.SetValue(CType(HeadID_OneByte, Byte), 0)
+                    resultReg.SetValue(HeadID_OneByte, 0)
                     resultReg.SetValue(CType(0, Byte), 1)
             End Select
         End If
@@ -276,7 +274,7 @@ Module funobex
             Summa = Summa + packforadd(i)
         Next i
         ReDim Preserve packforadd(UBound(packforadd) + 2)
-        packforadd.SetValue(CType(HeadID_PackSym, Byte), UBound(packforadd) - 1)     '' stop byte
+        packforadd.SetValue(HeadID_PackSym, UBound(packforadd) - 1)     '' stop byte
         packforadd.SetValue(CType(Summa And 255, Byte), UBound(packforadd))          ''ret byte
     End Sub
     '--------------------------------------------------------------------------------------------------

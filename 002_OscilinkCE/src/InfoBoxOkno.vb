@@ -34,7 +34,7 @@ Public Class InfoBoxOkno
             Me.Dispose()
         End If
     End Sub
-    Private Sub InfoBoxOknoCOM_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+    Private Sub InfoBoxOkno_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         Dim KeyAscii As Integer = Asc(eventArgs.KeyChar)
         Me.Close()
         If KeyAscii = 0 Then

@@ -46,7 +46,7 @@ Module TypePack
     ''' This has the same value, &amp;HC3, as RespCode_Forbidden. Only the field being read tells
     ''' them apart.
     ''' </summary>
-    Public Const HeadID_Lenght As Byte = &HC3
+    Public Const HeadID_Length As Byte = &HC3
     Public Const HeadID_TwoByte As Byte = &HF0
     Public Const HeadID_FourByte As Byte = &HF1
 

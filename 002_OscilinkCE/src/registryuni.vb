@@ -86,13 +86,12 @@ Module registryuni
     Public Const KEY_ENUMERATE_SUB_KEYS As Short = 8
 
     Public Const KEY_SET_VALUE As Short = 2
-    Public Const ERROR_FILE_NOT_FOUND As Short = 2&
+    Public Const ERROR_FILE_NOT_FOUND As Short = 2
     Public Const ERROR_SUCCESS As Short = 0
     Public Const REG_OPTION_NON_VOLATILE As Short = 0
     Public Const REG_SZ As Short = 1
     '--- for RegopenKeyEx
 
-    Private Const ERROR_NONE As Short = 0
     Private Const ERROR_BADDB As Short = 1
     Private Const ERROR_BADKEY As Short = 2
     Private Const ERROR_CANTOPEN As Short = 3
@@ -167,7 +166,7 @@ Module registryuni
     ''' <summary>
     ''' Bytes per UTF-16 character for the W calls, e.g. a one-character value gives cbData 2.
     ''' </summary>
-    Private Const LenCoef As Integer = 2
+    Private Const BytesPerChar As Integer = 2
     Private Const Company As String = "PRITAREX"
     Private Const SWregPathStart As String = "Software\"
 
@@ -214,7 +213,7 @@ Module registryuni
 
         ' open the specified key
         rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_QUERY_VALUE, hKey)
-        If rc = ERROR_NONE Then
+        If rc = ERROR_SUCCESS Then
             ' and read the size of the variable 
             rc = RegQueryValueEx(hKey, ValueName, 0, lValueType, "0", bValueSize)
             ' For non-string types sValue stays empty, so the check below returns DefaultValue.
@@ -236,7 +235,7 @@ Module registryuni
         End If
         ' One or two spaces count as empty, matching the single space written for empty input, so
         ' such values read back as DefaultValue.
-        If rc = ERROR_NONE And Len(sValue) > 0 And sValue <> " " And sValue <> "  " Then
+        If rc = ERROR_SUCCESS And Len(sValue) > 0 And sValue <> " " And sValue <> "  " Then
             'For a String, the return includes a trailing ZERO which we must strip off
             If Asc(Right(sValue, 1)) = 0 Then
                 RegGetKeyValue = Left(sValue, Len(sValue) - 1)
@@ -274,28 +273,28 @@ LoadValue_Error:
         'save registry value in current user hkey
         Dim rc As Integer
         Dim hKey As Integer
-        Dim lPosition As Integer
+        Dim lDisposition As Integer
         Dim sValue As String
         Dim lValueLength As Integer
 
         ' open a registry key 
         rc = RegCreateKeyEx(KeyRoot, KeyName, 0, _
-            "", 0, RegRights.KEY_WRITE, 0, hKey, lPosition)
+            "", 0, RegRights.KEY_WRITE, 0, hKey, lDisposition)
         ' the value must be null terminated, 
         ' setting the value here - then 
         ' the null byte is set automatically
-        If rc = ERROR_NONE Then
+        If rc = ERROR_SUCCESS Then
             ' Leading spaces are dropped. Empty input is stored as one space so a value is still
             ' written; it reads back as the default.
             sValue = LTrim(ValueData)
             If Len(sValue) = 0 Then sValue = " "
-            lValueLength = (Len(sValue) + 1) * LenCoef
+            lValueLength = (Len(sValue) + 1) * BytesPerChar
             rc = RegSetValueEx(hKey, ValueName, _
                                   0, REG_SZ, sValue, lValueLength)
             RegCloseKey(hKey)
         End If
         ' rc comes from RegSetValueEx when the key opened, otherwise from RegCreateKeyEx.
-        If rc <> ERROR_NONE Then
+        If rc <> ERROR_SUCCESS Then
             Err.Raise(vbObjectError, _
                       "RegSetKeyValue", _
                       "Error " & rc & ", Line " & Erl)
