@@ -95,7 +95,7 @@ Public Class ClassOBEX
     Public Sub EndSession()
         If common.SessionInProgress And Not WaitAnswerDisconnect Then
             AutoPacketing = False : PacketStackIndex = 0
-            SendPacket(TypePack.Opcode_Disconnect, common.EmptyArray, "KonecSessii", False)
+            SendPacket(TypePack.Opcode_Disconnect, common.EmptyArray, "EndSession", False)
             WaitAnswerDisconnect = True
         Else : CloseLink()
         End If
@@ -576,7 +576,7 @@ Public Class ClassOBEX
         If Len(DeviceMessage) > 0 Then
             RaiseEvent StartSessionMsgEvent(DeviceMessage)
         Else
-            If common.MaxComUSBspeed <> common.DefaultSpeed And common.StartedOn9600 And Not common.FixedDefaultSpeed Then SendPacket(TypePack.Opcode_ChangeSpeed, funobex.Num1ByteToArray(CByte(1843200 \ common.MaxComUSBspeed)), "MenyaemSkorost", False)
+            If common.MaxComUSBspeed <> common.DefaultSpeed And common.StartedOn9600 And Not common.FixedDefaultSpeed Then SendPacket(TypePack.Opcode_ChangeSpeed, funobex.Num1ByteToArray(CByte(1843200 \ common.MaxComUSBspeed)), "ChangeSpeed", False)
             RaiseEvent StartSessionEvent()
         End If
     End Sub
@@ -615,7 +615,7 @@ Public Class ClassOBEX
         End If
     End Function
     Private Sub linkwiF_SpeedChangeOnFly(ByRef speed As Integer) Handles linkwiF.SpeedChangeOnFly
-        SendPacket(TypePack.Opcode_ChangeSpeed, funobex.Num1ByteToArray(CByte(1843200 \ speed)), "MenyaemSkorost", False)
+        SendPacket(TypePack.Opcode_ChangeSpeed, funobex.Num1ByteToArray(CByte(1843200 \ speed)), "ChangeSpeed", False)
     End Sub
 
     Private Function OpenLink() As Boolean

@@ -74,7 +74,7 @@ Module common
     Public Const Byte4 As Byte = 4
     Public Const Byte5 As Byte = 5
     Public Const Byte6 As Byte = 6
-    Public Const Byte10 As Byte = 16
+    Public Const Byte16 As Byte = 16
 
     ''' <summary>
     ''' Left at default values, so PackBody and PackName stay Nothing until assigned.
