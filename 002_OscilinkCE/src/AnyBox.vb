@@ -6,9 +6,7 @@ Module AnyBox
     Public UserAnswer As MsgBoxResult
 
     Public Sub NotOnline()
-        Dim message As String
-        message = "You are must connect first!"
-        InfoBox(message, DefaultCaption)
+        InfoBox("You are must connect first!", DefaultCaption)
     End Sub
     Public Sub InfoBox(ByRef message As String, ByRef title As String)
         Dim Box As New InfoBoxOkno

@@ -79,7 +79,7 @@ Module common
     ''' <summary>
     ''' Left at default values, so PackBody and PackName stay Nothing until assigned.
     ''' </summary>
-    Public EmptyPacket As packet                     ' 空パケット
+    Public EmptyPacket As packet                    ' 空パケット
     Public LastPacket As packet                     ' 最後のパケット
 
 End Module
